@@ -1,0 +1,12 @@
+Imports VAXSIPUSERAGENTCOMLib
+
+''' <summary>
+''' Holds the shared phone control instance.
+''' </summary>
+Friend Module Var
+    ''' <summary>
+    ''' Nothing until assigned; every caller in the library shares this one instance.
+    ''' </summary>
+    Public Phone As cVaxSIPUserAgent
+
+End Module

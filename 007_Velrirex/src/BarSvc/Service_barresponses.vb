@@ -1,0 +1,3 @@
+Namespace BarSvc
+
+End Namespace
