@@ -22,12 +22,14 @@ Partial Class Form1
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Form1))
         Me.Label2 = New System.Windows.Forms.Label()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.buttonExit = New System.Windows.Forms.PictureBox()
         Me.picLogo = New System.Windows.Forms.PictureBox()
         Me.titleBar = New System.Windows.Forms.PictureBox()
+        Me.NewCheckTimer = New System.Windows.Forms.Timer(Me.components)
         CType(Me.buttonExit, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.picLogo, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.titleBar, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -87,6 +89,11 @@ Partial Class Form1
         Me.titleBar.TabIndex = 7
         Me.titleBar.TabStop = False
         '
+        'NewCheckTimer
+        '
+        Me.NewCheckTimer.Enabled = True
+        Me.NewCheckTimer.Interval = 60000
+        '
         'Form1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 16.0!)
@@ -114,4 +121,5 @@ Partial Class Form1
     Friend WithEvents buttonExit As PictureBox
     Friend WithEvents picLogo As PictureBox
     Friend WithEvents titleBar As PictureBox
+    Friend WithEvents NewCheckTimer As Timer
 End Class

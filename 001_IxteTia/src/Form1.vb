@@ -28,7 +28,7 @@ Public Class Form1
     Dim RemotePath As String = My.Resources.version_remotepath
 
     'Regelmatig controleren of de versie.txt op FTP veranderd is.
-    Private Sub NewCheckTimer_Tick(sender As Object, e As EventArgs)
+    Private Sub NewCheckTimer_Tick(sender As Object, e As EventArgs) Handles NewCheckTimer.Tick
         Dim versionreq As WebRequest = WebRequest.Create(RemotePath + "version.txt")
         versionreq.Credentials = New NetworkCredential(My.Resources.version_username, My.Resources.version_password)
         Dim response As Stream = versionreq.GetResponse().GetResponseStream()
