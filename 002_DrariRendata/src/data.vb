@@ -53,7 +53,7 @@ Public Class MySql
             If cn Is Nothing Then
                 BuildLog(Level.Debug, "tentativo di connessione...", logfilename)
                 BuildLog(Level.Debug, "cn Is Nothing... nuova istanza a MySqlConnection ", logfilename)
-                cn = New MySqlConnection
+                cn = New MySqlConnection(cstring)
             End If
             If cn.State = ConnectionState.Open Then
                 bOpened = True
@@ -84,7 +84,7 @@ Public Class MySql
                     BuildLog(Level.Debug, "Nuovo tentativo di connessione...", logfilename)
                     If cn Is Nothing Then
                         BuildLog(Level.Debug, "cn Is Nothing... nuova istanza a MySqlConnection ", logfilename)
-                        cn = New MySqlConnection
+                        cn = New MySqlConnection(cstring)
                     End If
                     cn.Open()
                     BuildLog(Level.Debug, "Nuovo tentativo di  connessione effettuata con successo", logfilename)
@@ -400,7 +400,7 @@ Public Class SQL
             BuildLog(Level.Debug, "tentativo di connessione...")
             If cn Is Nothing Then
                 BuildLog(Level.Trace, "cn Is Nothing... nuova istanza a MySqlConnection ")
-                cn = New SqlClient.SqlConnection
+                cn = New SqlClient.SqlConnection(cstring)
             End If
             If cn.State = ConnectionState.Open Then
                 BuildLog(Level.Debug, "...la connessione era già aperta ")

@@ -210,7 +210,7 @@ Public Class AsyncClient
         Try
             ' IpAddress must be a literal address. A host name makes Parse throw, and that is
             ' reported through ConnectionError.
-            Dim remoteEP As New IPEndPoint(IPAddress.Parse(IpAddress), Port)
+            Dim remoteEP As New IPEndPoint(Net.IPAddress.Parse(IpAddress), Port)
             Dim addr As SocketAddress
             addr = remoteEP.Serialize()
             ClientSocket = New Socket(remoteEP.AddressFamily, SocketType.Stream, ProtocolType.Tcp)
