@@ -1,8 +1,14 @@
 Imports VAXSIPUSERAGENTCOMLib.cVaxSIPUserAgent
+Imports VAXSIPUSERAGENTCOMLib
 
-Public Class Var
+''' <summary>
+''' Holds the shared phone control instance.
+''' </summary>
+Friend Module Var
     ''' <summary>
     ''' Shared by all Main instances; each Main constructor replaces it.
+    ''' Nothing until assigned; every caller in the library shares this one instance.
     ''' </summary>
-    Public Shared Phone As cVaxSIPUserAgent
-End Class
+    Public Phone As cVaxSIPUserAgent
+
+End Module

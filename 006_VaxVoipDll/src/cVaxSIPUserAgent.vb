@@ -294,7 +294,7 @@ Class cVaxSIPUserAgent
     Public Sub UnInitialize()
         m_objVaxVoIP.UnInitialize()
         If DlgOnPhoneEvent IsNot Nothing Then
-            Call DlgOnPhoneEvent(EVENTS.UNINIT, True, Nothing, Nothing)
+            Call DlgOnPhoneEvent.Invoke(EVENTS.UNINIT, True, Nothing, Nothing)
         Else
             RaiseEvent evOnUnInitialize()
         End If
@@ -743,7 +743,7 @@ Class cVaxSIPUserAgent
     End Function
 
     Public Function GetSubjectSDP() As String
-        GetSubjectSDP = m_objVaxVoIP.GetUserAgentSIP()
+        GetSubjectSDP = m_objVaxVoIP.GetSubjectSDP()
     End Function
 
     Public Function ConfAllowLine(ByVal nLineNo As Integer, ByVal bAllowListen As Boolean, ByVal bAllowSpeak As Boolean) As Boolean
@@ -1026,7 +1026,7 @@ Class cVaxSIPUserAgent
 
     Public Sub ActivateQosRTP(nPriorityQos As Integer)
         Dim nLineNo As Integer
-        For nLineNo = 0 To m_nTotalLine Step 1
+        For nLineNo = 0 To m_nTotalLine - 1 Step 1
             m_objVaxVoIP.ActivateQosRTP(nLineNo, nPriorityQos)
         Next
     End Sub
@@ -1034,7 +1034,7 @@ Class cVaxSIPUserAgent
     Public Sub DeactivateQosRTP()
         Dim nLineNo As Integer
         ' Uses the same range over m_nTotalLine as ActivateQosRTP, and also ignores the results.
-        For nLineNo = 0 To m_nTotalLine Step 1
+        For nLineNo = 0 To m_nTotalLine - 1 Step 1
             m_objVaxVoIP.DeactivateQosRTP(nLineNo)
         Next
     End Sub
@@ -1049,7 +1049,7 @@ Class cVaxSIPUserAgent
         If DlgOnPhoneEvent IsNot Nothing Then
             ' For LOG, the raw SIP message is passed in the status-code slot and the sender IP in
             ' desc. The port is dropped.
-            Call DlgOnPhoneEvent(EVENTS.LOG, True, sMsgSIP, sFromIP)
+            Call DlgOnPhoneEvent.Invoke(EVENTS.LOG, True, sMsgSIP, sFromIP)
         Else
             RaiseEvent evOnIncomingDiagnostic(sMsgSIP, sFromIP, nFromPort)
         End If
@@ -1084,7 +1084,7 @@ Class cVaxSIPUserAgent
 
     Private Sub OnTryingToUnRegister() Handles m_objVaxVoIP.OnTryingToUnRegister
         If DlgOnPhoneEvent IsNot Nothing Then
-            Call DlgOnPhoneEvent(EVENTS.TRYUNREGISTER, True, Nothing, Nothing)
+            Call DlgOnPhoneEvent.Invoke(EVENTS.TRYUNREGISTER, True, Nothing, Nothing)
         Else
             RaiseEvent evOnTryingToUnRegister()
         End If
@@ -1092,7 +1092,7 @@ Class cVaxSIPUserAgent
 
     Private Sub OnFailToUnRegister() Handles m_objVaxVoIP.OnFailToUnRegister
         If DlgOnPhoneEvent IsNot Nothing Then
-            Call DlgOnPhoneEvent(EVENTS.UNREGISTER, False, Nothing, Nothing)
+            Call DlgOnPhoneEvent.Invoke(EVENTS.UNREGISTER, False, Nothing, Nothing)
         Else
             RaiseEvent evOnFailToUnRegister()
         End If
@@ -1100,7 +1100,7 @@ Class cVaxSIPUserAgent
 
     Private Sub OnSuccessToUnRegister() Handles m_objVaxVoIP.OnSuccessToUnRegister
         If DlgOnPhoneEvent IsNot Nothing Then
-            Call DlgOnPhoneEvent(EVENTS.UNREGISTER, True, Nothing, Nothing)
+            Call DlgOnPhoneEvent.Invoke(EVENTS.UNREGISTER, True, Nothing, Nothing)
         Else
             RaiseEvent evOnSuccessToUnRegister()
         End If
@@ -1108,7 +1108,7 @@ Class cVaxSIPUserAgent
 
     Private Sub OnTryingToReRegister() Handles m_objVaxVoIP.OnTryingToReRegister
         If DlgOnPhoneEvent IsNot Nothing Then
-            Call DlgOnPhoneEvent(EVENTS.REREGISTERING, True, Nothing, Nothing)
+            Call DlgOnPhoneEvent.Invoke(EVENTS.REREGISTERING, True, Nothing, Nothing)
         Else
             RaiseEvent evOnTryingToReRegister()
         End If
@@ -1121,7 +1121,7 @@ Class cVaxSIPUserAgent
         If DlgOnPhoneEvent IsNot Nothing Then
             ' The status code and reason phrase from the agent are passed on through the
             ' callback's String parameters.
-            Call DlgOnPhoneEvent(EVENTS.REREGISTERING, True, nStatusCode, sReasonPhrase)
+            Call DlgOnPhoneEvent.Invoke(EVENTS.REREGISTERING, False, nStatusCode, sReasonPhrase)
         Else
             RaiseEvent evOnFailToReRegisterEx(nStatusCode, sReasonPhrase)
         End If
@@ -1130,7 +1130,7 @@ Class cVaxSIPUserAgent
         If DlgOnPhoneEvent IsNot Nothing Then
             ' This sends the same kind and flag as OnTryingToReRegister, so the callback cannot
             ' tell the two apart.
-            Call DlgOnPhoneEvent(EVENTS.REREGISTERING, True, Nothing, Nothing)
+            Call DlgOnPhoneEvent.Invoke(EVENTS.REREGISTERING, True, Nothing, Nothing)
         Else
             RaiseEvent evOnSuccessToReRegister()
         End If
@@ -1138,7 +1138,7 @@ Class cVaxSIPUserAgent
 
     Private Sub OnTryingToRegister() Handles m_objVaxVoIP.OnTryingToRegister
         If DlgOnPhoneEvent IsNot Nothing Then
-            Call DlgOnPhoneEvent(EVENTS.REGISTERING, True, Nothing, Nothing)
+            Call DlgOnPhoneEvent.Invoke(EVENTS.REGISTERING, True, Nothing, Nothing)
         Else
             RaiseEvent evOnTryingToRegister()
         End If
@@ -1147,7 +1147,7 @@ Class cVaxSIPUserAgent
     Private Sub OnFailToRegister() Handles m_objVaxVoIP.OnFailToRegister
         If DlgOnPhoneEvent IsNot Nothing Then
             ' No status code is available here, so both text parameters are Nothing.
-            Call DlgOnPhoneEvent(EVENTS.REGISTERED, False, Nothing, Nothing)
+            Call DlgOnPhoneEvent.Invoke(EVENTS.REGISTERED, False, Nothing, Nothing)
         Else
             RaiseEvent evOnFailToRegister()
         End If
@@ -1157,7 +1157,7 @@ Class cVaxSIPUserAgent
         If DlgOnPhoneEvent IsNot Nothing Then
             ' Unlike OnFailToRegister, this passes the status code and reason phrase, and uses
             ' REGISTERING as the event kind.
-            Call DlgOnPhoneEvent(EVENTS.REGISTERING, False, nStatusCode, sReasonPhrase)
+            Call DlgOnPhoneEvent.Invoke(EVENTS.REGISTERING, False, nStatusCode, sReasonPhrase)
         Else
             RaiseEvent evOnFailToRegisterEx(nStatusCode, sReasonPhrase)
         End If
@@ -1165,7 +1165,7 @@ Class cVaxSIPUserAgent
 
     Private Sub OnSuccessToRegister() Handles m_objVaxVoIP.OnSuccessToRegister
         If DlgOnPhoneEvent IsNot Nothing Then
-            Call DlgOnPhoneEvent(EVENTS.REGISTERED, True, Nothing, Nothing)
+            Call DlgOnPhoneEvent.Invoke(EVENTS.REGISTERED, True, Nothing, Nothing)
         Else
             RaiseEvent evOnSuccessToRegister()
         End If
@@ -1179,7 +1179,7 @@ Class cVaxSIPUserAgent
         If DlgOnPhoneEvent IsNot Nothing Then
             ' The callback form carries no line number. Only evOnSuccessToConnect says which line
             ' connected.
-            Call DlgOnPhoneEvent(EVENTS.CONNECTED, True, sToRTPIP, nToRTPPort)
+            Call DlgOnPhoneEvent.Invoke(EVENTS.CONNECTED, True, sToRTPIP, nToRTPPort)
         Else
             RaiseEvent evOnSuccessToConnect(nLineNo, sToRTPIP, nToRTPPort)
         End If
@@ -1189,7 +1189,7 @@ Class cVaxSIPUserAgent
 
     Private Sub OnConnecting(ByVal nLineNo As Integer) Handles m_objVaxVoIP.OnConnecting
         If DlgOnPhoneEvent IsNot Nothing Then
-            Call DlgOnPhoneEvent(EVENTS.CONNECTING, True, Nothing, Nothing)
+            Call DlgOnPhoneEvent.Invoke(EVENTS.CONNECTING, True, Nothing, Nothing)
         Else
             RaiseEvent evOnConnecting(nLineNo)
         End If
@@ -1205,7 +1205,7 @@ Class cVaxSIPUserAgent
         If DlgOnPhoneEvent IsNot Nothing Then
             ' The callback receives only the call id and display name. The user name and the URIs
             ' reach the application only through evOnIncomingCall.
-            Call DlgOnPhoneEvent(EVENTS.INVITE, True, sCallId, sDisplayName)
+            Call DlgOnPhoneEvent.Invoke(EVENTS.INVITE, True, sCallId, sDisplayName)
         Else
             RaiseEvent evOnIncomingCall(sCallId, sDisplayName, sUserName, sFromURI, sToURI)
         End If
@@ -1227,7 +1227,7 @@ Class cVaxSIPUserAgent
     Private Sub OnDisconnectCall(ByVal nLineNo As Integer) Handles m_objVaxVoIP.OnDisconnectCall
         If DlgOnPhoneEvent IsNot Nothing Then
             ' As with CONNECTED, the callback does not say which line was disconnected.
-            Call DlgOnPhoneEvent(EVENTS.DISCONNECT, True, Nothing, Nothing)
+            Call DlgOnPhoneEvent.Invoke(EVENTS.DISCONNECT, True, Nothing, Nothing)
         Else
             RaiseEvent evOnDisconnectCall(nLineNo)
         End If

@@ -37,7 +37,6 @@ Public Class ChangedValue
         objectid = _objectid
         newValue = _newValue
         [event] = _event_code
-        clientid = _clientid
     End Sub
 
 
@@ -48,14 +47,12 @@ Public Class ChangedValue
         dictionary = New Dictionary(Of String, String)
         objectid = _objectid
         newValue = _newValue
-        clientid = _clientid
         [event] = _event_code
     End Sub
 
     Sub New(ByVal _objectid As String, ByVal _event_code As [Event])
         dictionary = New Dictionary(Of String, String)
         objectid = _objectid
-        clientid = _clientid
         [event] = _event_code
     End Sub
 
@@ -68,7 +65,6 @@ Public Class ChangedValue
         objectid = _objectid
         newValue = _newValue
         [event] = _event_code
-        clientid = _clientid
         dictionary.Add("avg", _avg)
     End Sub
 
@@ -77,7 +73,6 @@ Public Class ChangedValue
         dictionary = New Dictionary(Of String, String)
         objectid = _objectid
         newValue = _newValue
-        clientid = _clientid
         [event] = _event_code
         dictionary.Add("avg", _avg)
     End Sub
@@ -90,7 +85,6 @@ Public Class ChangedValue
         dictionary = New Dictionary(Of String, String)
         objectid = _objectid
         newValue = _newValue
-        clientid = _clientid
         [event] = _event_code
         dictionary.Add("avg", _avg)
         dictionary.Add("int", _int)
@@ -101,7 +95,6 @@ Public Class ChangedValue
         dictionary = New Dictionary(Of String, String)
         objectid = _objectid
         newValue = _newValue
-        clientid = _clientid
         [event] = _event_code
         dictionary.Add("avg", _avg)
         dictionary.Add("int", _int)

@@ -60,6 +60,30 @@ Partial Public MustInherit Class line
         RECORD_SUCCESS = 993
         STOP_RECORD_SUCCESS = 994
         STOP_RECORD_FAILED = 997
+        ' The same results under the names the agent desktop reads.
+        RisultatoChiamataCollegata = 300
+        RisultatoNonRisponde = 301
+        RisultatoOccupato = 302
+        RisultatoErroreCongestione = 305
+        RisultatoErroreUtenteInesistente = 307
+        RisultatoApp = 311
+        RisultatoUtenteBlacklist = 315
+        ' Results of the agent desktop with no server counterpart.
+        noresult = 1
+        inizio_chiamata = 2
+        CallInbound = 3
+        closed = 4
+        LeadNotAllowed = 5
+        LeadBlackList = 6
+        DoppiaChiamata = 7
+        PhoneNotHere = 8
+    End Enum
+
+    ''' <summary>
+    ''' Objection markers of a call that are not objections of the campaign (ko_obiezione ids).
+    ''' </summary>
+    Enum CallObjections
+        inizio_chiamata = 0
     End Enum
 
     ''' <summary>
@@ -148,7 +172,7 @@ Partial Public MustInherit Class line
     ''' Returns the line to idle. The log entry is written first, so it still carries the serverid
     ''' and channelid that are cleared below.
     ''' </summary>
-    Friend Sub reset()
+    Friend Overridable Sub reset()
         Me.BuildLog(Level.INFO, handlers.LogAction.Reset, Me.serverid, Me.id, Me.channelid, Me.defaultlogfilename)
 
         ' All four timer fields go to 0, so time_startd afterwards gives DateTime 0, not the reset
@@ -234,7 +258,7 @@ Partial Public MustInherit Class line
             If value <> Me._ChannelId Then
                 ' Called before the field changes, so it receives both the old and the new id. The
                 ' line's own id is passed as ChannelNr.
-                Me.DelegateChannelIdChanging(Me.serverid, Me._ChannelId, value, Me.id)
+                Me.DelegateChannelIdChanging.Invoke(Me.serverid, Me._ChannelId, value, Me.id)
                 Me._ChannelId = value
                 If eventdispatcher.channelid = True Then
                     Me.NotifyPropertyChanged("channelid")

@@ -409,8 +409,8 @@ Public MustInherit Class lines
         Return True
     End Function
     ''' <summary>
-    ''' CampaignId is taken from contact only when contact is not Nothing; otherwise the earlier
-    ''' campaign stays.
+    ''' CampaignId and contact_id are taken from contact only when contact is not Nothing;
+    ''' otherwise the earlier ones stay.
     ''' </summary>
     Function SetMultiple(key As String, ChannelId As String, joinedChannelnr As String, JoinedChanneldID As String, joinedChannetype As ACD.ChannelType, state As line.status, EventHandler As ACD.DlgEvents, serverid As String, owner As line.owners, contact As objects.contact, callid As String) As line
         If Not Me.Collection.ContainsKey(key) Then
@@ -428,11 +428,12 @@ Public MustInherit Class lines
             .contact = contact
             If Not .contact Is Nothing Then
                 .CampaignId = .contact.campaign_id
+                .contact_id = .contact.contact_id
             End If
 
             .callid = callid
             If Not Me.DelegateEvents Is Nothing Then
-                DelegateEvents.Invoke(Me, New OnChangeEvent(.id, .type, .channelid, .state, .JoinedChannelID, joinedChannelnr, .JoinedChannelType, .customer_id, .calledNr, .serverid, .CampaignId, .owner, .iskilled, .contact.contact_id))
+                DelegateEvents.Invoke(Me, New OnChangeEvent(.id, .type, .channelid, .state, .JoinedChannelID, joinedChannelnr, .JoinedChannelType, .customer_id, .calledNr, .serverid, .CampaignId, .owner, .iskilled, .contact_id))
             End If
         End With
         Return Me.Collection(key)
@@ -456,7 +457,7 @@ Public MustInherit Class lines
             .callid = callid
             .manualowner = manualowner
             If Not Me.DelegateEvents Is Nothing Then
-                DelegateEvents.Invoke(Me, New OnChangeEvent(.id, .type, .channelid, .state, .JoinedChannelID, joinedChannelnr, .JoinedChannelType, .customer_id, .calledNr, .serverid, .CampaignId, .owner, .iskilled, .contact.contact_id))
+                DelegateEvents.Invoke(Me, New OnChangeEvent(.id, .type, .channelid, .state, .JoinedChannelID, joinedChannelnr, .JoinedChannelType, .customer_id, .calledNr, .serverid, .CampaignId, .owner, .iskilled, .contact_id))
             End If
         End With
         Return Me.Collection(key)
@@ -481,7 +482,7 @@ Public MustInherit Class lines
             .manualowner = manualowner
             .raiseevents = raiseevents
             If Not Me.DelegateEvents Is Nothing Then
-                DelegateEvents.Invoke(Me, New OnChangeEvent(.id, .type, .channelid, .state, .JoinedChannelID, joinedChannelnr, .JoinedChannelType, .customer_id, .calledNr, .serverid, .CampaignId, .owner, .iskilled, .contact.contact_id))
+                DelegateEvents.Invoke(Me, New OnChangeEvent(.id, .type, .channelid, .state, .JoinedChannelID, joinedChannelnr, .JoinedChannelType, .customer_id, .calledNr, .serverid, .CampaignId, .owner, .iskilled, .contact_id))
             End If
         End With
         Return Me.Collection(key)
@@ -497,7 +498,7 @@ Public MustInherit Class lines
         Dim dummy As String
         If Not Me.Collection(ChannelNr).channelid Is Nothing Then
 
-            Dim removed As Boolean = channelDictx.TryRemove(Me.Collection(ChannelNr).channelid, dummy)
+            Dim removed As Boolean = channelDictx.TryRemove(Me.Collection(ChannelNr).serverid + Me.Collection(ChannelNr).channelid, dummy)
             removed = False
         End If
         With Me.Collection(ChannelNr)

@@ -35,7 +35,7 @@ Namespace objects
         ''' application status, audio flag) before the base reset runs. The attempts count is never
         ''' cleared here.
         ''' </summary>
-        Public Sub reset()
+        Friend Overrides Sub reset()
             attempts += 1
             Me.AuxLIne = Nothing
             Me.applicationStatus = appStatus.NONE

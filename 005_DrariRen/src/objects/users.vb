@@ -264,7 +264,7 @@ Public Class users
         Dim e As OnStatusChanged = Nothing
         If DelegateEvents IsNot Nothing Then
             e = New OnStatusChanged(_station, newStatus, campaignid)
-            DelegateEvents(Me, e)
+            DelegateEvents.Invoke(Me, e)
         End If
         Try
             ' Collection(_id) throws for an unknown id. The Catch then skips the realtime event,
@@ -273,12 +273,12 @@ Public Class users
                 ' TALKING carries call count and peer. Other statuses carry avg5 and avg10
                 ' instead.
                 If newStatus = UserBase.Status.TALKING Then
-                    DelegateRealtimeEvents(New Realtime.ChangedValue(_id, newStatus, Realtime.Event.AGENTSTATUS, avg, totcalls, connectedWith))
+                    DelegateRealtimeEvents.Invoke(New Realtime.ChangedValue(_id, newStatus, Realtime.Event.AGENTSTATUS, avg, totcalls, connectedWith))
                 Else
                     Dim rt = New Realtime.ChangedValue(_id, newStatus, Realtime.Event.AGENTSTATUS, avg)
                     rt.dictionary.Add("avg5", avg5)
                     rt.dictionary.Add("avg10", avg10)
-                    DelegateRealtimeEvents(rt)
+                    DelegateRealtimeEvents.Invoke(rt)
                 End If
 
             End If
@@ -311,7 +311,7 @@ Public Class users
     Public Sub Remove(user As User)
         Try
             If DelegateRealtimeEvents IsNot Nothing AndAlso user.Followers.Count > 0 Then
-                DelegateRealtimeEvents(New Realtime.ChangedValue(user.id, Realtime.Event.AGENTLEFT))
+                DelegateRealtimeEvents.Invoke(New Realtime.ChangedValue(user.id, Realtime.Event.AGENTLEFT))
             End If
         Catch ex As Exception
 
@@ -413,7 +413,7 @@ Public Class users
 
             If DelegateRealtimeEvents IsNot Nothing AndAlso newone.Followers.Count > 0 Then
                 Me.BuildLog(Level.DEBUG, "there are some followers...raising events ", "Users")
-                DelegateRealtimeEvents(New Realtime.AgentJoin(newone))
+                DelegateRealtimeEvents.Invoke(New Realtime.AgentJoin(newone))
             End If
 
         Catch ex As Exception

@@ -71,9 +71,9 @@ Namespace ACD.events
             Me.interfaceID = _interfaceID
             Me.lineid = _lineid
             ' Only Station and Trunk get a code. Any other channel type leaves eventCode at NONE.
-            If _channeltype = objects.ChannelType.Station Then
+            If _channeltype = ACD.ChannelType.Station Then
                 Me.eventCode = codes.STATION_MEET
-            ElseIf _channeltype = objects.ChannelType.Trunk Then
+            ElseIf _channeltype = ACD.ChannelType.Trunk Then
                 Me.eventCode = codes.TRUNK___MEET
             End If
             Me.uniqueid = _uniqueid
@@ -113,7 +113,7 @@ Namespace ACD.events
         End Sub
 
         Public Property channelid As String
-        Public Property ChannelType As objects.ChannelType
+        Public Property ChannelType As ACD.ChannelType
         Public Property ChannelNr As String
         Public Property state As line.status
     End Class
@@ -141,7 +141,7 @@ Namespace ACD.events
         End Sub
 
         Public Property channelid As String
-        Public Property ChannelType As objects.ChannelType
+        Public Property ChannelType As ACD.ChannelType
         Public Property ChannelNr As String
         Public Property application As String
         Public Property context As String
@@ -204,7 +204,7 @@ Namespace ACD.events
             DIAL_END = 1
         End Enum
         Public Property channelid As String
-        Public Property ChannelType As objects.ChannelType
+        Public Property ChannelType As ACD.ChannelType
         Public Property ChannelNr As String
         Public Property hangupMode As Mode
         Public Property callResult As line.CallResults
