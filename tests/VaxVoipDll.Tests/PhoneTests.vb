@@ -23,10 +23,22 @@ Public Class PhoneTests
         Return log
     End Function
 
+    ' Init's "Invalid licence" box is modal: a timer on the same thread closes it.
     <Fact>
     Public Sub Init_IsRefusedByTheLicenceCheck()
         Dim m As New Main()
-        Assert.False(Var.Phone.SetLicenceKey("YOUR-VAXVOIP-LICENCE-KEY"))
+        Dim shown As Integer = 0
+        Dim closer As New Timer With {.Interval = 100}
+        AddHandler closer.Tick, Sub()
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                        shown += 1
+                                        f.Close()
+                                    Next
+                                End Sub
+        closer.Start()
+        Assert.False(m.Init("agent0", "agent0", "pwd", "agent0", "127.0.0.1", "127.0.0.1", True, 1))
+        closer.Stop()
+        Assert.Equal(1, shown)
         Assert.False(m.Initialized)
     End Sub
 
