@@ -11,6 +11,9 @@ Public Class ParserTests
         Public Property created As DateTime
         Public Property price As Double
         Public Property note As String = "kept"
+        Public Property slot As Short
+        Public Property calls As Long
+        Public Property ticks As ULong
     End Class
 
     Public Class config
@@ -27,7 +30,8 @@ Public Class ParserTests
     Public Sub ParseObjectsFillsPropertiesByTypeFromElements()
         Dim s As Object = New station With {.price = 9}
         Dim xml = <row><id>wrong</id><username>st12</username><port>5038</port><enabled>TRUE</enabled>
-                      <created>2026-12-15 10:30:00</created><price>3.5</price></row>
+                      <created>2026-12-15 10:30:00</created><price>3.5</price>
+                      <slot>5</slot><calls>9000000000</calls><ticks>18000000000000000000</ticks></row>
         Dim result = DirectCast(New parser().ParseObjects(xml, s), station)
         Assert.Equal("st12", result.id)
         Assert.Equal(5038, result.port)
@@ -35,6 +39,10 @@ Public Class ParserTests
         Assert.Equal(New DateTime(2026, 12, 15, 10, 30, 0), result.created)
         Assert.Equal(3.5, result.price)
         Assert.Equal("kept", result.note)
+        ' Every integer property gets a value of its own type.
+        Assert.Equal(5S, result.slot)
+        Assert.Equal(9000000000L, result.calls)
+        Assert.Equal(18000000000000000000UL, result.ticks)
         Assert.Null(New parser().ParseObjects(Nothing, s))
     End Sub
 

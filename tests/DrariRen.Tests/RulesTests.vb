@@ -17,6 +17,9 @@ Public Class RulesTests
         Assert.False(cp.can("8991234"))
         Assert.True(cp.can("0612345"))
         Assert.Equal({"1"}, cp.list.Select(Function(x) x.id))
+        ' Patterns are looked up among the rules, not among the ids' positions.
+        Assert.True(cp.hasPattern("0039"))
+        Assert.False(cp.hasPattern("1"))
 
         ' Removing from the middle keeps the later ids reachable.
         cp.Remove("2")

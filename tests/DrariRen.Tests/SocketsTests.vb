@@ -65,6 +65,22 @@ Public Class SocketsTests
     End Sub
 
     <Fact>
+    Public Sub ASecondConnectOfTheSameClientReturnsOnlyOnceConnected()
+        Dim listener = Listen()
+        Dim client = NewClient(CType(listener.LocalEndpoint, IPEndPoint).Port)
+        client.Connect()
+        listener.AcceptTcpClient().Close()
+        client.Disconnect(True)
+        Dim again = client.Connect()
+        Assert.True(again.Connected)
+        Dim server = listener.AcceptTcpClient().GetStream()
+        Assert.True(client.Send(again, "again"))
+        Assert.Equal("again" & vbCrLf, ReadUntil(server, vbCrLf))
+        client.Dispose()
+        listener.Stop()
+    End Sub
+
+    <Fact>
     Public Sub SyncClientSendsARequestAndReturnsTheReply()
         Dim listener = Listen()
         Dim serverTask = Task.Run(Sub()

@@ -217,6 +217,7 @@ Public Class AsyncClient
             BuildLog(Level.Trace, "Tentativo di connessione verso " & IpAddress & "sulla porta " & Port)
 
             ' Connect to the remote endpoint.
+            connectDone.Reset()
             ClientSocket.BeginConnect(remoteEP, New AsyncCallback(AddressOf DefaultConnectCallback), ClientSocket)
             ' Blocks the caller until the callback signals, whether the connect succeeded or
             ' failed. A failed connect is reported by the callback, and this method still returns

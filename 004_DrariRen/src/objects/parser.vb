@@ -30,23 +30,25 @@ Public Class parser
                         ' name, so an absent element leaves the property as it is.
                         Dim val As Object = (From el In data.Elements(prop.Name) Select el.Value)(0)
                         If val IsNot Nothing AndAlso Not val = "" Then
-                            ' CInt rounds to even and throws on non-numeric text. For example,
-                            ' "2.5" gives 2.
-                            x = CInt((From el In data.Elements(prop.Name) Select el.Value)(0))
+                            ' CLng rounds to even and throws on non-numeric text. For example,
+                            ' "2.5" gives 2. The value then takes the property's own integer type.
+                            x = CLng((From el In data.Elements(prop.Name) Select el.Value)(0))
                         End If
                         ' For a type named user, right is read from the element named after the
                         ' property's type and overrides any value read above.
                         If LCase(objType.Name) = "user" AndAlso prop.Name = "right" Then
-                            x = CInt((From el In data.Elements(prop.PropertyType.Name) Select el.Value)(0))
+                            x = CLng((From el In data.Elements(prop.PropertyType.Name) Select el.Value)(0))
                         End If
+                        If x IsNot Nothing Then x = Convert.ChangeType(x, tc)
                     Case TypeCode.UInt16, TypeCode.UInt32, TypeCode.UInt64
                         Dim val As Object = (From el In data.Elements(prop.Name) Select el.Value)(0)
                         If val IsNot Nothing AndAlso Not val = "" Then
-                            x = CUInt((From el In data.Elements(prop.Name) Select el.Value)(0))
+                            x = CULng((From el In data.Elements(prop.Name) Select el.Value)(0))
                         End If
                         If LCase(objType.Name) = "user" AndAlso prop.Name = "right" Then
-                            x = CUInt((From el In data.Elements(prop.PropertyType.Name) Select el.Value)(0))
+                            x = CULng((From el In data.Elements(prop.PropertyType.Name) Select el.Value)(0))
                         End If
+                        If x IsNot Nothing Then x = Convert.ChangeType(x, tc)
                     Case TypeCode.String
                         ' The id is read from a type-specific element: customer_id for customer,
                         ' username for station, campaign_id for campaign. Other types use id.

@@ -23,7 +23,7 @@ Public Class call_patterns
     End Function
 
     Public Function hasPattern(value As String) As Boolean
-        Return dictionary.ContainsValue(value)
+        Return Collection.Any(Function(cp) cp.pattern = value)
     End Function
 
     Public Class cp_short
