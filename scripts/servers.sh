@@ -4,6 +4,7 @@
 #             001_IxteTia/src/My/Resources.resx
 #   smtp    - aiosmtpd on port 8025, storing every message as a Maildir under /tmp/drariren-mail
 #   mariadb - MariaDB on port 3306 with user drariren / password drariren and database drariren
+#   sql     - the SQL Server stand-in (stubs/SqlServer, built with Suite.sln) on port 1433, running batches on MariaDB
 # Usage: scripts/servers.sh ftp smtp mariadb
 cd "$(dirname "$0")/.."
 up() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
@@ -23,5 +24,8 @@ for s in "$@"; do
         CREATE USER IF NOT EXISTS 'drariren'@'localhost' IDENTIFIED BY 'drariren';
         CREATE USER IF NOT EXISTS 'drariren'@'127.0.0.1' IDENTIFIED BY 'drariren';
         GRANT ALL ON drariren.* TO 'drariren'@'localhost'; GRANT ALL ON drariren.* TO 'drariren'@'127.0.0.1';" ;;
+    sql)
+      up 1433 || { setsid nohup mono "$PWD/stubs/SqlServer/bin/Debug/SqlServer.exe" >/tmp/drariren-sql.log 2>&1 \
+        </dev/null & wait_up 1433; } ;;
   esac
 done
