@@ -17,6 +17,16 @@ Public Class Main
         CONNECTED = 9
         DISCONNECT = 10
         LOG = 11
+        ' The names the agent desktop switches on, for the events above they stand for.
+        LOGIN = INIT
+        STATUS_LOCKDOWN = UNINIT
+        REG_ATTEMPTS = REGISTERING
+        REG_SUCCESS = REGISTERED
+        INCOMINGCALL = INVITE
+        ''' <summary>
+        ''' A REGISTERED that failed: it never reaches the host as REG_SUCCESS.
+        ''' </summary>
+        REG_FAILURE = 12
     End Enum
 
     Public Event OnPhoneEvent(ByVal ev As EVENTS, ByVal success As Boolean, ByVal nStatusCode As String, ByVal desc As String)
@@ -31,6 +41,7 @@ Public Class Main
     End Sub
 
     Private Sub POnPhoneEvent(ByVal ev As EVENTS, ByVal success As Boolean, ByVal nStatusCode As String, ByVal desc As String)
+        If ev = EVENTS.REGISTERED AndAlso Not success Then ev = EVENTS.REG_FAILURE
         RaiseEvent OnPhoneEvent(ev, success, nStatusCode, desc)
 
     End Sub

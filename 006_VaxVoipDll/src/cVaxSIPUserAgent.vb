@@ -166,6 +166,7 @@ Class cVaxSIPUserAgent
         ' m_nTotalLine is set only here, after both the port scan and the opening of the lines
         ' have worked. GetTotalLine and the QoS loops read it, so they see 0 until then.
         m_nTotalLine = nTotalLine
+        If DlgOnPhoneEvent IsNot Nothing Then Call DlgOnPhoneEvent.Invoke(EVENTS.INIT, True, Nothing, Nothing)
         Return bRet
     End Function
 

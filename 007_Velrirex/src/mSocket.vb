@@ -43,6 +43,28 @@ Module mSocket
 
     End Sub
 
+    ''' <summary>
+    ''' Builds the socket to the ACD server the configuration names, wires the handlers below and
+    ''' connects. Called after the login and on Reset.
+    ''' </summary>
+    Public Sub create()
+        Vars.Socket = New AsyncClient With {.IpAddress = Vars.configXmL.<acdserver>.Value, .Port = CInt(Vars.configXmL.<acdport>.Value)}
+        AddHandler Vars.Socket.EvSocketRequestConnectPendig, AddressOf EvSocketRequestConnectPendig
+        AddHandler Vars.Socket.EvDataRecieved, AddressOf EvDataRecieved
+        AddHandler Vars.Socket.EvDataSending, AddressOf EvDataSending
+        AddHandler Vars.Socket.EvDataSent, AddressOf EvDataSent
+        AddHandler Vars.Socket.EvDataWaiting, AddressOf EvDataWaiting
+        AddHandler Vars.Socket.EvSocketLost, AddressOf EvSocketLost
+        AddHandler Vars.Socket.EvConnectionAccepted, AddressOf EvConnectionAccepted
+        AddHandler Vars.Socket.EvConnectionError, AddressOf EvConnectionError
+        AddHandler Vars.Socket.EvConnectCallbackError, AddressOf EvConnectCallbackError
+        AddHandler Vars.Socket.EvReceiveCallBackError, AddressOf EvReceiveCallBackError
+        AddHandler Vars.Socket.EvReceiveError, AddressOf EvReceiveError
+        AddHandler Vars.Socket.EvSendError, AddressOf EvSendError
+        AddHandler Vars.Socket.EvSendCallbackerror, AddressOf EvSendCallbackerror
+        Vars.Socket.Connect()
+    End Sub
+
     Private Sub EvSocketRequestConnectPendig(ByVal handler As System.Net.Sockets.Socket)
 
     End Sub

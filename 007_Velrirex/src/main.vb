@@ -119,7 +119,7 @@ Class main
 
     Private Sub OnPhoneEvent(ev As EVENTS, success As Boolean, nstatuscode As String, desc As String)
         Select Case ev
-            Case EVENTS.LOGIN
+            Case VaxVoipDll.Main.EVENTS.LOGIN
                 If success Then
                     If fsetup IsNot Nothing Then
                         fsetup.PictureBox4.Image = My.Resources.Accept_icon
@@ -133,9 +133,9 @@ Class main
                         End If
                     End If
                 End If
-            Case EVENTS.REG_ATTEMPTS
-            Case EVENTS.REG_FAILURE
-            Case EVENTS.REG_SUCCESS
+            Case VaxVoipDll.Main.EVENTS.REG_ATTEMPTS
+            Case VaxVoipDll.Main.EVENTS.REG_FAILURE
+            Case VaxVoipDll.Main.EVENTS.REG_SUCCESS
                 PhoneConnected = True
                 If fsetup IsNot Nothing Then
                     fsetup.PictureBox5.Image = My.Resources.Accept_icon
@@ -162,13 +162,13 @@ Class main
                 Vax.SetSpkBoost(My.Settings.boostSpk)
                 micvolume.Value = My.Settings.MicVolume
                 spkvolume.Value = My.Settings.SpkVolume
-            Case EVENTS.INCOMINGCALL
+            Case VaxVoipDll.Main.EVENTS.INCOMINGCALL
                 ' Incoming calls are accepted immediately, with no prompt to the agent.
                 Vax.AcceptCall(0, nstatuscode, 0, 0)
-            Case EVENTS.STATUS_LOCKDOWN
+            Case VaxVoipDll.Main.EVENTS.STATUS_LOCKDOWN
                 ToolStripLabel1.BackgroundImage = My.Resources.red600
                 ToolStrip1.Enabled = False
-            Case EVENTS.LOG
+            Case VaxVoipDll.Main.EVENTS.LOG
                 Dim res As String = ""
                 ' For LOG events nstatuscode carries the log text.
                 log_thread.LogConcentrator(New logs.LogStruct("vax", nstatuscode, Logs.Level.DEBUG))
@@ -265,13 +265,13 @@ Class main
     Friend Sub ToolStripButton2_Click(sender As Object, e As EventArgs) Handles btPhone.Click
         ' Only one phone window may exist, and the button stays disabled while it is open. The
         ' phone window replaces the PhoneTool window.
-        If Phone Is Nothing Then
-            Phone = New thephone()
-            AddHandler Phone.FormClosed, AddressOf Me.phone_Closed
-            AddHandler Phone.phone1.Dial, AddressOf mSocket.Dial
-            AddHandler Phone.phone1.Dtmf, AddressOf mSocket.Dtmf
-            Phone.MdiParent = Me
-            Phone.Show()
+        If Vars.Phone Is Nothing Then
+            Vars.Phone = New thephone()
+            AddHandler Vars.Phone.FormClosed, AddressOf Me.phone_Closed
+            AddHandler Vars.Phone.phone1.Dial, AddressOf mSocket.Dial
+            AddHandler Vars.Phone.phone1.Dtmf, AddressOf mSocket.Dtmf
+            Vars.Phone.MdiParent = Me
+            Vars.Phone.Show()
             btPhone.Enabled = False
             If pht IsNot Nothing Then
                 pht.Close()
@@ -280,11 +280,11 @@ Class main
     End Sub
 
     Private Sub phone_Closed(ByVal sender As Object, ByVal e As System.EventArgs)
-        RemoveHandler Phone.FormClosed, AddressOf Me.phone_Closed
-        RemoveHandler Phone.phone1.Dial, AddressOf mSocket.Dial
-        RemoveHandler Phone.phone1.Dtmf, AddressOf mSocket.Dtmf
-        Phone.Dispose()
-        Phone = Nothing
+        RemoveHandler Vars.Phone.FormClosed, AddressOf Me.phone_Closed
+        RemoveHandler Vars.Phone.phone1.Dial, AddressOf mSocket.Dial
+        RemoveHandler Vars.Phone.phone1.Dtmf, AddressOf mSocket.Dtmf
+        Vars.Phone.Dispose()
+        Vars.Phone = Nothing
         btPhone.Enabled = True
         ' With a contact still open, the PhoneTool reappears at its saved position. An x of -1
         ' means none was saved, so it goes 50 px from the right edge. Without a contact, the agent
@@ -1060,7 +1060,7 @@ Class main
         Try
             ' Sent every second with a 1000 ms timeout. Ping throws InvalidOperationException
             ' while an earlier request is still pending, so such a tick is simply skipped.
-            ping.SendAsync("8.8.8.8", 1000, ping)
+            ping.SendAsync(My.Settings.PingHost, 1000, ping)
         Catch ex As Exception
 
         End Try

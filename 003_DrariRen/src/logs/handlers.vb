@@ -49,6 +49,11 @@ Namespace logs
     ''' <summary>Logging for classes that need nothing else (parser).</summary>
     Public Class LoggingBase
         Inherits handlers
+        Implements IDisposable
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            GC.SuppressFinalize(Me)
+        End Sub
     End Class
 
     ''' <summary>What every data connection of DrariRen.data offers.</summary>
