@@ -4,7 +4,8 @@
 #             001_IxteTia/src/My/Resources.resx
 #   smtp    - aiosmtpd on port 8025, storing every message as a Maildir under /tmp/drariren-mail
 #   mariadb - MariaDB on port 3306 with user drariren / password drariren and database drariren
-# Usage: scripts/servers.sh ftp smtp mariadb
+#   ami     - the Asterisk stand-in stubs/AmiServer on port 5038 (built by Suite.sln; this builds nothing)
+# Usage: scripts/servers.sh ftp smtp mariadb ami
 cd "$(dirname "$0")/.."
 up() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
 wait_up() { for _ in $(seq 1 50); do up "$1" && return 0; sleep 0.2; done; echo "port $1 did not open" >&2; return 1; }
@@ -23,5 +24,7 @@ for s in "$@"; do
         CREATE USER IF NOT EXISTS 'drariren'@'localhost' IDENTIFIED BY 'drariren';
         CREATE USER IF NOT EXISTS 'drariren'@'127.0.0.1' IDENTIFIED BY 'drariren';
         GRANT ALL ON drariren.* TO 'drariren'@'localhost'; GRANT ALL ON drariren.* TO 'drariren'@'127.0.0.1';" ;;
+    ami)
+      up 5038 || { setsid nohup mono "$PWD/stubs/AmiServer/bin/Debug/AmiServer.exe" >/tmp/drariren-ami.log 2>&1 </dev/null & wait_up 5038; } ;;
   esac
 done

@@ -12,6 +12,7 @@ fi
 export MONO_IOMAP=all
 bash scripts/servers.sh ftp smtp mariadb || exit 1
 dotnet build Suite.sln || exit 1
+bash scripts/servers.sh ami || exit 1
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 passed=0; failed=0; status=0
 for dll in tests/*/bin/Debug/*.Tests.dll; do

@@ -478,6 +478,37 @@ Public Class [interface]
 
     End Function
 
+    ''' <summary>
+    ''' The call result of a hangup cause, the ITU-T Q.850 number Asterisk sends as text. A cause
+    ''' that is missing, not a number or not listed here gives NONE.
+    ''' </summary>
+    Shared Function TranslateCause(cause As String) As line.CallResults
+        Dim code As Integer
+        If Not Integer.TryParse(cause, code) Then Return line.CallResults.NONE
+        Select Case code
+            Case 16, 31 ' normal clearing, normal unspecified
+                Return line.CallResults.NORMAL_CLEARING
+            Case 17 ' user busy
+                Return line.CallResults.BUSY
+            Case 18, 19 ' no user responding, no answer
+                Return line.CallResults.NOANSWER
+            Case 21 ' call rejected
+                Return line.CallResults.CALL_REJECTED
+            Case 1, 22, 28 ' unallocated number, number changed, invalid number format
+                Return line.CallResults.DEST_NOT_EXTST
+            Case 20, 41 ' subscriber absent, temporary failure
+                Return line.CallResults.TEMPORARLY_UNAVAILABLE
+            Case 27 ' destination out of order
+                Return line.CallResults.STATION_OUT_OF_ORDER
+            Case 34, 38, 42 ' no circuit available, network out of order, switching congestion
+                Return line.CallResults.CONGESTION
+            Case 44 ' requested channel not available
+                Return line.CallResults.CHANUNAVAIL
+            Case Else
+                Return line.CallResults.NONE
+        End Select
+    End Function
+
 
     Private Sub connection_Dial(sender As Object, e As DialEvent)
         ' These two lines run outside the Try, so an unparseable channel name is not logged by
@@ -493,7 +524,7 @@ Public Class [interface]
             Select Case LCase(e.SubEvent)
                 Case "begin"
                     Select Case type
-                        Case DrariRen.ChannelType.Local
+                        Case ACD.ChannelType.Local
 
                             If DelegateGetZombie Is Nothing = False Then
                                 Dim zombie = DelegateGetZombie(getchannelnr(StationID))
@@ -512,7 +543,7 @@ Public Class [interface]
                                         Dim destinationType = getchanneltype(e.Destination)
                                         'make a zombieevent 
 
-                                        If destinationType = DrariRen.ChannelType.Trunk Then
+                                        If destinationType = ACD.ChannelType.Trunk Then
                                             ' The trunk is found by the zombie's linked number.
                                             ' The trunk and the zombie are then pointed at each
                                             ' other's channel.
@@ -521,7 +552,7 @@ Public Class [interface]
                                                 .channelid = e.Destination 'channel trunk connected
                                                 .JoinedChannelID = StationID 'zombie channel
                                                 .JoinedChannelNR = zombie.id  'zombie
-                                                .JoinedChannelType = DrariRen.ChannelType.Local
+                                                .JoinedChannelType = ACD.ChannelType.Local
                                                 .contact = zombie.contact
                                             End With
 
@@ -529,11 +560,11 @@ Public Class [interface]
                                                 .JoinedChannelID = e.Destination  'lo zombie è collegato ad un canale trunk
                                                 'this cross link is necessary for detect who is the caller     
                                             End With
-                                        ElseIf destinationType = DrariRen.ChannelType.Station Then
+                                        ElseIf destinationType = ACD.ChannelType.Station Then
 
                                         End If
 
-                                        zombie.EventHandler(Me, New events.ZombieJoinEvent(CStr(interfaceid), StationID, zombie.id, dialednumber, e.Destination, destinationType, e.UniqueId))
+                                        zombie.EventHandler.Invoke(Me, New events.ZombieJoinEvent(CStr(interfaceid), StationID, zombie.id, dialednumber, e.Destination, destinationType, e.UniqueId))
 
                                     Else
 
@@ -549,7 +580,7 @@ Public Class [interface]
                     End Select
 
                 Case "end"
-                    If type = DrariRen.ChannelType.Local Then
+                    If type = ACD.ChannelType.Local Then
                         Dim zombie = DelegateGetZombie(getchannelnr(e.Channel))
                         Select Case LCase(e.DialStatus)
                             ' These statuses raise a DIAL_END hangup to the zombie. DialStatus is
@@ -557,7 +588,7 @@ Public Class [interface]
                             ' here, including a zombie that was not found, is swallowed.
                             Case "cancel", "noanswer", "busy", "answer", "congestion"
                                 Try
-                                    zombie.EventHandler(Me, New events.HangUpEvent(CStr(interfaceid), StationID, zombie.id, type, CType([Enum].Parse(GetType(line.CallResults), e.DialStatus), line.CallResults), events.HangUpEvent.Mode.DIAL_END, e.UniqueId))
+                                    zombie.EventHandler.Invoke(Me, New events.HangUpEvent(CStr(interfaceid), StationID, zombie.id, type, CType([Enum].Parse(GetType(line.CallResults), e.DialStatus), line.CallResults), events.HangUpEvent.Mode.DIAL_END, e.UniqueId))
 
                                 Catch
 
@@ -596,7 +627,7 @@ Public Class [interface]
             Dim zombie = DelegateGetZombie(getchannelnr(StationID))
             If zombie.EventHandler Is Nothing = False Then
 
-                zombie.EventHandler(Me, New events.Station_Zombie_BridgeEvent(CStr(interfaceid), e.Channel1, e.CallerId1, e.Channel2, e.CallerId2))
+                zombie.EventHandler.Invoke(Me, New events.Station_Zombie_BridgeEvent(CStr(interfaceid), e.Channel1, e.CallerId1, e.Channel2, e.CallerId2))
 
             End If
 
@@ -606,7 +637,7 @@ Public Class [interface]
 
             If trunk.EventHandler Is Nothing = False Then
 
-                trunk.EventHandler(Me, New events.Trunk_Station_BridgeEvent(CStr(interfaceid), e.Channel1, trunk.id, e.Channel2, e.CallerId2))
+                trunk.EventHandler.Invoke(Me, New events.Trunk_Station_BridgeEvent(CStr(interfaceid), e.Channel1, trunk.id, e.Channel2, e.CallerId2))
             End If
 
 
@@ -650,7 +681,7 @@ Public Class [interface]
                     If Not zombie Is Nothing Then
                         BuildLog(Level.NOTICE, CType(LogAction.COMMON_EVENT, Integer), CStr(interfaceid), , e.Channel, , , , e.CallerIdNum, , CInt(TranslateCause(e.Cause)), "asterisk", New StackFrame(True), "EVENT IS RAISED")
 
-                        zombie.EventHandler(Me, New events.HangUpEvent(CStr(interfaceid), StationID, zombie.id, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId))
+                        zombie.EventHandler.Invoke(Me, New events.HangUpEvent(CStr(interfaceid), StationID, zombie.id, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId))
 
                     Else
                         BuildLog(Level.NOTICE, CType(LogAction.COMMON_EVENT, Integer), CStr(interfaceid), , e.Channel, , , , e.CallerIdNum, , CInt(TranslateCause(e.Cause)), "asterisk", New StackFrame(True), "ZOMBIE IS STILL NOTHING. EVENT NOT RAISED")
@@ -661,7 +692,7 @@ Public Class [interface]
                     ' Stations are found by caller ID number, not by channel name.
                     Dim station As station = DelegateGetStationByNumber(e.CallerIdNum)
                     If station Is Nothing = False Then
-                        station.EventHandler(Me, New events.HangUpEvent(CStr(interfaceid), StationID, e.CallerIdNum, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId))
+                        station.EventHandler.Invoke(Me, New events.HangUpEvent(CStr(interfaceid), StationID, e.CallerIdNum, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId))
                     End If
 
                 Case ChannelType.Trunk
@@ -675,18 +706,18 @@ Public Class [interface]
                     If trunk Is Nothing = False Then
                         BuildLog(Level.NOTICE, CType(LogAction.COMMON_EVENT, Integer), CStr(interfaceid), , e.Channel, , , , e.CallerIdNum, , CInt(TranslateCause(e.Cause)), "asterisk", New StackFrame(True), "EVENT IS RAISED")
 
-                        trunk.EventHandler(Me, New events.HangUpEvent(CStr(interfaceid), StationID, e.Channel, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId))
+                        trunk.EventHandler.Invoke(Me, New events.HangUpEvent(CStr(interfaceid), StationID, e.Channel, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId))
                     Else
                         ' Trunks with no registered owner still report their hangup through
                         ' UnmanagedEventHandler, together with the caller number.
-                        UnmanagedEventHandler(Me, New events.HangUpEvent(CStr(interfaceid), StationID, e.Channel, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId, e.CallerIdNum))
+                        UnmanagedEventHandler.Invoke(Me, New events.HangUpEvent(CStr(interfaceid), StationID, e.Channel, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId, e.CallerIdNum))
 
                     End If
                 Case ChannelType.ResultService
                     If EventHandler Is Nothing = False Then
                         BuildLog(Level.NOTICE, CType(LogAction.COMMON_EVENT, Integer), CStr(interfaceid), , e.Channel, , , , e.CallerIdNum, , CInt(TranslateCause(e.Cause)), "asterisk", New StackFrame(True), "EVENT IS RAISED")
 
-                        EventHandler(Me, New events.HangUpEvent(CStr(interfaceid), e.Channel, e.CallerId, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId))
+                        EventHandler.Invoke(Me, New events.HangUpEvent(CStr(interfaceid), e.Channel, e.CallerId, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId))
                     Else
                         BuildLog(Level.NOTICE, CType(LogAction.COMMON_EVENT, Integer), CStr(interfaceid), , e.Channel, , , , e.CallerIdNum, , CInt(TranslateCause(e.Cause)), "asterisk", New StackFrame(True), "NO EVENT HANDLER, UNKNOWN CHANNEL TYPE")
 
@@ -711,19 +742,19 @@ Public Class [interface]
         Dim stationID = CleanChannel(e.Channel)
         Dim type = getchanneltype(stationID)
 
-        If type = DrariRen.ChannelType.Station Then
+        If type = ACD.ChannelType.Station Then
 
             Dim station As line = DelegateGetStationByNumber(e.Meetme)
             If station Is Nothing = False Then
                 If Not station.EventHandler Is Nothing Then
-                    station.EventHandler(Me, New events.MeetMeEvent(CStr(interfaceid), e.Meetme, type, e.Meetme, e.UniqueId))
+                    station.EventHandler.Invoke(Me, New events.MeetMeEvent(CStr(interfaceid), e.Meetme, type, e.Meetme, e.UniqueId))
 
                 End If
             End If
-        ElseIf type = DrariRen.ChannelType.Trunk Then
+        ElseIf type = ACD.ChannelType.Trunk Then
             Dim trunk As trunk = DelegateGetTrunkByChannelId(interfaceid, e.Channel)
             If trunk.EventHandler Is Nothing = False Then
-                trunk.EventHandler(Me, New events.MeetMeEvent(CStr(interfaceid), trunk.id, type, e.Meetme, e.UniqueId))
+                trunk.EventHandler.Invoke(Me, New events.MeetMeEvent(CStr(interfaceid), trunk.id, type, e.Meetme, e.UniqueId))
 
             End If
 
@@ -743,7 +774,7 @@ Public Class [interface]
             If station Is Nothing = False Then
 
                 If Not station.EventHandler Is Nothing Then
-                    station.EventHandler(Me, New events.NewStateEvent(CStr(interfaceid), e.Channel, e.CallerIdNum, e.ChannelState, ChannelType.Station, e.UniqueId))
+                    station.EventHandler.Invoke(Me, New events.NewStateEvent(CStr(interfaceid), e.Channel, e.CallerIdNum, e.ChannelState, ChannelType.Station, e.UniqueId))
 
                 End If
 
@@ -756,11 +787,11 @@ Public Class [interface]
             End If
             If Not trunk Is Nothing AndAlso trunk.EventHandler Is Nothing = False Then
 
-                trunk.EventHandler(Me, New events.NewStateEvent(CStr(interfaceid), e.Channel, trunk.id, e.ChannelState, ChannelType.Trunk, e.UniqueId))
+                trunk.EventHandler.Invoke(Me, New events.NewStateEvent(CStr(interfaceid), e.Channel, trunk.id, e.ChannelState, ChannelType.Trunk, e.UniqueId))
 
             ElseIf EventHandler Is Nothing = False Then
                 BuildLog(Level.ERROR_, ("UNKNOWN HANDLER New State Event Channel=" + e.Channel + " State=" & e.ChannelState), "AsteriskIface")
-                EventHandler(Me, New events.NewStateEvent(CStr(interfaceid), e.Channel, e.CallerIdNum, e.ChannelState, ChannelType.ResultService, e.UniqueId))
+                EventHandler.Invoke(Me, New events.NewStateEvent(CStr(interfaceid), e.Channel, e.CallerIdNum, e.ChannelState, ChannelType.ResultService, e.UniqueId))
 
 
             End If
@@ -770,7 +801,7 @@ Public Class [interface]
 
             If EventHandler Is Nothing = False Then
 
-                EventHandler(Me, New events.NewStateEvent(CStr(interfaceid), e.Channel, e.CallerIdNum, e.ChannelState, ChannelType.ResultService, e.UniqueId))
+                EventHandler.Invoke(Me, New events.NewStateEvent(CStr(interfaceid), e.Channel, e.CallerIdNum, e.ChannelState, ChannelType.ResultService, e.UniqueId))
             End If
 
         End If
@@ -814,7 +845,7 @@ Public Class [interface]
                 trunk = DelegateGetTrunkByChannelId(interfaceid, e.Channel)
             End If
             If Not trunk Is Nothing AndAlso trunk.EventHandler Is Nothing = False Then
-                trunk.EventHandler(Me, New events.NewExtenEvent(CStr(interfaceid), e.Channel, trunk.id, e.Application, e.Context, e.Extension, e.Priority, ChannelType.Trunk, e.UniqueId))
+                trunk.EventHandler.Invoke(Me, New events.NewExtenEvent(CStr(interfaceid), e.Channel, trunk.id, e.Application, e.Context, e.Extension, e.Priority, ChannelType.Trunk, e.UniqueId))
             ElseIf EventHandler Is Nothing = False Then
                 BuildLog(Level.ERROR_, "UNKNOWN HANDLER NewExtenEvent Channel=" + e.Channel + " Application=" + e.Application, "AsteriskIface")
 
@@ -830,7 +861,7 @@ Public Class [interface]
         If TypeOf e Is VarSetEvent Then
 
             If EventHandler Is Nothing = False Then
-                EventHandler(Me, e)
+                EventHandler.Invoke(Me, e)
 
             End If
 
