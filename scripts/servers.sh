@@ -5,7 +5,8 @@
 #   smtp    - aiosmtpd on port 8025, storing every message as a Maildir under /tmp/drariren-mail
 #   mariadb - MariaDB on port 3306 with user drariren / password drariren and database drariren
 #   sql     - the SQL Server stand-in (stubs/SqlServer, built with Suite.sln) on port 1433, running batches on MariaDB
-# Usage: scripts/servers.sh ftp smtp mariadb
+#   ami     - the Asterisk stand-in stubs/AmiServer on port 5038 (built by Suite.sln; this builds nothing)
+# Usage: scripts/servers.sh ftp smtp mariadb sql ami
 cd "$(dirname "$0")/.."
 up() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
 wait_up() { for _ in $(seq 1 50); do up "$1" && return 0; sleep 0.2; done; echo "port $1 did not open" >&2; return 1; }
@@ -27,5 +28,7 @@ for s in "$@"; do
     sql)
       up 1433 || { setsid nohup mono "$PWD/stubs/SqlServer/bin/Debug/SqlServer.exe" >/tmp/drariren-sql.log 2>&1 \
         </dev/null & wait_up 1433; } ;;
+    ami)
+      up 5038 || { setsid nohup mono "$PWD/stubs/AmiServer/bin/Debug/AmiServer.exe" >/tmp/drariren-ami.log 2>&1 </dev/null & wait_up 5038; } ;;
   esac
 done
