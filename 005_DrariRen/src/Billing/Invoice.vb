@@ -68,6 +68,7 @@ Namespace Billing
             End With
             Me.bank = _bank
             Me.language = _language
+            Me.expire = expire
         End Sub
 
         Public Property number As String
@@ -642,7 +643,7 @@ Namespace Billing
                         Dim col_tot = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "TOTAL" Select b).First()
 
                         col_tot.SetAttributeValue("id", "TOTAL" & "@" & row.id)
-                        col_tot.Value = (row.price * row.quantity - row.discountabs).ToString("####.00", info_supplier)
+                        col_tot.Value = (row.price * row.quantity - row.discountabs * row.quantity).ToString("####.00", info_supplier)
                         Dim col_vat = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "VAT" Select b).First()
 
                         col_vat.SetAttributeValue("id", "VAT" & "@" & row.id)
@@ -650,7 +651,7 @@ Namespace Billing
                             col_vat.Value = row.vat.ToString("####.00", info_supplier) & "  %"
                             ' Tax uses the row's vat percent. With quantity 2, price 50, no
                             ' discount and 22%: 100 × 22 / 100 = 22.00.
-                            VAT = VAT + (((row.quantity * row.price) - row.discountabs) * row.vat / 100)
+                            VAT = VAT + (((row.quantity * row.price) - row.discountabs * row.quantity) * row.vat / 100)
                         Else
                             ' Without VAT the column shows a zero rate and nothing is added to the
                             ' VAT sum. If no row adds tax, the VAT total then prints as ".00".
