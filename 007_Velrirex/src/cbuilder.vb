@@ -99,6 +99,10 @@ Public Class cbuilder
                         .Tag = "anagrafica"
                     End With
                 Case DrariRen.objects.datatemplates.field_base.type.list
+                    ctrl = New ListBox With {.Name = f.field_name, .Width = 300, .Tag = "anagrafica"}
+                    For Each item In f.enum_collection
+                        ctrl.Items.Add(item.value)
+                    Next
             End Select
 
             t.RowStyles.Add(New RowStyle(SizeType.Absolute, 30))
@@ -181,6 +185,10 @@ Public Class cbuilder
                         If Not font Is Nothing Then .Font = font
                     End With
                 Case DrariRen.objects.datatemplates.field_base.type.list
+                    ctrl = New ListBox With {.Name = f.field_name, .Width = 300, .Tag = "contatto"}
+                    For Each item In f.enum_collection
+                        ctrl.Items.Add(item.value)
+                    Next
             End Select
             t.RowStyles.Add(New RowStyle(SizeType.Absolute, 35))
             ' Campaign fields go below the registry block. For example, with 4 registry fields, a

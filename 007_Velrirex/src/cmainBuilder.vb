@@ -527,7 +527,7 @@ Public Class cmainBuilder
                 ElseIf TypeOf crt Is ComboBox Then
                     Dim cmb As ComboBox = DirectCast(crt, ComboBox)
                     If DirectCast(Me.MainTable.Controls("cb_" & Me.current_template_id), cbuilder).contact_modified_campaign AndAlso (cmb.Tag = "contatto") Then
-                        contact.Add(New XElement(cmb.Name, cmb.SelectedText))
+                        contact.Add(New XElement(cmb.Name, cmb.SelectedItem.Tag))
                     End If
                     cmb = Nothing
                 ElseIf TypeOf crt Is numbers Then

@@ -15,10 +15,10 @@ Public Class frmLastCalls
 
         Dim c As DrariRen.Comet.AttachIncoming
         If Vars.Status = DrariRen.objects.UserBase.Status.nonpronto Then
-            c.campaignid = Me.DataGridView1.Rows(e.RowIndex).Cells(1).Value
+            c.campaignid = Me.DataGridView1.Rows(e.RowIndex).Cells(4).Value
             c.contactid = Me.DataGridView1.Rows(e.RowIndex).Cells(0).Value
             c.customerid = Vars.Cuid
-            c.telnum = Me.DataGridView1.Rows(e.RowIndex).Cells(3).Value
+            c.telnum = Me.DataGridView1.Rows(e.RowIndex).Cells(1).Value
 
             ' Strips the 0039 prefix: "00390612345" becomes "0612345", since Mid is 1-based and
             ' starts after the four prefix characters.

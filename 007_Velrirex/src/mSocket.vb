@@ -104,7 +104,7 @@ Module mSocket
                         ' This reply is built by hand rather than through Send. It carries no id
                         ' or timestamp, does not advance the message counter and does not trigger
                         ' the extra Receive that Send performs.
-                        Dim reply As String = "{""channel"":""/chat/" & Vars.station & """,""data"":{" & ControlChars.Quote & "user" & ControlChars.Quote & ":" & ControlChars.Quote & Vars.username & ControlChars.Quote & "," & ControlChars.Quote & "event" & ControlChars.Quote & ":" & ControlChars.Quote & "keepalive" & ControlChars.Quote & "}}-----" & ControlChars.Quote
+                        Dim reply As String = "{""channel"":""/chat/" & Vars.station & """,""data"":{" & ControlChars.Quote & "user" & ControlChars.Quote & ":" & ControlChars.Quote & Vars.username & ControlChars.Quote & "," & ControlChars.Quote & "event" & ControlChars.Quote & ":" & ControlChars.Quote & "keepalive" & ControlChars.Quote & "}}-----"
                         Vars.Socket.Send(handler, reply, Nothing, Nothing, True)
 
                     Case Comet.Event.logout.ToString()
@@ -283,7 +283,6 @@ Module mSocket
                             If attachData.callid Is Nothing OrElse attachData.callid = "" Then
                                 attachData.callid = Vars.currentcallid
                             End If
-                            Vars.lastcallid = attachData.callid
                             Vars.current_call.duration = Vars.timersec
                             setnotready(Comet.Mode.notready_wrapup_manual)
                             Vars.mainform.CrossSetStatus(objects.UserBase.Status.wrapup_manual)
@@ -350,6 +349,8 @@ Module mSocket
                                     MsgBox("Numero temporaneamente non disponibile", MsgBoxStyle.Exclamation, "Risultato")
 
                             End Select
+                            ' Stored after the results above, which compare the call with the previous one.
+                            Vars.lastcallid = attachData.callid
 
                         End If
 

@@ -19,8 +19,13 @@ Public Class PhoneTests
 
     Private Shared Function Logged(ByVal m As Main) As List(Of String)
         Dim log As New List(Of String)
-        AddHandler m.OnPhoneEvent, Sub(ev, ok, code, desc) log.Add(ev.ToString() & " " & ok & " " & code)
+        AddHandler m.OnPhoneEvent, Sub(ev, ok, code, desc) log.Add(Kind(ev, ok, code))
         Return log
+    End Function
+
+    ' By value: the kinds the agent desktop switches on are other names of the same values.
+    Private Shared Function Kind(ByVal e As Main.EVENTS, ByVal ok As Boolean, Optional ByVal code As String = "") As String
+        Return CInt(e) & " " & ok & " " & code
     End Function
 
     ' Init's "Invalid licence" box is modal: a timer on the same thread closes it.
@@ -57,8 +62,8 @@ Public Class PhoneTests
         Assert.False(far.IsLineBusy(0))
         m.Uninitialize()
         far.UnInitialize()
-        Assert.Equal({"REGISTERING True ", "REGISTERED True ", "INVITE True " & sCallId, "CONNECTED True 127.0.0.1",
-                      "TRYUNREGISTER True ", "UNREGISTER True ", "UNINIT True "}, log)
+        Assert.Equal({Kind(Main.EVENTS.INIT, True), Kind(Main.EVENTS.REGISTERING, True), Kind(Main.EVENTS.REGISTERED, True), Kind(Main.EVENTS.INVITE, True, sCallId), Kind(Main.EVENTS.CONNECTED, True, "127.0.0.1"),
+                      Kind(Main.EVENTS.TRYUNREGISTER, True), Kind(Main.EVENTS.UNREGISTER, True), Kind(Main.EVENTS.UNINIT, True)}, log)
     End Sub
 
     ' A failure comes as the same kind with success False.
@@ -69,7 +74,8 @@ Public Class PhoneTests
         Started(Var.Phone, "agent2", "")
         m.RegisterToProxy(60)
         m.Uninitialize()
-        Assert.Equal({"REGISTERING True ", "REGISTERED False ", "TRYUNREGISTER True ", "UNREGISTER False ", "UNINIT True "}, log)
+        ' A failed registration never comes as REGISTERED, the value of the desktop's REG_SUCCESS.
+        Assert.Equal({Kind(Main.EVENTS.INIT, True), Kind(Main.EVENTS.REGISTERING, True), Kind(Main.EVENTS.REG_FAILURE, False), Kind(Main.EVENTS.TRYUNREGISTER, True), Kind(Main.EVENTS.UNREGISTER, False), Kind(Main.EVENTS.UNINIT, True)}, log)
     End Sub
 
     <Fact>

@@ -1,0 +1,118 @@
+Imports System.Threading
+Imports Xunit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The agent desktop as its user meets it: the stand-in of stubs/CallCentre runs in this process and the main
+''' window runs its own message loop on a UI thread, as Velrirex.exe does; the tests act from their own thread
+''' the way a user would, on the windows that are open.
+''' </summary>
+Public Class Desktop
+    Implements IDisposable
+
+    Public Shared ReadOnly Wait As TimeSpan = TimeSpan.FromSeconds(15)
+    Friend main As main
+
+    Public Sub New()
+        CallCentre.Host.Start(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "callcentre.xml"))
+        Dim ui As New Thread(Sub()
+                                 main = New main
+                                 Application.Run(main)
+                             End Sub)
+        ui.SetApartmentState(ApartmentState.STA)
+        ui.IsBackground = True
+        ui.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Waits until the condition holds; False when it never did.
+    ''' </summary>
+    Public Shared Function Until(condition As Func(Of Boolean)) As Boolean
+        Dim limit = Date.Now + Wait
+        Do Until Date.Now > limit
+            Try
+                If condition() Then Return True
+            Catch ex As Exception
+            End Try
+            Thread.Sleep(100)
+        Loop
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' The open window of type T (and with the given caption), once it is open.
+    ''' </summary>
+    Public Shared Function Find(Of T As Form)(Optional caption As String = Nothing) As T
+        Dim found As T = Nothing
+        Until(Function()
+                  found = Application.OpenForms.Cast(Of Form).OfType(Of T).LastOrDefault(Function(f) f.Visible AndAlso (caption Is Nothing OrElse f.Text = caption))
+                  Return found IsNot Nothing
+              End Function)
+        Return found
+    End Function
+
+    ''' <summary>
+    ''' Runs an action on the thread of the window, as the user's click would.
+    ''' </summary>
+    Public Shared Sub UI(control As Control, action As Action)
+        control.Invoke(action)
+    End Sub
+
+    ''' <summary>
+    ''' Answers the message box with this caption by pressing the button with this text; returns the box's text.
+    ''' </summary>
+    Public Shared Function Answer(caption As String, Optional button As String = Nothing) As String
+        Dim box = Find(Of Form)(caption)
+        If box Is Nothing Then Return Nothing
+        Dim text As String = Nothing
+        UI(box, Sub()
+                    text = String.Join(" ", box.Controls.Cast(Of Control).Where(Function(c) Not TypeOf c Is Button).Select(Function(c) c.Text))
+                    Dim b = box.Controls.OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = button)
+                    If b Is Nothing Then box.Close() Else b.PerformClick()
+                End Sub)
+        Return text
+    End Function
+
+    ''' <summary>
+    ''' Signs in through the login window main shows.
+    ''' </summary>
+    Public Shared Sub SignIn(user As String, password As String, station As String)
+        Dim l = Find(Of Login)()
+        UI(l, Sub()
+                  l.UsernameTextBox.Text = user
+                  l.PasswordTextBox.Text = password
+                  l.txPostazione.Text = station
+                  l.OK.PerformClick()
+              End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Another agent's desktop holding a station: signed in and logged in on the ACD server over a socket of its own.
+    ''' </summary>
+    Public Shared Function Occupy(user As String, password As String, station As String) As Net.Sockets.TcpClient
+        Dim sid = Guid.NewGuid.ToString
+        Dim rsa As New Security.Cryptography.RSACryptoServiceProvider
+        Using client As New StartSvc.StartClient
+            rsa.ImportParameters(client.GetPublicKey(sid))
+            client.WSLogin(sid, rsa.Encrypt(Text.Encoding.UTF8.GetBytes(user), False), rsa.Encrypt(Text.Encoding.UTF8.GetBytes(password), False), station)
+        End Using
+        Dim tcp As New Net.Sockets.TcpClient("127.0.0.1", 8782)
+        For Each frame In {New DrariRen.Comet.DataStructure With {.event = "Run", .attach = New DrariRen.Comet.AttachAuth With {.sessionid = sid}},
+                           New DrariRen.Comet.DataStructure With {.event = "Login", .attach = New DrariRen.Comet.AttachLogin With {.sessionid = sid, .station = station, .campaignid = "1"}}}
+            Dim bytes = Text.Encoding.UTF8.GetBytes(Newtonsoft.Json.JsonConvert.SerializeObject(New DrariRen.Comet.Message With {.channel = "/chat/" & station, .data = frame}) & vbCrLf)
+            tcp.GetStream.Write(bytes, 0, bytes.Length)
+            Thread.Sleep(300)
+        Next
+        Return tcp
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CallCentre.Host.StopAll()
+    End Sub
+End Class
+
+<CollectionDefinition("desktop")>
+Public Class DesktopCollection
+    Implements ICollectionFixture(Of Desktop)
+End Class
