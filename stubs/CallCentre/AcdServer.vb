@@ -3,13 +3,15 @@
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
+Imports System.Text.RegularExpressions
 Imports DrariRen.Comet
 Imports DrariRen.mix
 Imports DrariRen.objects
+Imports Results = DrariRen.objects.line.CallResults
 Imports Newtonsoft.Json
 
 ''' <summary>
-''' One agent desktop connected to the ACD server: its sign-in session, station, mode and the frames it sent.
+''' One agent desktop connected to the ACD server: its sign-in session, station, mode and call.
 ''' </summary>
 Friend Class AcdLine
     Public Client As TcpClient
@@ -18,6 +20,12 @@ Friend Class AcdLine
     Public LoggedIn As Boolean
     Public Mode As Integer = UserBase.Status.LOGGED_OUT
     Public LastKeepalive As Date
+    ''' <summary>
+    ''' The record (in the data's calls) of the call placed and not yet ended; CallUp once it is connected.
+    ''' </summary>
+    Public CallNow As XElement
+    Public CallUp, Parked, Recording As Boolean
+    Public ConnectedAt As Date
     Private counter As Integer
 
     ReadOnly Property Uid As String
@@ -48,7 +56,8 @@ End Class
 Friend Class AcdServer
     Private ReadOnly listener As New TcpListener(IPAddress.Loopback, 8782)
     Private ReadOnly lines As New List(Of AcdLine)
-    Private ReadOnly checker As Threading.Timer
+    Private ReadOnly checker, dispatcher As Threading.Timer
+    Private Shared calls As Integer
     ''' <summary>
     ''' The frames received, by the station of their channel.
     ''' </summary>
@@ -60,10 +69,12 @@ Friend Class AcdServer
         Dim t As New Threading.Thread(AddressOf AcceptLoop) With {.IsBackground = True}
         t.Start()
         checker = New Threading.Timer(Sub() CheckAll(), Nothing, checkSeconds * 1000, checkSeconds * 1000)
+        dispatcher = New Threading.Timer(Sub() DispatchAll(), Nothing, 1000, 1000)
     End Sub
 
     Sub Close()
         checker.Dispose()
+        dispatcher.Dispose()
         listener.Stop()
         SyncLock Lock
             For Each l In lines
@@ -164,7 +175,161 @@ Friend Class AcdServer
                 EndSession(line)
             Case "keepalive"
                 line.LastKeepalive = Now
+            Case [Event].ready.ToString
+                Dim a = Attach(Of AttachReady)(m)
+                If line.LoggedIn Then line.Mode = a.mode
+                line.Send([Event].ready, New AttachDefault With {.esito = If(line.LoggedIn, 0, constants.Errors.NOT_LOGGED), .mode = a.mode})
+                Dispatch(line)
+            Case [Event].notready.ToString
+                Dim a = Attach(Of AttachNotReady)(m)
+                If line.LoggedIn Then line.Mode = a.mode
+                line.Send([Event].notready, New AttachDefault With {.esito = If(line.LoggedIn, 0, constants.Errors.NOT_LOGGED), .mode = a.mode})
+            Case [Event].Dial.ToString
+                Dial(line, Attach(Of AttachCall)(m))
+            Case [Event].hangup.ToString
+                ' The agent ends the call: a connected one as connected, one still ringing as not answered.
+                If line.CallNow Is Nothing Then
+                    line.Send([Event].hangup, New AttachDefault With {.esito = -1, .mode = line.Mode})
+                Else
+                    line.Mode = UserBase.Status.wrapup_manual
+                    line.Send([Event].hangup, New AttachDefault With {.esito = 0, .mode = Mode.notready_wrapup_manual})
+                    EndCall(line, If(line.CallUp, Results.RisultatoChiamataCollegata, Results.RisultatoNonRisponde))
+                End If
+            Case [Event].ParkCall.ToString
+                Dim ok = line.CallUp AndAlso Not line.Parked
+                If ok Then line.Parked = True
+                line.Send([Event].ParkCall, New AttachEsito With {.esito = If(ok, 0, -1)})
+            Case [Event].UnParkCall.ToString
+                Dim ok = line.Parked
+                line.Parked = False
+                line.Send([Event].UnParkCall, New AttachEsito With {.esito = If(ok, 0, -1)})
+            Case [Event].RecordCall.ToString
+                ' action 0 starts recording a connected call, 1 stops a recording.
+                Dim a = Attach(Of AttachRecord)(m)
+                Dim ok = If(a.action = 0, line.CallUp, line.Recording)
+                If ok Then line.Recording = (a.action = 0)
+                line.Send([Event].RecordCall, New AttachEsito With {.esito = If(ok, 0, -1)})
+            Case [Event].Dtmf.ToString
+                ' Accepted; nothing to answer (the frame stays in Received).
         End Select
+    End Sub
+
+    ''' <summary>
+    ''' Places a call: the first dialing rule that matches the number gives its result. Nonexistent (307) and
+    ''' blacklisted (315) numbers answer the Dial; any other call is set up (noresult) and ends after the rule's
+    ''' delay with its result, except a connected one (300), which stays up until the agent hangs up. Every call is
+    ''' added to the data's calls, with the contact the agent has open that holds the number, else contact "N/A".
+    ''' </summary>
+    Private Sub Dial(line As AcdLine, a As AttachCall)
+        If Not line.LoggedIn OrElse line.CallNow IsNot Nothing Then
+            a.esito = If(line.LoggedIn, Results.DoppiaChiamata, Results.LeadNotAllowed)
+            line.Send([Event].Dial, a)
+            Exit Sub
+        End If
+        Dim dialing = Data.Root.Element("dialing")
+        Dim rule = dialing.Elements("rule").First(Function(r) Regex.IsMatch(If(a.number, ""), r.@match))
+        Dim result = CInt(rule.@result)
+        Dim contact = Contacts.FirstOrDefault(Function(c) c.@locked = line.Uid AndAlso c.<numbers>.<number>.Any(Function(n) n.Value = a.number))
+        Dim campaignid = line.Session.Agent.@campaign
+        calls += 1
+        a.callid = "C" & Now.ToString("yyyyMMddHHmmss") & "-" & calls
+        Dim k = <call uid=<%= line.Uid %>>
+                    <callid><%= a.callid %></callid>
+                    <contact_id><%= If(contact Is Nothing, "N/A", contact.<contact_id>.Value) %></contact_id>
+                    <campaign_id><%= campaignid %></campaign_id>
+                    <list_id><%= If(contact Is Nothing, "0", contact.<id_list>.Value) %></list_id>
+                    <template_id><%= If(contact Is Nothing, "0", TemplateOf(contact)) %></template_id>
+                    <name><%= Campaign(campaignid)?.@name %></name>
+                    <telnum><%= a.number %></telnum>
+                    <ts><%= Now.ToString(Stamp) %></ts>
+                    <uts><%= CLng((Date.UtcNow - New Date(1970, 1, 1)).TotalSeconds) %></uts>
+                    <duration>0</duration>
+                    <stato></stato>
+                    <esito></esito>
+                    <obiezione></obiezione>
+                </call>
+        Data.Root.Element("calls").Add(k)
+        If result = Results.RisultatoErroreUtenteInesistente OrElse result = Results.RisultatoUtenteBlacklist Then
+            SetResult(k, result)
+            a.esito = result
+            line.Send([Event].Dial, a)
+            Exit Sub
+        End If
+        line.CallNow = k
+        line.Mode = UserBase.Status.TALKING
+        a.esito = Results.noresult
+        line.Send([Event].Dial, a)
+        If result = Results.RisultatoChiamataCollegata Then
+            line.CallUp = True
+            line.ConnectedAt = Now
+            SetResult(k, result)
+        Else
+            Task.Delay(CInt(If(rule.@after, dialing.@after))).ContinueWith(
+                Sub()
+                    SyncLock Lock
+                        If line.CallNow Is k Then EndCall(line, result)
+                    End SyncLock
+                End Sub)
+        End If
+    End Sub
+
+    Private Sub SetResult(k As XElement, result As Integer)
+        k.SetElementValue("esito", result)
+        k.SetElementValue("stato", Data.Root.Element("dialing").Elements("result").FirstOrDefault(Function(r) r.@code = CStr(result))?.@stato)
+    End Sub
+
+    ''' <summary>
+    ''' Ends the line's call with its result and tells the agent (hangupAfterIncoming).
+    ''' </summary>
+    Private Sub EndCall(line As AcdLine, result As Integer)
+        Dim k = line.CallNow
+        SetResult(k, result)
+        If line.CallUp Then k.SetElementValue("duration", CInt((Now - line.ConnectedAt).TotalSeconds))
+        line.CallNow = Nothing
+        line.CallUp = False
+        line.Parked = False
+        line.Recording = False
+        If line.Mode = UserBase.Status.TALKING Then line.Mode = UserBase.Status.wrapup_manual
+        line.Send([Event].hangupAfterIncoming, New AttachCall With {.callid = k.<callid>.Value, .esito = result, .number = k.<telnum>.Value, .campaignid = k.<campaign_id>.Value})
+    End Sub
+
+    ''' <summary>
+    ''' The next contact due in a campaign for an agent: enabled, not open, its schedule passed and, for a personal
+    ''' recall, the agent's own; in schedule order, then in file order.
+    ''' </summary>
+    Private Function NextDue(campaignid As String, uid As String) As XElement
+        Return Contacts.Where(Function(c) c.<campaign_id>.Value = campaignid AndAlso c.@enabled <> "0" AndAlso String.IsNullOrEmpty(c.@locked) AndAlso
+                                  ParseStamp(c.<schedule>.Value) <= Now AndAlso (c.<esito>.Value <> "-15" OrElse c.@scheduled_op = uid)).
+                        OrderBy(Function(c) ParseStamp(c.<schedule>.Value)).FirstOrDefault
+    End Function
+
+    ''' <summary>
+    ''' An agent ready for automatic calls, with no call and no contact open, gets the next contact due.
+    ''' </summary>
+    Private Sub Dispatch(line As AcdLine)
+        If Not line.LoggedIn OrElse line.Mode <> UserBase.Status.ready_auto OrElse line.CallNow IsNot Nothing Then Exit Sub
+        If Contacts.Any(Function(c) c.@locked = line.Uid) Then Exit Sub
+        Dim due = NextDue(line.Session.Agent.@campaign, line.Uid)
+        If due IsNot Nothing Then Offer(line, due)
+    End Sub
+
+    Private Sub DispatchAll()
+        SyncLock Lock
+            For Each l In lines.ToList
+                Dispatch(l)
+            Next
+        End SyncLock
+    End Sub
+
+    ''' <summary>
+    ''' Opens a contact at the agent's desktop (IncomingCall); the contact is the agent's until saved or unlocked.
+    ''' </summary>
+    Private Sub Offer(line As AcdLine, c As XElement)
+        c.SetAttributeValue("locked", line.Uid)
+        calls += 1
+        line.Send([Event].IncomingCall, New AttachIncoming With {.contactid = c.<contact_id>.Value, .campaignid = c.<campaign_id>.Value,
+                  .templateid = TemplateOf(c), .customerid = line.Session.Agent.@Cuid, .telnum = c.<numbers>.<number>.Value,
+                  .callid = "I" & Now.ToString("yyyyMMddHHmmss") & "-" & calls})
     End Sub
 
     ''' <summary>
@@ -197,8 +362,14 @@ Friend Class AcdServer
     ''' Ends the agent's session on this line.
     ''' </summary>
     Private Sub EndSession(line As AcdLine)
+        If line.CallNow IsNot Nothing Then EndCall(line, If(line.CallUp, Results.RisultatoChiamataCollegata, Results.RisultatoNonRisponde))
         line.LoggedIn = False
         line.Mode = UserBase.Status.LOGGED_OUT
+        If line.Uid IsNot Nothing AndAlso Not lines.Any(Function(l) l IsNot line AndAlso l.LoggedIn AndAlso l.Uid = line.Uid) Then
+            For Each c In Contacts.Where(Function(x) x.@locked = line.Uid)
+                c.SetAttributeValue("locked", Nothing)
+            Next
+        End If
     End Sub
 
     Private Sub CheckAll()
@@ -214,7 +385,7 @@ Friend Class AcdServer
     ''' </summary>
     Function Command(text As String) As String
         Dim w = text.Trim.Split({" "c}, 3, StringSplitOptions.RemoveEmptyEntries)
-        If w.Length < 2 Then Return "commands: check <station> | logout <station>"
+        If w.Length < 2 Then Return "commands: message <station> <text> | reserve <station> | unreserve <station> | logout <station> | incoming <station> [contactid] | check <station> | quit"
         SyncLock Lock
             Dim line = lines.LastOrDefault(Function(l) l.LoggedIn AndAlso l.Station = w(1))
             If line Is Nothing Then Return "no agent logged in at station " & w(1)
@@ -224,6 +395,16 @@ Friend Class AcdServer
                 Case "logout"
                     line.Send([Event].logout, Nothing)
                     EndSession(line)
+                Case "message"
+                    line.Send([Event].Message, New AttachMessage With {.mode = messasgeMode.popup, .text = If(w.Length > 2, w(2), "")})
+                Case "reserve"
+                    line.Send([Event].GetReserved, New AttachReserved)
+                Case "unreserve"
+                    line.Send([Event].UnReserve, Nothing)
+                Case "incoming"
+                    Dim c = If(w.Length > 2, FindContact(w(2).Trim), NextDue(line.Session.Agent.@campaign, line.Uid))
+                    If c Is Nothing Then Return "no such contact due"
+                    Offer(line, c)
                 Case Else
                     Return "unknown command " & w(0)
             End Select

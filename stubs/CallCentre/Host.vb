@@ -110,6 +110,31 @@ Public Module Host
         Return Data.Root.Element("campaigns").Elements("campaign").FirstOrDefault(Function(c) c.@id = id)
     End Function
 
+    Friend Function Contacts() As IEnumerable(Of XElement)
+        Return Data.Root.Element("contacts").Elements("contact")
+    End Function
+
+    Friend Function FindContact(contactid As String) As XElement
+        Return Contacts.FirstOrDefault(Function(c) c.<contact_id>.Value = contactid)
+    End Function
+
+    ''' <summary>
+    ''' The registry template of a contact: the one of its list.
+    ''' </summary>
+    Friend Function TemplateOf(contact As XElement) As String
+        Dim l = Data.Root.Element("campaigns").Descendants("list").FirstOrDefault(Function(x) x.@id = contact.<id_list>.Value)
+        Return If(l Is Nothing, "0", l.@template)
+    End Function
+
+    ''' <summary>
+    ''' Dates in the data are "yyyy-MM-dd HH:mm:ss"; an empty one is Date.MinValue.
+    ''' </summary>
+    Friend Const Stamp As String = "yyyy-MM-dd HH:mm:ss"
+    Friend Function ParseStamp(text As String) As Date
+        If String.IsNullOrEmpty(text) Then Return Date.MinValue
+        Return Date.ParseExact(text, Stamp, Globalization.CultureInfo.InvariantCulture)
+    End Function
+
     ''' <summary>
     ''' A new object whose properties take the values of the element's attributes of the same name.
     ''' </summary>

@@ -25,7 +25,7 @@ End Namespace
 ''' </summary>
 <ServiceBehavior(InstanceContextMode:=InstanceContextMode.Single, ConcurrencyMode:=ConcurrencyMode.Multiple, IncludeExceptionDetailInFaults:=True)>
 Partial Friend Class Services
-    Implements StartSvc.Start
+    Implements StartSvc.Start, BarSvc.bar
 
     ''' <summary>
     ''' Opens the host with both endpoints on BasicHttpBinding, quotas large enough for the templates.
@@ -39,8 +39,11 @@ Partial Friend Class Services
             .MaxNameTableCharCount = 10485760
             .MaxDepth = 64
         End With
+        ' Both endpoints listen on the port's root (Mono's host serves one listener per port) and each takes the
+        ' requests sent to its own address.
         Dim h As New ServiceHost(New Services)
-        h.AddServiceEndpoint(GetType(StartSvc.Start), binding, "http://127.0.0.1:8781/StartSvc")
+        h.AddServiceEndpoint(GetType(StartSvc.Start), binding, "http://127.0.0.1:8781/StartSvc", New Uri("http://127.0.0.1:8781/"))
+        h.AddServiceEndpoint(GetType(BarSvc.bar), binding, "http://127.0.0.1:8781/BarSvc", New Uri("http://127.0.0.1:8781/"))
         h.Open()
         Return h
     End Function
