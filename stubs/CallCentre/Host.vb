@@ -23,9 +23,9 @@ Public Module Host
     Private _data As XDocument
 
     ''' <summary>
-    ''' Everything the servers touch is guarded by this one lock.
+    ''' Everything the servers touch is guarded by this one lock; hold it to read Data while they run.
     ''' </summary>
-    Friend ReadOnly Lock As New Object
+    Public ReadOnly Lock As New Object
     Friend ReadOnly Sessions As New Dictionary(Of String, Session)
     Private config As ConfigurationServer
     Private wcf As ServiceHost
