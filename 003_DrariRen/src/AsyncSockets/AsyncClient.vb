@@ -244,6 +244,8 @@ Public Class AsyncClient
 
             ' Complete the connection.
             LocalSocket.EndConnect(ar)
+            ' Set before the handlers run, so a ConnectionAccepted handler can already send on Client.
+            MainSocket = LocalSocket
             ' Signalled before the handlers run so Connect resumes at once. As a result,
             ' ConnectionAccepted may run alongside the pending-request notification.
             connectDone.Set()
