@@ -250,7 +250,7 @@ Public Class frmLines
 
     Private Sub DataGridView1_CellValueNeeded(sender As Object, e As DataGridViewCellValueEventArgs) Handles DataGridView1.CellValueNeeded
         If e.ColumnIndex = 0 Then
-            If Not DataGridView1.Rows(e.RowIndex) Is Nothing AndAlso e.RowIndex >= DataGridView1.RowCount - 1 Then
+            If Not DataGridView1.Rows(e.RowIndex) Is Nothing AndAlso e.RowIndex <= DataGridView1.RowCount - 1 Then
                 e.Value = getImage(DataGridView1.Rows(e.RowIndex).Cells(2).Value)
             Else
                 e.Value = ImageList1.Images.Item(4)

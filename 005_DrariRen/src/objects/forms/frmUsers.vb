@@ -1,4 +1,4 @@
-Imports DrariRen.users
+Imports DrariRen.objects.users
 Imports DrariRen.Comet
 Imports System.ComponentModel
 Imports System.Xml
@@ -40,7 +40,7 @@ Public Class frmUsers
         ' form directly.
         If Not DelegateLogout Is Nothing AndAlso DataGridView1.SelectedRows IsNot Nothing Then
             For Each row As DataGridViewRow In DataGridView1.SelectedRows
-                Dim u As User = list.Item(row.Index)
+                Dim u As User = DataGridView1.DataSource(row.Index)
                 DelegateLogout.BeginInvoke(u, Nothing, Nothing)
             Next
         End If
@@ -72,7 +72,7 @@ Public Class frmUsers
             message.text = messagewindow.TextBox1.Text
             message.timeout = messagewindow.NumericUpDown1.Value
             For Each row As DataGridViewRow In DataGridView1.SelectedRows
-                receivers.Add(Me.list.Item(row.Index))
+                receivers.Add(DataGridView1.DataSource(row.Index))
             Next
             ' A fresh receivers list is built on each click, so the async call never shares it
             ' with the form.
@@ -160,8 +160,8 @@ Public Class frmUsers
                 If Not LCase(node.InnerText) = "" Then
                     .Checked = LCase(node.InnerText)
                 End If
-                If Not node.Attributes.Item("text") Is Nothing AndAlso Not node.Attributes.Item("text").Value = "" Then
-                    .Text = node.Attributes.Item("text").Value
+                If Not node.Attributes("text") Is Nothing AndAlso Not node.Attributes("text").Value = "" Then
+                    .Text = node.Attributes("text").Value
                 Else
                     .Text = node.Name
                 End If
@@ -198,13 +198,13 @@ Public Class frmUsers
     Private Sub createColumn(node As XmlNode, colIndex As Integer, Optional position As Integer = -1)
         Dim c As DataGridViewColumn = Nothing
         Dim mustincrement As Boolean = False
-        If node.Attributes.Item("type").Value = "string" Then
+        If node.Attributes("type").Value = "string" Then
             c = New DataGridViewTextBoxColumn
             c.ValueType = GetType(String)
-        ElseIf node.Attributes.Item("type").Value = "integer" Then
+        ElseIf node.Attributes("type").Value = "integer" Then
             c = New DataGridViewTextBoxColumn
             c.ValueType = GetType(Integer)
-            If Not node.Attributes.Item("istimer") Is Nothing AndAlso node.Attributes.Item("istimer").Value = "true" Then
+            If Not node.Attributes("istimer") Is Nothing AndAlso node.Attributes("istimer").Value = "true" Then
                 If position = -1 Then
                     ' ColumnCount before the Add is the index the new column will get.
                     Me.TimerPosition = Me.DataGridView1.ColumnCount
@@ -213,7 +213,7 @@ Public Class frmUsers
                     mustincrement = True
                 End If
             End If
-        ElseIf node.Attributes.Item("type").Value = "image" Then
+        ElseIf node.Attributes("type").Value = "image" Then
             c = New DataGridViewImageColumn
             c.ValueType = GetType(Drawing.Image)
         End If
@@ -222,11 +222,11 @@ Public Class frmUsers
         If (TimerPosition > -1 AndAlso position > -1 AndAlso position <= TimerPosition AndAlso Not mustincrement) Then
             TimerPosition += 1
         End If
-        If Not node.Attributes.Item("bind") Is Nothing AndAlso Not node.Attributes.Item("bind").Value = "" Then
-            c.DataPropertyName = node.Attributes.Item("bind").Value
+        If Not node.Attributes("bind") Is Nothing AndAlso Not node.Attributes("bind").Value = "" Then
+            c.DataPropertyName = node.Attributes("bind").Value
         End If
-        If Not node.Attributes.Item("text") Is Nothing Then
-            c.HeaderText = node.Attributes.Item("text").Value
+        If Not node.Attributes("text") Is Nothing Then
+            c.HeaderText = node.Attributes("text").Value
         End If
         ' cIndex only grows, so names stay unique across hide/show cycles. Tag keeps the node name
         ' used to find the column on removal.
@@ -297,9 +297,9 @@ Public Class frmUsers
         End If
 
         ' Only nodes with a bind attribute are reported to listeners.
-        If Not node.Attributes.Item("bind") Is Nothing AndAlso Not node.Attributes.Item("bind").Value = "" Then
+        If Not node.Attributes("bind") Is Nothing AndAlso Not node.Attributes("bind").Value = "" Then
 
-            RaiseEvent OnColumnViewerChanged(node.Attributes.Item("bind").Value, ms.Checked)
+            RaiseEvent OnColumnViewerChanged(node.Attributes("bind").Value, ms.Checked)
 
         End If
     End Sub
@@ -314,8 +314,8 @@ Public Class frmUsers
         ' Reports each bound column's initial visibility so listeners start in sync with the grid.
         For Each node As XmlNode In _columns
             Dim istrue As Boolean = (LCase(node.InnerText) = "true")
-            If Not node.Attributes.Item("bind") Is Nothing AndAlso Not node.Attributes.Item("bind").Value = "" Then
-                RaiseEvent OnColumnViewerChanged(node.Attributes.Item("bind").Value, istrue)
+            If Not node.Attributes("bind") Is Nothing AndAlso Not node.Attributes("bind").Value = "" Then
+                RaiseEvent OnColumnViewerChanged(node.Attributes("bind").Value, istrue)
             End If
         Next
     End Sub
@@ -374,7 +374,7 @@ Public Class frmUsers
     Private Sub DataGridView1_CellValueNeeded(sender As Object, e As DataGridViewCellValueEventArgs) Handles DataGridView1.CellValueNeeded
         Try
             If e.ColumnIndex = 0 Then
-                If DataGridView1.Rows(e.RowIndex) IsNot Nothing AndAlso e.RowIndex >= DataGridView1.RowCount - 1 Then
+                If DataGridView1.Rows(e.RowIndex) IsNot Nothing AndAlso e.RowIndex <= DataGridView1.RowCount - 1 Then
                     e.Value = imagecollection.Item(DataGridView1.Rows(e.RowIndex).Cells(2).Value)
                 Else
                     e.Value = imagecollection.Item(0)

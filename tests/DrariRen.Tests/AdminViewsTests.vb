@@ -1,0 +1,325 @@
+Imports System.Collections.Concurrent
+Imports System.Threading
+Imports System.Xml
+Imports DrariRen.ACD
+Imports DrariRen.monitoring
+Imports DrariRen.objects
+Imports DrariRen.objects.forms
+Imports Xunit
+
+' R12: the admin views under Xvfb, each on the list it makes in Load and on live objects; frmLines'
+' Hang goes through the ACD interface to the Asterisk stand-in that tests/run.sh starts on 127.0.0.1:5038.
+Public Class AdminViewsTests
+    Implements IDisposable
+
+    Private ReadOnly opened As New List(Of Form)
+    Private ReadOnly uiErrors As New ConcurrentQueue(Of Exception)
+
+    Private Const LineColumns = "<status type=""image"">true</status><id type=""string"" bind=""id"">true</id>" &
+        "<state type=""string"" bind=""state"">true</state><time type=""integer"" istimer=""true"">true</time>"
+
+    Public Sub New()
+        AddHandler Application.ThreadException, AddressOf OnUiError
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        RemoveHandler Application.ThreadException, AddressOf OnUiError
+        For Each f In opened
+            f.Dispose()
+        Next
+    End Sub
+
+    Private Sub OnUiError(sender As Object, e As ThreadExceptionEventArgs)
+        uiErrors.Enqueue(e.Exception)
+    End Sub
+
+    Private Shared Function Columns(xml As String) As XmlNodeList
+        Dim doc As New XmlDocument()
+        doc.LoadXml("<columns>" & xml & "</columns>")
+        Return doc.DocumentElement.ChildNodes
+    End Function
+
+    Private Function Open(Of T As Form)(view As T) As T
+        opened.Add(view)
+        view.Show()
+        Application.DoEvents()
+        Return view
+    End Function
+
+    ''' <summary>Pumps this thread's messages until the condition holds (10 s at most).</summary>
+    Private Shared Sub WaitUntil(condition As Func(Of Boolean), what As String)
+        Dim deadline = Now.AddSeconds(10)
+        Do Until condition()
+            Assert.True(Now < deadline, what)
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop
+    End Sub
+
+    ''' <summary>Fills in the next modal window a view opens, from a timer of this thread.</summary>
+    Private Shared Sub OnNextDialog(fill As Action(Of Form))
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal)
+                               If dialog Is Nothing Then Return
+                               t.Dispose()
+                               fill(dialog)
+                           End Sub
+        t.Start()
+    End Sub
+
+    Private Shared Sub Choose(grid As DataGridView, ParamArray rows As Integer())
+        grid.ClearSelection()
+        For Each r In rows
+            grid.Rows(r).Selected = True
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub UsersViewFiltersByCustomerAndHandsTheChosenUsersToLogoutPruneAndMessage()
+        Dim view = Open(New frmUsers(Columns("<status type=""image"">true</status><login type=""string"" bind=""login"">true</login>" &
+            "<state type=""string"" bind=""stato"">true</state><time type=""integer"" istimer=""true"">true</time>")))
+        Dim registry As New users With {.bindable = view.list}
+        Dim ann As New User With {.id = "1", .login = "ann", .station = "101", .customer_id = "7", .customer_name = "Acme", .stato = UserBase.Status.ready_auto}
+        Dim bob As New User With {.id = "2", .login = "bob", .station = "102", .customer_id = "8", .customer_name = "Beta", .stato = UserBase.Status.TALKING}
+        Dim cyd As New User With {.id = "3", .login = "cyd", .station = "103", .customer_id = "7", .customer_name = "Acme", .stato = UserBase.Status.ready_auto}
+        For Each u In {ann, bob, cyd}
+            registry.Add(u)
+        Next
+        Dim grid = view.DataGridView1
+        Assert.Equal(3, grid.RowCount)
+        ' Every row draws the icon of its own state: one for ann and cyd, another for bob.
+        Assert.NotNull(grid.Rows(0).Cells(0).Value)
+        Assert.Same(grid.Rows(0).Cells(0).Value, grid.Rows(2).Cells(0).Value)
+        Assert.NotSame(grid.Rows(0).Cells(0).Value, grid.Rows(1).Cells(0).Value)
+
+        view.CustomerToolStripMenuItem.PerformClick()
+        view.CustomerToolStripMenuItem.DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) CStr(i.Tag) = "7").PerformClick()
+        Assert.Equal(2, grid.RowCount)
+        Assert.Equal("cyd", grid.Rows(1).Cells(1).Value)
+
+        ' Under the filter the actions take the users of the rows shown.
+        Dim loggedOut As New ConcurrentQueue(Of User), pruned As New ConcurrentQueue(Of User)
+        Dim sent As New ConcurrentQueue(Of Tuple(Of DrariRen.Comet.AttachMessage, List(Of User)))
+        view.DelegateLogout = Sub(u) loggedOut.Enqueue(u)
+        view.DelegatePrune = Sub(u) pruned.Enqueue(u)
+        view.DelegateMessage = Sub(m, r) sent.Enqueue(Tuple.Create(m, r))
+        Choose(grid, 1)
+        view.LogoutToolStripMenuItem.PerformClick()
+        WaitUntil(Function() loggedOut.Count = 1, "Logout reached no delegate")
+        Assert.Same(cyd, loggedOut.Single())
+        Choose(grid, 0)
+        view.PruneToolStripMenuItem.PerformClick()
+        WaitUntil(Function() pruned.Count = 1, "Prune reached no delegate")
+        Assert.Same(ann, pruned.Single())
+
+        Choose(grid, 1)
+        OnNextDialog(Sub(dialog)
+                         Dim box = DirectCast(dialog, DrariRen.frmMessage)
+                         box.RadioSlide.Checked = True
+                         box.TextBox1.Text = "back in five"
+                         box.NumericUpDown1.Value = 30
+                         box.Button1.PerformClick()
+                     End Sub)
+        view.MessageToolStripMenuItem.PerformClick()
+        WaitUntil(Function() sent.Count = 1, "Message reached no delegate")
+        Dim message = sent.Single().Item1
+        Assert.Equal(DrariRen.Comet.messasgeMode.slide, message.mode)
+        Assert.Equal("back in five", message.text)
+        Assert.Equal(30, message.timeout)
+        Assert.Same(cyd, sent.Single().Item2.Single())
+        Assert.Empty(uiErrors)
+    End Sub
+
+    <Fact>
+    Public Sub LinesViewDrawsEachStateAndCleansRemovesAndFindsStations()
+        Dim view = Open(New frmLines(ChannelType.Station, Columns(LineColumns)))
+        ' Art of the test's own, one colour per icon, in place of the blank placeholders.
+        view.ImageList1.Images.Clear()
+        For Each c In {Color.Green, Color.Blue, Color.Yellow, Color.Red, Color.Gray}
+            Dim art As New Bitmap(16, 16)
+            Using g = Graphics.FromImage(art)
+                g.Clear(c)
+            End Using
+            view.ImageList1.Images.Add(art)
+        Next
+        Dim s101 As New station With {.id = "101"}, s102 As New station With {.id = "102", .state = line.status.CONNECTED}, s103 As New station With {.id = "103"}
+        For Each s In {s101, s102, s103}
+            s.eventdispatcher.state = True
+            view.list.Add(s)
+        Next
+        Dim grid = view.DataGridView1
+        Dim icon = Function(row As Integer) DirectCast(grid.Rows(row).Cells(0).Value, Bitmap).GetPixel(8, 8).ToArgb()
+        Assert.Equal(Color.Green.ToArgb(), icon(0))
+        Assert.Equal(Color.Red.ToArgb(), icon(1))
+        Assert.Equal(Color.Green.ToArgb(), icon(2))
+
+        Choose(grid, 1)
+        view.CleanToolStripMenuItem.PerformClick()
+        Assert.Equal(line.status.FREE, s102.state)
+        Assert.Equal(Color.Green.ToArgb(), icon(1))
+
+        Dim removed As New ConcurrentQueue(Of String)
+        view.DelegateRemove = Sub(station) removed.Enqueue(station)
+        Choose(grid, 0)
+        view.RemoveToolStripMenuItem.PerformClick()
+        WaitUntil(Function() removed.Count = 1, "Remove reached no delegate")
+        Assert.Equal("101", removed.Single())
+
+        grid.ClearSelection()
+        OnNextDialog(Sub(box)
+                         box.Controls.OfType(Of TextBox)().Single().Text = "103"
+                         box.AcceptButton.PerformClick()
+                     End Sub)
+        view.CercaToolStripMenuItem.PerformClick()
+        Assert.True(grid.Rows(2).Selected)
+        Assert.False(grid.Rows(0).Selected)
+        Assert.Empty(uiErrors)
+    End Sub
+
+    <Fact>
+    Public Sub LinesViewHangsATrunkThroughTheAcdInterfaceAndItsWatchdogResetsAStuckTrunk()
+        Dim got As New ConcurrentQueue(Of EventArgs)
+        Dim collect As DlgEvents = Sub(sender, e) got.Enqueue(e)
+        Dim trunks As New Trunks
+        ' A zombie of this test's own: other tests place calls on the same server.
+        Dim zombie As New Zombie With {.id = "z12", .JoinedChannelNR = "1", .EventHandler = collect}
+        Dim t1 As New trunk With {.id = "1", .serverid = "1", .EventHandler = collect}
+        Dim stuck As New trunk With {.id = "2", .state = line.status.CONNECTED}
+        trunks.Add(t1)
+        trunks.Add(stuck)
+        Dim acd As New [interface] With {.hostname = "127.0.0.1", .username = "drariren", .password = "drariren",
+                                         .zombiecontext = "zombies", .interfaceid = 1, .EventHandler = collect}
+        acd.DelegateGetZombie = Function(nr) If(nr = zombie.id, zombie, Nothing)
+        acd.DelegateGetZombieByChannelId = Function(server, channel) Nothing
+        acd.DelegateGetTrunkByNumber = AddressOf trunks.GetByNumber
+        acd.DelegateGetTrunkByChannelId = AddressOf trunks.GetByChannelID
+
+        Dim view = Open(New frmLines(ChannelType.Trunk, Columns(LineColumns)))
+        view.DelegateHang = Sub(interfaceid, channelid)
+                                If interfaceid = CStr(acd.interfaceid) Then acd.Hang(channelid)
+                            End Sub
+        view.list.Add(t1)
+        view.list.Add(stuck)
+        Try
+            Assert.True(acd.login())
+            Assert.True(acd.Dial("0612345", zombie.id, "outbound"))
+            WaitUntil(Function() t1.channelid IsNot Nothing, "the call did not reach the trunk")
+            Dim channel = t1.channelid
+            Choose(view.DataGridView1, 0)
+            view.HangToolStripMenuItem.PerformClick()
+            WaitUntil(Function() got.OfType(Of events.HangUpEvent)().Any(Function(e) e.ChannelType = ChannelType.Trunk), "the server hung nothing up")
+            Dim down = got.OfType(Of events.HangUpEvent)().First(Function(e) e.ChannelType = ChannelType.Trunk)
+            Assert.Equal(channel, down.ChannelNr)
+            Assert.Equal(line.CallResults.NORMAL_CLEARING, down.callResult)
+        Finally
+            acd.logout()
+        End Try
+
+        ' A trunk connected for a minute (the time column) is reset by the 2-second watchdog.
+        view.DataGridView1.Rows(1).Cells(3).Value = 60
+        WaitUntil(Function() stuck.state = line.status.FREE, "the watchdog left the stuck trunk")
+        Assert.Equal(line.status.FREE, t1.state)
+        Assert.Empty(uiErrors)
+    End Sub
+
+    <Fact>
+    Public Sub CampaignsViewEnablesDisablesResetsAndTunesTheChosenCampaigns()
+        Dim view = Open(New frmCampaigns(Columns("<status type=""image"">true</status><name type=""string"" bind=""name"">true</name>" &
+            "<enabled type=""string"" bind=""enabled"">true</enabled><isopen type=""string"" bind=""isopen"">true</isopen>"),
+            DrariRen.mix.constants.apps.om_accounts))
+        Dim spring As New campaign With {.id = "1", .name = "spring", .enabled = True, .isopen = True}
+        Dim summer As New campaign With {.id = "2", .name = "summer", .enabled = True, .isopen = True}
+        Dim autumn As New campaign With {.id = "3", .name = "autumn", .enabled = True}
+        For Each c In {spring, summer, autumn}
+            view.list.Add(c)
+        Next
+        Dim resets As New List(Of Integer), recalculated As New List(Of Integer)
+        AddHandler view.ResetRequested, Sub(id) resets.Add(id)
+        AddHandler view.ForceCalculateStat, Sub(id) recalculated.Add(id)
+        Dim grid = view.DataGridView1
+
+        ' Two rows chosen: both actions are offered.
+        Choose(grid, 0, 1)
+        view.ContextMenuStrip1.Show(view, Point.Empty)
+        Assert.True(view.menu_abilita.Enabled)
+        view.menu_disabilita.PerformClick()
+        view.ContextMenuStrip1.Close()
+        Assert.False(spring.enabled)
+        Assert.False(summer.enabled)
+        Assert.True(autumn.enabled)
+        ' One row chosen: only the action that turns it the other way.
+        Choose(grid, 0)
+        view.ContextMenuStrip1.Show(view, Point.Empty)
+        Assert.False(view.menu_disabilita.Enabled)
+        view.menu_abilita.PerformClick()
+        view.ContextMenuStrip1.Close()
+        Assert.True(spring.enabled)
+        Assert.False(summer.enabled)
+
+        spring.CallList.Add(New contact)
+        spring.progress_auto = 4
+        view.BloccaRichiamiToolStripMenuItem.PerformClick()
+        Assert.Empty(spring.CallList)
+        Assert.Equal(0, spring.progress_auto)
+        Assert.Equal({1}, resets)
+
+        Choose(grid, 1, 2)
+        view.ToolStripMenuItem2.Text = "20"
+        Assert.Equal({Nothing, "20", "20"}, {spring.boost, summer.boost, autumn.boost})
+        view.ToolStripComboBox1.Text = "50"
+        view.ImpostaPercCallsToolStripMenuItem.PerformClick()
+        Assert.Equal("50", summer.PercCalls)
+        Assert.False(autumn.PercCallAuto)
+        view.ToolStripComboBox1.Text = "Auto"
+        view.ImpostaPercCallsToolStripMenuItem.PerformClick()
+        Assert.True(summer.PercCallAuto AndAlso autumn.PercCallAuto)
+        Assert.Equal({2, 3}, recalculated.OrderBy(Function(id) id))
+        Assert.Empty(uiErrors)
+    End Sub
+
+    <Fact>
+    Public Sub DataprovidersViewAsksToRestartTheChosenProvider()
+        Dim view = Open(New frmDataproviders(Columns("<status type=""image"">true</status><id type=""string"" bind=""id"">true</id>" &
+            "<state type=""string"" bind=""state"">true</state>")))
+        Dim crm As New DrariRen.data.provider With {.id = "crm", .state = DrariRen.data.provider.status.CONNECTED}
+        Dim lists As New DrariRen.data.provider With {.id = "lists", .state = DrariRen.data.provider.status.PAUSED}
+        view.list.Add(crm)
+        view.list.Add(lists)
+        Dim asked As DrariRen.data.provider = Nothing
+        AddHandler view.OnRestartRequested, Sub(p) asked = p
+        Choose(view.DataGridView1, 1)
+        view.RiprendiToolStripMenuItem.PerformClick()
+        Assert.Same(lists, asked)
+        Assert.Empty(uiErrors)
+    End Sub
+
+    <Fact>
+    Public Sub AlarmsPanelListsAlarmsAddedFromAnyThreadAndDropsThemByOwnerAndId()
+        Dim host = Open(New Form())
+        Dim panel As New alarmsMgr With {.Dock = DockStyle.Fill}
+        host.Controls.Add(panel)
+        Dim raising = Task.Run(Sub()
+                                   panel.add(New alarm With {.level = 2, .owner = "trunks", .id = "1", .type = "stuck", .info = "reset"})
+                                   panel.add(New alarm With {.level = 1, .owner = "acd", .id = "1", .type = "login", .info = "refused"})
+                                   panel.add(New alarm With {.level = 2, .owner = "trunks", .id = "1", .type = "stuck", .info = "reset again"})
+                               End Sub)
+        WaitUntil(Function() raising.IsCompleted AndAlso panel.ListView1.Items.Count = 3, "the alarms were not listed")
+        Dim first = panel.ListView1.Items(0)
+        Assert.Equal(2, first.ImageIndex)
+        Assert.Equal({"2", "trunks", "1", "stuck", "reset"}, first.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Skip(1).Select(Function(s) s.Text))
+
+        panel.remove("trunks", "1")
+        WaitUntil(Function() panel.ListView1.Items.Count = 1, "the trunk's alarms stayed")
+        Assert.Equal("acd", panel.ListView1.Items(0).SubItems(2).Text)
+        Assert.Equal("acd", panel.alarmDict.Single().owner)
+        Assert.Empty(uiErrors)
+    End Sub
+
+    <Fact>
+    Public Sub CustomersAndServersWindowsOpen()
+        Dim customers = Open(New DrariRen.frmCustomers())
+        Assert.Equal(3, customers.DataGridView1.ColumnCount)
+        Assert.True(Open(New DrariRen.frmServers()).Visible)
+    End Sub
+End Class
