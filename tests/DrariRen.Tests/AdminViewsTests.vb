@@ -238,6 +238,7 @@ Public Class AdminViewsTests
         AddHandler view.ResetRequested, Sub(id) resets.Add(id)
         AddHandler view.ForceCalculateStat, Sub(id) recalculated.Add(id)
         Dim grid = view.DataGridView1
+        Assert.IsAssignableFrom(Of Image)(grid.Rows(0).Cells(0).FormattedValue)
 
         ' Two rows chosen: both actions are offered.
         Choose(grid, 0, 1)

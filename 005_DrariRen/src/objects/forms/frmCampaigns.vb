@@ -80,7 +80,7 @@ Partial Public Class frmCampaigns
             col = New DataGridViewTextBoxColumn()
             col.ValueType = GetType(Integer)
         ElseIf node.Attributes("type").Value = "image" Then
-            col = New DataGridViewTextBoxColumn()
+            col = New DataGridViewImageColumn()
             col.ValueType = GetType(Image)
         End If
 
