@@ -45,17 +45,18 @@ Module mSocket
 
     ''' <summary>
     ''' Builds the socket to the ACD server the configuration names, wires the handlers below and
-    ''' connects. Called after the login and on Reset.
+    ''' connects. Called after the login and on Reset. The connection and the frames are handled on the
+    ''' main window's thread, as their handlers open windows and message boxes.
     ''' </summary>
     Public Sub create()
         Vars.Socket = New AsyncClient With {.IpAddress = Vars.configXmL.<acdserver>.Value, .Port = CInt(Vars.configXmL.<acdport>.Value)}
         AddHandler Vars.Socket.EvSocketRequestConnectPendig, AddressOf EvSocketRequestConnectPendig
-        AddHandler Vars.Socket.EvDataRecieved, AddressOf EvDataRecieved
+        AddHandler Vars.Socket.EvDataRecieved, Sub(h, d) Vars.mainform.BeginInvoke(New Action(Of Socket, String)(AddressOf EvDataRecieved), h, d)
         AddHandler Vars.Socket.EvDataSending, AddressOf EvDataSending
         AddHandler Vars.Socket.EvDataSent, AddressOf EvDataSent
         AddHandler Vars.Socket.EvDataWaiting, AddressOf EvDataWaiting
         AddHandler Vars.Socket.EvSocketLost, AddressOf EvSocketLost
-        AddHandler Vars.Socket.EvConnectionAccepted, AddressOf EvConnectionAccepted
+        AddHandler Vars.Socket.EvConnectionAccepted, Sub(h) Vars.mainform.BeginInvoke(New Action(Of Socket)(AddressOf EvConnectionAccepted), h)
         AddHandler Vars.Socket.EvConnectionError, AddressOf EvConnectionError
         AddHandler Vars.Socket.EvConnectCallbackError, AddressOf EvConnectCallbackError
         AddHandler Vars.Socket.EvReceiveCallBackError, AddressOf EvReceiveCallBackError

@@ -21,11 +21,20 @@ Namespace StartSvc
 End Namespace
 
 ''' <summary>
+''' Both contracts at one endpoint: Mono's host answers concurrent requests of two endpoints on one port with each
+''' other's replies. Their actions tell the operations apart.
+''' </summary>
+<ServiceContract(Name:="CallCentre", Namespace:="")>
+Public Interface IServices
+    Inherits StartSvc.Start, BarSvc.bar
+End Interface
+
+''' <summary>
 ''' The web services StartSvc and BarSvc, one instance for every request.
 ''' </summary>
 <ServiceBehavior(InstanceContextMode:=InstanceContextMode.Single, ConcurrencyMode:=ConcurrencyMode.Multiple, IncludeExceptionDetailInFaults:=True)>
 Partial Friend Class Services
-    Implements StartSvc.Start, BarSvc.bar
+    Implements IServices
 
     ''' <summary>
     ''' Opens the host with both endpoints on BasicHttpBinding, quotas large enough for the templates.
@@ -39,12 +48,11 @@ Partial Friend Class Services
             .MaxNameTableCharCount = 10485760
             .MaxDepth = 64
         End With
-        ' Both endpoints listen on the port's root (Mono's host serves one listener per port) and each takes the
-        ' requests sent to its own address.
+        ' The one endpoint listens on the port's root and takes the requests sent to /StartSvc and /BarSvc.
         Dim h As New ServiceHost(New Services)
-        h.AddServiceEndpoint(GetType(StartSvc.Start), binding, "http://127.0.0.1:8781/StartSvc", New Uri("http://127.0.0.1:8781/"))
-        h.AddServiceEndpoint(GetType(BarSvc.bar), binding, "http://127.0.0.1:8781/BarSvc", New Uri("http://127.0.0.1:8781/"))
+        h.AddServiceEndpoint(GetType(IServices), binding, "http://127.0.0.1:8781/")
         h.Open()
+        h.ChannelDispatchers.OfType(Of Dispatcher.ChannelDispatcher).Single.Endpoints.Single.AddressFilter = New Dispatcher.MatchAllMessageFilter
         Return h
     End Function
 

@@ -15,14 +15,22 @@ Public Class Desktop
     Friend main As main
 
     Public Sub New()
-        CallCentre.Host.Start(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "callcentre.xml"))
+        ' The stand-in's services run on threads of their own, not in the test's synchronization context.
+        Dim host As New Thread(Sub() CallCentre.Host.Start(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "callcentre.xml")))
+        host.Start()
+        host.Join()
+        ' Windows Forms and the fonts it loads are set up by the UI thread alone: the tests touch windows only once
+        ' main has loaded.
+        Dim loaded As New ManualResetEvent(False)
         Dim ui As New Thread(Sub()
                                  main = New main
+                                 AddHandler main.Load, Sub() loaded.Set()
                                  Application.Run(main)
                              End Sub)
         ui.SetApartmentState(ApartmentState.STA)
         ui.IsBackground = True
         ui.Start()
+        loaded.WaitOne(Wait)
     End Sub
 
     ''' <summary>
@@ -60,6 +68,13 @@ Public Class Desktop
     End Sub
 
     ''' <summary>
+    ''' Like UI, without waiting: for a click whose handler may open a modal window.
+    ''' </summary>
+    Public Shared Sub Act(control As Control, action As Action)
+        control.BeginInvoke(action)
+    End Sub
+
+    ''' <summary>
     ''' Answers the message box with this caption by pressing the button with this text; returns the box's text.
     ''' </summary>
     Public Shared Function Answer(caption As String, Optional button As String = Nothing) As String
@@ -67,7 +82,8 @@ Public Class Desktop
         If box Is Nothing Then Return Nothing
         Dim text As String = Nothing
         UI(box, Sub()
-                    text = String.Join(" ", box.Controls.Cast(Of Control).Where(Function(c) Not TypeOf c Is Button).Select(Function(c) c.Text))
+                    ' Mono's message box draws its text itself and keeps it in this field.
+                    text = CStr(box.GetType.GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)?.GetValue(box))
                     Dim b = box.Controls.OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = button)
                     If b Is Nothing Then box.Close() Else b.PerformClick()
                 End Sub)
@@ -79,7 +95,7 @@ Public Class Desktop
     ''' </summary>
     Public Shared Sub SignIn(user As String, password As String, station As String)
         Dim l = Find(Of Login)()
-        UI(l, Sub()
+        Act(l, Sub()
                   l.UsernameTextBox.Text = user
                   l.PasswordTextBox.Text = password
                   l.txPostazione.Text = station

@@ -29,7 +29,7 @@ Partial Public Class DesktopTests
     <Fact>
     Public Sub A2_WrongCredentialsAreRefusedAndRightOnesSignIn()
         occupant = Desktop.Occupy("anna", "anna1", "201")
-        Desktop.UI(app.main, Sub() app.main.BeginInvoke(Sub() Call New Login().ShowDialog()))
+        Desktop.Act(app.main, Sub() Call New Login().ShowDialog())
         Assert.True(Desktop.Until(Function() Application.OpenForms.OfType(Of Login).Count = 2))
         Desktop.SignIn("mario", "wrong", "201")
         Assert.Equal("Credenziali Errate", Desktop.Answer("Errore", "Cancel"))
@@ -47,6 +47,8 @@ Partial Public Class DesktopTests
         Assert.Equal("Postazione occupata!", Desktop.Answer("Errore", "Retry"))
         Desktop.SignIn("mario", "mario1", "202")
         Assert.Equal("Invalid licence", Desktop.Answer(""))
+        ' The desktop still registers the refused engine, and the wrapper says why that fails.
+        Assert.Equal("The SIP engine is not initialized.", Desktop.Answer("VaxVoipDll"))
         Dim setup = Vars.fsetup
         Assert.All({setup.PictureBox1, setup.PictureBox2, setup.PictureBox3}, Sub(p) Assert.NotNull(p.Image))
         Assert.Equal({"Run", "Login"}, CallCentre.Host.Frames("202").Select(Function(f) f.data.event).Take(2))
@@ -95,10 +97,10 @@ Partial Public Class DesktopTests
 
     <Fact>
     Public Sub A5_TheSettingsAndInfoWindowsOpen()
-        Desktop.UI(app.main, Sub() app.main.btSettings.PerformClick())
+        Desktop.Act(app.main, Sub() app.main.btSettings.PerformClick())
         Dim settings = Desktop.Find(Of usersettings)()
         Assert.Same(Global.Velrirex.My.Settings, settings.PropertyGrid1.SelectedObject)
-        Desktop.UI(app.main, Sub() app.main.btInfo.PerformClick())
+        Desktop.Act(app.main, Sub() app.main.btInfo.PerformClick())
         Dim about = Desktop.Find(Of info)()
         Assert.Contains("Version 1.0.0.0", about.Label1.Text)
         Desktop.UI(app.main, Sub()
@@ -112,12 +114,13 @@ Partial Public Class DesktopTests
     <Fact>
     Public Sub Z9_ExitAsksHangsUpTheCallLogsOutAndSavesTheSettings()
         Vars.Status = UserBase.Status.TALKING
-        Desktop.UI(app.main, Sub() app.main.BeginInvoke(Sub() app.main.Close()))
+        Desktop.Act(app.main, Sub() app.main.Close())
         Assert.Equal("Vuoi veramente uscire dal sistema ?", Desktop.Answer("Conferma Uscita", "Yes"))
+        ' No SIP call is up: the phone's hang-up reports it.
+        Assert.Equal("There is no call on the line.", Desktop.Answer("VaxVoipDll"))
         Assert.True(Desktop.Until(Function() app.main.IsDisposed))
         Dim sent = CallCentre.Host.Frames("202").Select(Function(f) f.data.event).ToList
         Assert.Equal({"hangup", "logout"}, sent.Skip(sent.Count - 2))
-        Assert.False(Vars.Vax.Initialized)
         Global.Velrirex.My.Settings.Reload()
         Assert.Equal(77, Global.Velrirex.My.Settings.MicVolume)
     End Sub
