@@ -6,7 +6,8 @@
 #   mariadb - MariaDB on port 3306 with user drariren / password drariren and database drariren
 #   sql     - the SQL Server stand-in (stubs/SqlServer, built with Suite.sln) on port 1433, running batches on MariaDB
 #   ami     - the Asterisk stand-in stubs/AmiServer on port 5038 (built by Suite.sln; this builds nothing)
-# Usage: scripts/servers.sh ftp smtp mariadb sql ami
+#   callcentre - the call-centre stand-in stubs/CallCentre (built by Suite.sln) on ports 8780-8782
+# Usage: scripts/servers.sh ftp smtp mariadb sql ami callcentre
 cd "$(dirname "$0")/.."
 up() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
 wait_up() { for _ in $(seq 1 50); do up "$1" && return 0; sleep 0.2; done; echo "port $1 did not open" >&2; return 1; }
@@ -30,5 +31,8 @@ for s in "$@"; do
         </dev/null & wait_up 1433; } ;;
     ami)
       up 5038 || { setsid nohup mono "$PWD/stubs/AmiServer/bin/Debug/AmiServer.exe" >/tmp/drariren-ami.log 2>&1 </dev/null & wait_up 5038; } ;;
+    callcentre)
+      up 8782 || { setsid nohup mono "$PWD/stubs/CallCentre/bin/Debug/CallCentre.exe" >/tmp/drariren-callcentre.log 2>&1 \
+        </dev/null & wait_up 8782; } ;;
   esac
 done
