@@ -166,6 +166,8 @@ Class main
                 ' Incoming calls are accepted immediately, with no prompt to the agent.
                 Vax.AcceptCall(0, nstatuscode, 0, 0)
             Case VaxVoipDll.Main.EVENTS.STATUS_LOCKDOWN
+                ' The engine is down: after a new login the setup window waits for the phone again.
+                PhoneConnected = False
                 ToolStripLabel1.BackgroundImage = My.Resources.red600
                 ToolStrip1.Enabled = False
             Case VaxVoipDll.Main.EVENTS.LOG
@@ -326,6 +328,11 @@ Class main
     End Sub
 
     Private Sub pload_contacts_objects_call_back()
+        ' once calls back from its own thread: the setup window is touched on this window's thread.
+        If InvokeRequired Then
+            BeginInvoke(New delegateSimple(AddressOf pload_contacts_objects_call_back))
+            Exit Sub
+        End If
         ' The callback can arrive after the setup window was already closed by a reset.
         If fsetup Is Nothing Then
             Exit Sub

@@ -1,42 +1,7 @@
 ' Stand-in (stubs/CallCentre) for the CRM web service BarSvc the agent desktop loads and saves its contacts with:
 ' templates, campaign fields, objections, call treatments, contacts, recalls and calls of the data file.
-Imports System.ServiceModel
 Imports DrariRen.mix
 Imports DrariRen.objects
-
-Namespace BarSvc
-    ''' <summary>
-    ''' The operations of the agent desktop's BarSvc.bar contract (Scelte.vb): same contract name, empty namespace,
-    ''' operation and parameter names and actions.
-    ''' </summary>
-    <ServiceContract(Name:="bar", Namespace:="")>
-    Public Interface bar
-        <OperationContract(Action:="urn:bar/GetRecalls", ReplyAction:="urn:bar/GetRecallsResponse")>
-        Function GetRecalls(sessionid As String) As XElement
-        <OperationContract(Action:="urn:bar/gettemplates", ReplyAction:="urn:bar/gettemplatesResponse")>
-        Function gettemplates(sessionid As String, campaign_id As String) As Dictionary(Of String, datatemplates.List)
-        <OperationContract(Action:="urn:bar/gettemplate", ReplyAction:="urn:bar/gettemplateResponse")>
-        Function gettemplate(sessionid As String, template_id As String) As Dictionary(Of String, datatemplates.List)
-        <OperationContract(Action:="urn:bar/getcampaigndatastruct", ReplyAction:="urn:bar/getcampaigndatastructResponse")>
-        Function getcampaigndatastruct(sessionid As String, campaign_id As String) As datatemplates.List
-        <OperationContract(Action:="urn:bar/getobjections", ReplyAction:="urn:bar/getobjectionsResponse")>
-        Function getobjections(sessionid As String, campaign_id As String) As Dictionary(Of String, ko_obiezione)
-        <OperationContract(Action:="urn:bar/GetCallTreatments", ReplyAction:="urn:bar/GetCallTreatmentsResponse")>
-        Function GetCallTreatments(sessionid As String, campaign_id As String) As Dictionary(Of line.CallResults, campaign.Calls_Treatments)
-        <OperationContract(Action:="urn:bar/UnlockContact", ReplyAction:="urn:bar/UnlockContactResponse")>
-        Function UnlockContact(sessionid As String, campaign_id As String, contactid As String, wasrecall As Boolean) As XElement
-        <OperationContract(Action:="urn:bar/GetContactCID", ReplyAction:="urn:bar/GetContactCIDResponse")>
-        Function GetContactCID(sessionid As String, campaign_id As String, contactid As String) As XElement
-        <OperationContract(Action:="urn:bar/getcontactbyphone", ReplyAction:="urn:bar/getcontactbyphoneResponse")>
-        Function getcontactbyphone(sessionid As String, campaign_id As String, telnum As String, customer_id As String) As XElement
-        <OperationContract(Action:="urn:bar/GetContact", ReplyAction:="urn:bar/GetContactResponse")>
-        Function GetContact(sessionid As String, campaign_id As String, contactid As String, templateid As String, customer_id As String) As XElement
-        <OperationContract(Action:="urn:bar/SaveContact", ReplyAction:="urn:bar/SaveContactResponse")>
-        Function SaveContact(sessionid As String, contact As XElement) As XElement
-        <OperationContract(Action:="urn:bar/GetLastCalls", ReplyAction:="urn:bar/GetLastCallsResponse")>
-        Function GetLastCalls(sessionid As String, onlyconnected As Boolean, data As String) As XElement
-    End Interface
-End Namespace
 
 Partial Friend Class Services
 
@@ -70,7 +35,7 @@ Partial Friend Class Services
     ''' <summary>
     ''' The templates of the campaign's lists.
     ''' </summary>
-    Public Function gettemplates(sessionid As String, campaign_id As String) As Dictionary(Of String, datatemplates.List) Implements BarSvc.bar.gettemplates
+    Public Function gettemplates(sessionid As String, campaign_id As String) As Dictionary(Of String, datatemplates.List)
         SyncLock Lock
             Dim c = Campaign(campaign_id)
             If c Is Nothing Then Return New Dictionary(Of String, datatemplates.List)
@@ -78,7 +43,7 @@ Partial Friend Class Services
         End SyncLock
     End Function
 
-    Public Function gettemplate(sessionid As String, template_id As String) As Dictionary(Of String, datatemplates.List) Implements BarSvc.bar.gettemplate
+    Public Function gettemplate(sessionid As String, template_id As String) As Dictionary(Of String, datatemplates.List)
         SyncLock Lock
             Return Templates({template_id})
         End SyncLock
@@ -87,7 +52,7 @@ Partial Friend Class Services
     ''' <summary>
     ''' The campaign's own fields, as a template whose id is the campaign's.
     ''' </summary>
-    Public Function getcampaigndatastruct(sessionid As String, campaign_id As String) As datatemplates.List Implements BarSvc.bar.getcampaigndatastruct
+    Public Function getcampaigndatastruct(sessionid As String, campaign_id As String) As datatemplates.List
         SyncLock Lock
             Dim c = Campaign(campaign_id)
             If c Is Nothing Then Return New datatemplates.List
@@ -95,7 +60,7 @@ Partial Friend Class Services
         End SyncLock
     End Function
 
-    Public Function getobjections(sessionid As String, campaign_id As String) As Dictionary(Of String, ko_obiezione) Implements BarSvc.bar.getobjections
+    Public Function getobjections(sessionid As String, campaign_id As String) As Dictionary(Of String, ko_obiezione)
         SyncLock Lock
             Dim d As New Dictionary(Of String, ko_obiezione)
             Dim c = Campaign(campaign_id)
@@ -108,7 +73,7 @@ Partial Friend Class Services
         End SyncLock
     End Function
 
-    Public Function GetCallTreatments(sessionid As String, campaign_id As String) As Dictionary(Of line.CallResults, campaign.Calls_Treatments) Implements BarSvc.bar.GetCallTreatments
+    Public Function GetCallTreatments(sessionid As String, campaign_id As String) As Dictionary(Of line.CallResults, campaign.Calls_Treatments)
         SyncLock Lock
             Dim d As New Dictionary(Of line.CallResults, campaign.Calls_Treatments)
             Dim c = Campaign(campaign_id)
@@ -125,12 +90,13 @@ Partial Friend Class Services
     ''' The contact (its elements, in the data file's order) inside a response with Code; the agent now has it
     ''' open (locked).
     ''' </summary>
-    Public Function GetContact(sessionid As String, campaign_id As String, contactid As String, templateid As String, customer_id As String) As XElement Implements BarSvc.bar.GetContact
+    Public Function GetContact(sessionid As String, campaign_id As String, contactid As String, templateid As String, customer_id As String) As XElement
         SyncLock Lock
             Dim c = FindContact(contactid)
             If c Is Nothing Then Return Answer(constants.Errors.CONTACT_NOT_FOUND)
             c.SetAttributeValue("locked", AgentOf(sessionid)?.@uid)
-            Return Answer(constants.Errors.success, New XElement("contact", c.Elements))
+            ' A contact never scheduled or called has no schedule or timestamp to send (the desktop reads them as dates).
+            Return Answer(constants.Errors.success, New XElement("contact", c.Elements.Where(Function(e) e.Value <> "" OrElse (e.Name <> "schedule" AndAlso e.Name <> "timestamp"))))
         End SyncLock
     End Function
 
@@ -139,19 +105,19 @@ Partial Friend Class Services
         Return Answer(constants.Errors.success, c.Element("contact_id"), New XElement("template_id", TemplateOf(c)))
     End Function
 
-    Public Function GetContactCID(sessionid As String, campaign_id As String, contactid As String) As XElement Implements BarSvc.bar.GetContactCID
+    Public Function GetContactCID(sessionid As String, campaign_id As String, contactid As String) As XElement
         SyncLock Lock
             Return Found(Contacts.FirstOrDefault(Function(c) c.<campaign_id>.Value = campaign_id AndAlso c.<contact_id>.Value = contactid))
         End SyncLock
     End Function
 
-    Public Function getcontactbyphone(sessionid As String, campaign_id As String, telnum As String, customer_id As String) As XElement Implements BarSvc.bar.getcontactbyphone
+    Public Function getcontactbyphone(sessionid As String, campaign_id As String, telnum As String, customer_id As String) As XElement
         SyncLock Lock
             Return Found(Contacts.FirstOrDefault(Function(c) c.<campaign_id>.Value = campaign_id AndAlso c.<numbers>.<number>.Any(Function(n) n.Value = Trim(telnum))))
         End SyncLock
     End Function
 
-    Public Function UnlockContact(sessionid As String, campaign_id As String, contactid As String, wasrecall As Boolean) As XElement Implements BarSvc.bar.UnlockContact
+    Public Function UnlockContact(sessionid As String, campaign_id As String, contactid As String, wasrecall As Boolean) As XElement
         SyncLock Lock
             Dim c = FindContact(contactid)
             If c Is Nothing Then Return Answer(constants.Errors.CONTACT_NOT_FOUND)
@@ -165,7 +131,7 @@ Partial Friend Class Services
     ''' personal recall (esito -15, scheduled_op), objection, fields (record and contact), new numbers and notes
     ''' (new, modified, deleted); the contact is then unlocked.
     ''' </summary>
-    Public Function SaveContact(sessionid As String, contact As XElement) As XElement Implements BarSvc.bar.SaveContact
+    Public Function SaveContact(sessionid As String, contact As XElement) As XElement
         SyncLock Lock
             Dim c = FindContact(contact.<contact_id>.Value)
             If c Is Nothing Then Return Answer(constants.Errors.CONTACT_NOT_FOUND)
@@ -213,7 +179,7 @@ Partial Friend Class Services
     ''' <summary>
     ''' The agent's personal recalls: contacts with esito -15 whose scheduled_op is the agent.
     ''' </summary>
-    Public Function GetRecalls(sessionid As String) As XElement Implements BarSvc.bar.GetRecalls
+    Public Function GetRecalls(sessionid As String) As XElement
         SyncLock Lock
             Dim uid = AgentOf(sessionid)?.@uid
             Dim recalls As New List(Of XElement)
@@ -238,7 +204,7 @@ Partial Friend Class Services
     ''' <summary>
     ''' The agent's calls of a date ("yyyy-MM-dd"), only the connected ones (result 300) when asked.
     ''' </summary>
-    Public Function GetLastCalls(sessionid As String, onlyconnected As Boolean, data As String) As XElement Implements BarSvc.bar.GetLastCalls
+    Public Function GetLastCalls(sessionid As String, onlyconnected As Boolean, data As String) As XElement
         SyncLock Lock
             Dim uid = AgentOf(sessionid)?.@uid
             Return Answer(constants.Errors.success, From k In Host.Data.Root.Element("calls").Elements("call")

@@ -4,7 +4,6 @@
 Imports System.IO
 Imports System.Reflection
 Imports System.Security.Cryptography
-Imports System.ServiceModel
 
 ''' <summary>
 ''' Starts and stops the stand-in's servers and holds what they share: the data file in memory and the sign-in
@@ -28,7 +27,7 @@ Public Module Host
     Public ReadOnly Lock As New Object
     Friend ReadOnly Sessions As New Dictionary(Of String, Session)
     Private config As ConfigurationServer
-    Private wcf As ServiceHost
+    Private soap As SoapServer
     Private acd As AcdServer
 
     Sub Main(args As String())
@@ -57,7 +56,7 @@ Public Module Host
             Sessions.Clear()
         End SyncLock
         config = New ConfigurationServer(Data.Root.Element("configserver"))
-        wcf = Services.Open()
+        soap = New SoapServer
         acd = New AcdServer(CInt(Data.Root.Element("acd").@check))
     End Sub
 
@@ -69,14 +68,8 @@ Public Module Host
         acd = Nothing
         If config IsNot Nothing Then config.Close()
         config = Nothing
-        If wcf IsNot Nothing Then
-            Try
-                wcf.Close()
-            Catch ex As Exception
-                wcf.Abort()
-            End Try
-        End If
-        wcf = Nothing
+        If soap IsNot Nothing Then soap.Close()
+        soap = Nothing
     End Sub
 
     ''' <summary>

@@ -91,6 +91,45 @@ Public Class Desktop
     End Function
 
     ''' <summary>
+    ''' Types the text into the input box that asks for the prompt and presses OK.
+    ''' </summary>
+    Public Shared Sub Type(prompt As String, text As String)
+        Dim box As Form = Nothing
+        Until(Function()
+                  box = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Controls.OfType(Of Label).Any(Function(l) l.Text = prompt))
+                  Return box IsNot Nothing
+              End Function)
+        UI(box, Sub()
+                    box.Controls.OfType(Of TextBox).Single.Text = text
+                    box.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The fields of the contact form's template (the TableLayoutPanel cbuilder fills), by name.
+    ''' </summary>
+    Public Shared Function Field(name As String) As Control
+        Dim builder = Vars.frmContact.CmainBuilder1
+        Return builder.MainTable.Controls("cb_" & builder.current_template_id).Controls(0).Controls(name)
+    End Function
+
+    ''' <summary>
+    ''' A contact of the stand-in's data as it stands now.
+    ''' </summary>
+    Public Shared Function Stored(contactid As String) As XElement
+        SyncLock CallCentre.Host.Lock
+            Return New XElement(CallCentre.Host.Data.Root.Element("contacts").Elements("contact").Single(Function(c) c.<contact_id>.Value = contactid))
+        End SyncLock
+    End Function
+
+    ''' <summary>
+    ''' The events of the frames the desktop sent on a station, oldest first.
+    ''' </summary>
+    Public Shared Function Sent(station As String) As List(Of String)
+        Return CallCentre.Host.Frames(station).Select(Function(f) f.data.event).ToList
+    End Function
+
+    ''' <summary>
     ''' Signs in through the login window main shows.
     ''' </summary>
     Public Shared Sub SignIn(user As String, password As String, station As String)
