@@ -13,6 +13,8 @@ Public Class Desktop
 
     Public Shared ReadOnly Wait As TimeSpan = TimeSpan.FromSeconds(15)
     Friend main As main
+    Private uiThread As Thread
+    Private context As ApplicationContext
 
     Public Sub New()
         ' The stand-in's services run on threads of their own, not in the test's synchronization context.
@@ -22,14 +24,15 @@ Public Class Desktop
         ' Windows Forms and the fonts it loads are set up by the UI thread alone: the tests touch windows only once
         ' main has loaded.
         Dim loaded As New ManualResetEvent(False)
-        Dim ui As New Thread(Sub()
-                                 main = New main
-                                 AddHandler main.Load, Sub() loaded.Set()
-                                 Application.Run(main)
-                             End Sub)
-        ui.SetApartmentState(ApartmentState.STA)
-        ui.IsBackground = True
-        ui.Start()
+        uiThread = New Thread(Sub()
+                                  main = New main
+                                  AddHandler main.Load, Sub() loaded.Set()
+                                  context = New ApplicationContext(main)
+                                  Application.Run(context)
+                              End Sub)
+        uiThread.SetApartmentState(ApartmentState.STA)
+        uiThread.IsBackground = True
+        uiThread.Start()
         loaded.WaitOne(Wait)
     End Sub
 
@@ -163,6 +166,19 @@ Public Class Desktop
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' The UI thread ends before the test domain unloads. Under Mono the quit that main's close posts goes to main's
+        ' window, which may be gone by then: the harness then ends the loop itself, with the log window detached.
+        If Not uiThread.Join(2000) Then
+            DrariRen.logs.handlers.log_thread.delegateLoggerForm = Nothing
+            Try
+                Vars.flog.BeginInvoke(New MethodInvoker(Sub()
+                                                            context.MainForm = Nothing
+                                                            Application.ExitThread()
+                                                        End Sub))
+            Catch ex As InvalidOperationException
+            End Try
+            uiThread.Join(Wait)
+        End If
         CallCentre.Host.StopAll()
     End Sub
 End Class
