@@ -1,9 +1,7 @@
 ' Stand-in (stubs/CallCentre): the HTTP endpoint of the web services StartSvc and BarSvc on 127.0.0.1:8781, SOAP 1.1
 ' as the desktop's WCF clients (BasicHttpBinding) send it. Mono's own WCF host loses a request now and then when
 ' several come at once, so the messages are read and written here with the DataContractSerializer, as WCF does.
-Imports System.IO
 Imports System.Net
-Imports System.Reflection
 Imports System.Runtime.Serialization
 Imports System.Xml
 
