@@ -128,6 +128,14 @@ Public Class AdminViewsTests
         Assert.Equal("back in five", message.text)
         Assert.Equal(30, message.timeout)
         Assert.Same(cyd, sent.Single().Item2.Single())
+
+        ' A user of the filter who logs out leaves the view; the others stay.
+        cyd.stato = UserBase.Status.LOGGED_OUT
+        WaitUntil(Function() grid.RowCount = 1, "cyd stayed in the filtered view")
+        Assert.Equal("ann", grid.Rows(0).Cells(1).Value)
+        Assert.Equal(UserBase.Status.TALKING, bob.stato)
+        view.ChiudiFinestraToolStripMenuItem.PerformClick()
+        Assert.False(view.Visible)
         Assert.Empty(uiErrors)
     End Sub
 
@@ -264,6 +272,13 @@ Public Class AdminViewsTests
         Assert.Empty(spring.CallList)
         Assert.Equal(0, spring.progress_auto)
         Assert.Equal({1}, resets)
+        ' Unloading and releasing drop the chosen campaign's contacts.
+        spring.CallList.AddRange({New contact, New contact})
+        view.menu_scaricacontatti.PerformClick()
+        Assert.Empty(spring.CallList)
+        spring.CallList.Add(New contact)
+        view.RilasciaContattiToolStripMenuItem.PerformClick()
+        Assert.Empty(spring.CallList)
 
         Choose(grid, 1, 2)
         view.ToolStripMenuItem2.Text = "20"
@@ -292,6 +307,8 @@ Public Class AdminViewsTests
         Choose(view.DataGridView1, 1)
         view.RiprendiToolStripMenuItem.PerformClick()
         Assert.Same(lists, asked)
+        view.ChiudiFinestraToolStripMenuItem.PerformClick()
+        Assert.False(view.Visible)
         Assert.Empty(uiErrors)
     End Sub
 

@@ -111,14 +111,14 @@ Namespace objects
         ''' Drops the loaded contacts.
         ''' </summary>
         Public Sub unloadcontacts()
-            CallList.Clear()
+            CallList = New List(Of contact)
         End Sub
 
         ''' <summary>
         ''' Releases the loaded contacts so a new list can replace them.
         ''' </summary>
         Public Sub EreaseReplaceList()
-            CallList.Clear()
+            CallList = New List(Of contact)
         End Sub
 
         ''' <summary>

@@ -281,6 +281,10 @@ Public Class frmDataproviders
         System.Console.WriteLine(e.Exception.Message)
     End Sub
 
+    Private Sub ChiudiFinestraToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ChiudiFinestraToolStripMenuItem.Click
+        Me.Close()
+    End Sub
+
     Private Sub RiprendiToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RiprendiToolStripMenuItem.Click
 
         ' With no row selected, no restart is requested.

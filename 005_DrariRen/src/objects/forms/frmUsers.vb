@@ -360,13 +360,13 @@ Public Class frmUsers
     ''' </summary>
     Private Sub TmpListChanged(sender As Object, e As ListChangedEventArgs)
 
-        If e.ListChangedType = ListChangedType.ItemChanged AndAlso e.PropertyDescriptor.DisplayName = "stato" AndAlso Not DataGridView1.DataSource Is Nothing AndAlso Not Me.list.Item(e.NewIndex).stato = UserBase.Status.LOGGED_OUT Then
+        If e.ListChangedType = ListChangedType.ItemChanged AndAlso e.PropertyDescriptor.DisplayName = "stato" AndAlso Not DataGridView1.DataSource Is Nothing AndAlso Not tmplist.Item(e.NewIndex).stato = UserBase.Status.LOGGED_OUT Then
             DataGridView1.Rows(e.NewIndex).Cells(TimerPosition).Value = 0
 
         ElseIf e.ListChangedType = ListChangedType.ItemAdded AndAlso Not currentorderCol Is Nothing Then
             Me.DataGridView1.Sort(currentorderCol, direction)
-        ElseIf e.ListChangedType = ListChangedType.ItemChanged AndAlso e.PropertyDescriptor.DisplayName = "stato" AndAlso Not DataGridView1.DataSource Is Nothing AndAlso Me.list.Item(e.NewIndex).stato = UserBase.Status.LOGGED_OUT AndAlso tmplist.Contains(Me.list.Item(e.NewIndex)) Then
-            tmplist.Remove(Me.list.Item(e.NewIndex))
+        ElseIf e.ListChangedType = ListChangedType.ItemChanged AndAlso e.PropertyDescriptor.DisplayName = "stato" AndAlso Not DataGridView1.DataSource Is Nothing AndAlso tmplist.Item(e.NewIndex).stato = UserBase.Status.LOGGED_OUT AndAlso tmplist.Contains(tmplist.Item(e.NewIndex)) Then
+            tmplist.Remove(tmplist.Item(e.NewIndex))
 
         End If
     End Sub
@@ -463,6 +463,10 @@ Public Class frmUsers
     ''' </summary>
     Private customeridFilter As String = -1
     Private customeridfiltername As String = "Tutti"
+
+    Private Sub ChiudiFinestraToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ChiudiFinestraToolStripMenuItem.Click
+        Me.Close()
+    End Sub
 
     Private Sub InspectToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles InspectToolStripMenuItem.Click
         If Not DataGridView1.SelectedRows Is Nothing Then
