@@ -80,11 +80,10 @@ Public Class Login
                     Me.DialogResult = Windows.Forms.DialogResult.OK
                     Me.Close()
                 Case constants.Errors.WrongUidPwd
+                    ' Retry leaves this window open, so the agent signs in again in it.
                     If MsgBox("Credenziali Errate", MsgBoxStyle.Critical Or MsgBoxStyle.OkCancel Or MsgBoxStyle.YesNo, "Errore") = MsgBoxResult.Cancel Then
                         Me.DialogResult = Windows.Forms.DialogResult.Cancel
                         Me.Close()
-                    Else
-                        mainform.Reset(True)
                     End If
             End Select
             res = Nothing

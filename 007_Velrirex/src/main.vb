@@ -162,6 +162,8 @@ Class main
                 Vax.SetSpkBoost(My.Settings.boostSpk)
                 micvolume.Value = My.Settings.MicVolume
                 spkvolume.Value = My.Settings.SpkVolume
+                Vax.SetMicVolume(My.Settings.MicVolume)
+                Vax.SetSpkVolume(My.Settings.SpkVolume)
             Case VaxVoipDll.Main.EVENTS.INCOMINGCALL
                 ' Incoming calls are accepted immediately, with no prompt to the agent.
                 Vax.AcceptCall(0, nstatuscode, 0, 0)

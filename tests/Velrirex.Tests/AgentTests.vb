@@ -275,6 +275,7 @@ Partial Public Class DesktopTests
         Desktop.Act(search, Sub() search.Button1.PerformClick())
         Assert.True(Opened("1006"))
         Assert.Equal("Rossi Impianti srl", Desktop.Field("ragione_sociale").Text)
+        Assert.True(StatusIs(UserBase.Status.ready_manual, "Pronto (Manuale)"))
         Desktop.Act(Vars.frmContact, Sub() Vars.frmContact.Close())
         Desktop.Answer("Contatto non salvato", "Yes")
         Assert.True(StatusIs(UserBase.Status.notready_email, "Non Pronto"))

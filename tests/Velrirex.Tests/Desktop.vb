@@ -25,6 +25,7 @@ Public Class Desktop
         ' main has loaded.
         Dim loaded As New ManualResetEvent(False)
         uiThread = New Thread(Sub()
+                                  WindowSynchronizationContext.Install()
                                   main = New main
                                   AddHandler main.Load, Sub() loaded.Set()
                                   context = New ApplicationContext(main)

@@ -29,14 +29,12 @@ Partial Public Class DesktopTests
     <Fact>
     Public Sub A2_WrongCredentialsAreRefusedAndRightOnesSignIn()
         occupant = Desktop.Occupy("anna", "anna1", "201")
-        Desktop.Act(app.main, Sub() Call New Login().ShowDialog())
-        Assert.True(Desktop.Until(Function() Application.OpenForms.OfType(Of Login).Count = 2))
         Desktop.SignIn("mario", "wrong", "201")
-        Assert.Equal("Credenziali Errate", Desktop.Answer("Errore", "Cancel"))
-        Assert.True(Desktop.Until(Function() Application.OpenForms.OfType(Of Login).Count = 1))
-
+        Assert.Equal("Credenziali Errate", Desktop.Answer("Errore", "Retry"))
         Desktop.SignIn("mario", "mario1", "201")
         Assert.True(Desktop.Until(Function() Vars.Autenticated))
+        ' Retry kept the one sign-in window, and signing in closed it.
+        Assert.True(Desktop.Until(Function() Not Application.OpenForms.OfType(Of Login).Any()))
         Assert.Contains("Operatore: Mario Rossi (101) campagna:Energia Casa", app.main.Text)
         Assert.Equal("7_mario", Vars.username)
     End Sub
@@ -82,6 +80,7 @@ Partial Public Class DesktopTests
         Assert.True(app.main.ToolStrip1.Enabled)
         Assert.Equal(77, app.main.micvolume.Value)
         Assert.Equal(66, app.main.spkvolume.Value)
+        Assert.Equal({77, 66}, {Vars.Vax.GetMicVolume(), Vars.Vax.GetSpkVolume()})
         Assert.Equal({5, 4}, {app.main.btMicBoost.ImageIndex, app.main.btSpkBoost.ImageIndex})
         ' Both the phone and the campaign's templates are there: the checklist closes.
         Assert.True(Desktop.Until(Function() Vars.fsetup Is Nothing))

@@ -1,6 +1,11 @@
 Namespace My
     Partial Friend Class MyApplication
 
+        Private Sub MyApplication_Startup(sender As Object, e As ApplicationServices.StartupEventArgs) Handles Me.Startup
+            ' Before the main window is made: the runtime's await on the window's thread must not wait for it.
+            WindowSynchronizationContext.Install()
+        End Sub
+
         Private Sub MyApplication_NetworkAvailabilityChanged(sender As Object, e As Devices.NetworkAvailableEventArgs) Handles Me.NetworkAvailabilityChanged
 
         End Sub
