@@ -143,6 +143,8 @@ Partial Public Class DesktopTests
         Dim numbers = DirectCast(Desktop.Field("numbers"), numbers)
         Desktop.Act(numbers, Sub() numbers.btAdd.PerformClick())
         Desktop.Type("Inserisci il nuovo numero", "3339998887")
+        ' The window's thread may run the next clicks before the input box returns: the number is kept first.
+        Assert.True(Desktop.Until(Function() numbers.NumberAdded.Contains("3339998887")))
         Desktop.UI(builder, Sub()
                                 Desktop.Field("cognome").Text = "Neri Bianchi"
                                 DirectCast(Desktop.Field("offerta"), ComboBox).SelectedIndex = 2
