@@ -15,8 +15,15 @@ Partial Public Class DesktopTests
         Return Desktop.Until(Function() Vars.frmContact IsNot Nothing AndAlso Vars.frmContact.CmainBuilder1.ContactID = contactid AndAlso Vars.pht IsNot Nothing AndAlso Vars.pht.Visible)
     End Function
 
+    ''' <summary>
+    ''' Read on the window's thread, so that SetStatus has also set the buttons.
+    ''' </summary>
     Private Shared Function StatusIs(status As UserBase.Status, label As String) As Boolean
-        Return Desktop.Until(Function() Vars.Status = status AndAlso Vars.mainform.ToolStripLabel1.Text.StartsWith(label))
+        Return Desktop.Until(Function()
+                                 Dim shown = False
+                                 Desktop.UI(Vars.mainform, Sub() shown = Vars.Status = status AndAlso Vars.mainform.ToolStripLabel1.Text.StartsWith(label))
+                                 Return shown
+                             End Function)
     End Function
 
     <Fact>
