@@ -365,7 +365,7 @@ Public Class frmUsers
 
         ElseIf e.ListChangedType = ListChangedType.ItemAdded AndAlso Not currentorderCol Is Nothing Then
             Me.DataGridView1.Sort(currentorderCol, direction)
-        ElseIf e.ListChangedType = ListChangedType.ItemChanged AndAlso e.PropertyDescriptor.DisplayName = "stato" AndAlso Not DataGridView1.DataSource Is Nothing AndAlso tmplist.Item(e.NewIndex).stato = UserBase.Status.LOGGED_OUT AndAlso tmplist.Contains(tmplist.Item(e.NewIndex)) Then
+        ElseIf e.ListChangedType = ListChangedType.ItemChanged AndAlso e.PropertyDescriptor.DisplayName = "stato" AndAlso Not DataGridView1.DataSource Is Nothing AndAlso tmplist.Item(e.NewIndex).stato = UserBase.Status.LOGGED_OUT Then
             tmplist.Remove(tmplist.Item(e.NewIndex))
 
         End If
