@@ -81,6 +81,8 @@ Public Class AcdInterfaceTests
                                             line = reader.ReadLine()
                                         Loop
                                     Catch ex As IOException
+                                    Catch ex As ObjectDisposedException
+                                        ' Dispose closed the wire while ReadLine waited.
                                     End Try
                                 End Sub) With {.IsBackground = True}
             t.Start()
