@@ -58,6 +58,10 @@ Public Class BusinessHoursTests
     Public Sub NextBusinessDaySkipsAClosedDayToItsFirstSlot()
         Dim bh As New businesshour(Schedule())
         Assert.Equal(Utc(9, 9), bh.NextBusinessDay(Utc(7, 11), "UTC"))
+        ' Saturday has no slots, so IsOpen leaves its midnight unrestricted.
+        Assert.Equal(Utc(12, 0), bh.NextBusinessDay(Utc(11, 11), "UTC"))
+        ' 09:00 in New York is 14:00 UTC.
+        Assert.Equal(Utc(9, 14), bh.NextBusinessDay(Utc(7, 11), "America/New_York"))
     End Sub
 
     <Fact>

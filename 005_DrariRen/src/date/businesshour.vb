@@ -462,7 +462,9 @@ Public Class businesshour
 
     Public ReadOnly Property NextBusinessDay(day As DateTime, timezone As String) As DateTime
         Get
-            Dim _day = day
+            ' The days are counted in the zone's own calendar, and each candidate is handed on as
+            ' the UTC instant of its local time.
+            Dim _day = globalization.timezone.ConvertTime(day, timezone)
             ' The loop ends only when IsOpen accepts a candidate time.
             Do
                 ' The search starts at midnight of the following day, so the given day itself is
@@ -471,9 +473,11 @@ Public Class businesshour
                 Dim dd As DayOfWeekSlot = (From el As DayOfWeekSlot In Me.DayOfWeekSlotCollection
                                      Where el.TimeSlotCollection.Count > 0 AndAlso el.Day = _day.DayOfWeek + 1
                                      Select el)(0)
-                _day = _day.Add(dd.Min)
-                If IsOpen(_day, timezone) Then
-                    Return _day
+                ' A day without slots adds no time: its midnight is the candidate.
+                If dd IsNot Nothing Then _day = _day.Add(dd.Min)
+                Dim candidate = TimeZoneInfo.ConvertTimeToUtc(DateTime.SpecifyKind(_day, DateTimeKind.Unspecified), TimeZoneInfo.FindSystemTimeZoneById(timezone))
+                If IsOpen(candidate, timezone) Then
+                    Return candidate
                 End If
             Loop
         End Get
