@@ -464,7 +464,8 @@ Public Class businesshour
         Get
             ' The days are counted in the zone's own calendar, and each candidate is handed on as
             ' the UTC instant of its local time.
-            Dim _day = globalization.timezone.ConvertTime(day, timezone)
+            Dim zone = TimeZoneInfo.FindSystemTimeZoneById(timezone)
+            Dim _day = TimeZoneInfo.ConvertTime(day, zone)
             ' The loop ends only when IsOpen accepts a candidate time.
             Do
                 ' The search starts at midnight of the following day, so the given day itself is
@@ -475,7 +476,7 @@ Public Class businesshour
                                      Select el)(0)
                 ' A day without slots adds no time: its midnight is the candidate.
                 If dd IsNot Nothing Then _day = _day.Add(dd.Min)
-                Dim candidate = TimeZoneInfo.ConvertTimeToUtc(DateTime.SpecifyKind(_day, DateTimeKind.Unspecified), TimeZoneInfo.FindSystemTimeZoneById(timezone))
+                Dim candidate = TimeZoneInfo.ConvertTimeToUtc(DateTime.SpecifyKind(_day, DateTimeKind.Unspecified), zone)
                 If IsOpen(candidate, timezone) Then
                     Return candidate
                 End If
