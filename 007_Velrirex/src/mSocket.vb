@@ -780,6 +780,9 @@ Module mSocket
         If Vars.frmContact Is Nothing Then Exit Sub
 
 
+        ' A closing that has already hidden the contact has had its status decided by contact_visible.
+        Dim decide As Boolean = Vars.frmContact.Visible
+
         'dispose contact
         RemoveHandler Vars.frmContact.FormClosed, AddressOf contact_closed
         RemoveHandler Vars.frmContact.VisibleChanged, AddressOf contact_visible
@@ -792,11 +795,11 @@ Module mSocket
         ' open.
         If Vars.pht IsNot Nothing Then Vars.pht.Close()
 
-        If checkReservedStatus() Then Exit Sub
-        If Vars.Status = objects.UserBase.Status.ready_manual OrElse Not Vars.oldStatusIsAuto Then
+        If decide AndAlso checkReservedStatus() Then Exit Sub
+        If decide AndAlso (Vars.Status = objects.UserBase.Status.ready_manual OrElse Not Vars.oldStatusIsAuto) Then
             setnotready(Comet.Mode.notready_email)
             Vars.mainform.CrossSetStatus(objects.UserBase.Status.notready_email)
-        ElseIf Vars.Status = objects.UserBase.Status.wrapup_manual AndAlso Vars.oldStatusIsAuto Then
+        ElseIf decide AndAlso Vars.Status = objects.UserBase.Status.wrapup_manual AndAlso Vars.oldStatusIsAuto Then
             setready(Comet.Mode.ready_auto)
             Vars.mainform.CrossSetStatus(objects.UserBase.Status.ready_auto)
         End If

@@ -177,16 +177,17 @@ Partial Public Class DesktopTests
         Assert.Equal("2", saved.<offerta>.Value)
         Assert.Contains("3339998887", saved.<numbers>.<number>.Select(Function(n) n.Value))
         Assert.Equal({"Preferisce essere chiamata alle 9"}, saved.Elements("notes").Select(Function(n) n.<note>.Value))
-        ' The recalls list is reloaded with it. Closing the contact takes the reserved pause; the desktop then puts
-        ' the agent, who was ready before the call, back to ready.
+        ' The recalls list is reloaded with it. Closing the contact takes the reserved pause, and it stands.
         Assert.True(Desktop.Until(Function() Vars.Frecalls.DataGridView2.Rows.Cast(Of DataGridViewRow).Any(Function(r) CStr(r.Cells("idcontatto").Value) = "1001")))
-        Assert.True(Desktop.Until(Function() Desktop.Sent("202").Skip(before).Contains("ready")))
+        Assert.True(StatusIs(UserBase.Status.notready_pause, "Pausa"))
+        Assert.DoesNotContain("ready", Desktop.Sent("202").Skip(before))
         Assert.Equal(4, CInt(CallCentre.Host.Frames("202").Skip(before).First(Function(f) f.data.event = "notready" AndAlso CInt(f.data.attach("mode")) <> 5).data.attach("mode")))
         Assert.Equal(UserBase.Status.NONE, Vars.reservedStatus)
     End Sub
 
     <Fact>
     Public Sub B5_AKoKeepsItsObjectionAndClosingUnsavedUnlocksTheContact()
+        Press(app.main.btReady)
         Assert.True(Opened("1002"))
         Dim builder = Vars.frmContact.CmainBuilder1
         ' An outcome is saved after the call: this one is busy.
