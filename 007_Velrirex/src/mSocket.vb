@@ -795,13 +795,15 @@ Module mSocket
         ' open.
         If Vars.pht IsNot Nothing Then Vars.pht.Close()
 
-        If decide AndAlso checkReservedStatus() Then Exit Sub
-        If decide AndAlso (Vars.Status = objects.UserBase.Status.ready_manual OrElse Not Vars.oldStatusIsAuto) Then
-            setnotready(Comet.Mode.notready_email)
-            Vars.mainform.CrossSetStatus(objects.UserBase.Status.notready_email)
-        ElseIf decide AndAlso Vars.Status = objects.UserBase.Status.wrapup_manual AndAlso Vars.oldStatusIsAuto Then
-            setready(Comet.Mode.ready_auto)
-            Vars.mainform.CrossSetStatus(objects.UserBase.Status.ready_auto)
+        If decide Then
+            If checkReservedStatus() Then Exit Sub
+            If Vars.Status = objects.UserBase.Status.ready_manual OrElse Not Vars.oldStatusIsAuto Then
+                setnotready(Comet.Mode.notready_email)
+                Vars.mainform.CrossSetStatus(objects.UserBase.Status.notready_email)
+            ElseIf Vars.Status = objects.UserBase.Status.wrapup_manual AndAlso Vars.oldStatusIsAuto Then
+                setready(Comet.Mode.ready_auto)
+                Vars.mainform.CrossSetStatus(objects.UserBase.Status.ready_auto)
+            End If
         End If
 
         Vars.mainform.reloadLastCalls()
