@@ -5,8 +5,8 @@ Imports System.Security.Cryptography
 
 Public Class Form1
     #Region "Control Movement"
-    Public Declare Function ReleaseCapture Lib "user32" () As Long
-    Public Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hWnd As Long, ByVal wMsg As Long, ByVal wParam As Long, ByVal lParam As Long) As Long
+    Public Declare Function ReleaseCapture Lib "user32" () As Boolean
+    Public Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hWnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
     Private Sub titleBar_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles titleBar.MouseDown
         ReleaseCapture()
         ' &HA1 is WM_NCLBUTTONDOWN and 2 is HTCAPTION, so Windows treats the press as one on a
@@ -16,9 +16,9 @@ Public Class Form1
     End Sub
     
     ''' <summary>
-    ''' The labels, logo and exit image start the same window drag.
+    ''' The labels and logo start the same window drag. The exit image does not, so its Click closes the window.
     ''' </summary>
-    Private Sub control_MouseDown(sender As Object, e As MouseEventArgs) Handles buttonExit.MouseDown, picLogo.MouseDown, Label2.MouseDown, Label1.MouseDown
+    Private Sub control_MouseDown(sender As Object, e As MouseEventArgs) Handles picLogo.MouseDown, Label2.MouseDown, Label1.MouseDown
         ReleaseCapture()
         SendMessage(Me.Handle, &HA1, 2, 0)
     End Sub

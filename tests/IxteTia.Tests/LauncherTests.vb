@@ -14,6 +14,8 @@ Public Class LauncherTests
         form.Show()
         Assert.Equal("Launcher v1.0.0.0", form.Controls("Label2").Text)
         Dim exitImage = DirectCast(form.Controls("buttonExit"), PictureBox)
+        ' The press on the exit image starts no window drag, which would take the release its Click needs.
+        GetType(PictureBox).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(exitImage, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
         GetType(PictureBox).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(exitImage, {EventArgs.Empty})
         Assert.True(form.IsDisposed)
     End Sub
