@@ -21,15 +21,13 @@ Public Class MySql
         End Get
         Set(ByVal value As String)
             cstring = value
-            ' The setter writes through to cn, so cn must exist. After Close or a failed MySql
-            ' Open sets cn to Nothing, this throws.
-            cn.ConnectionString = value
+            ' After Close or a failed Open, cn is Nothing and the next Open builds it from cstring.
+            If cn IsNot Nothing Then cn.ConnectionString = value
         End Set
     End Property
 
     Sub New(Optional ByVal conn_string As String = Nothing)
-        ' cn must be created before the connection string is assigned, because the property
-        ' setter writes to cn.
+        ' cn is created first, so the connection string assigned below reaches it.
         cn = New MySqlConnection
         ' Numbering starts at 1 and is used only in DoqueryXML log lines.
         querynum = 1
@@ -380,7 +378,7 @@ Public Class SQL
         End Get
         Set(ByVal value As String)
             cstring = value
-            cn.ConnectionString = value
+            If cn IsNot Nothing Then cn.ConnectionString = value
         End Set
     End Property
 
@@ -615,8 +613,8 @@ Public Class SQL
 
     Public ReadOnly Property ConnectionState As ConnectionState Implements database.ConnectionState
         Get
-            ' This reads cn directly. Unlike the MySql class, there is no catch for cn being
-            ' Nothing after Close.
+            ' cn is Nothing after Close, and that is reported as Closed.
+            If cn Is Nothing Then Return ConnectionState.Closed
             Return cn.State
         End Get
     End Property

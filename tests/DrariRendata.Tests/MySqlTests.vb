@@ -50,6 +50,7 @@ Public Class MySqlTests
             Assert.Equal(0, db.InsertUpdate(Nothing))
             Assert.True(db.Close())
             Assert.False(db.Close())
+            db.connectionstring = Cs
             Assert.True(db.Open())
             Assert.Equal(ConnectionState.Open, db.ConnectionState)
         End Using

@@ -52,7 +52,9 @@ Public Class SqlTests
             Assert.Null(db.DoqueryXML("SELECT nonsense FROM"))
             Assert.Equal(0, db.InsertUpdate(Nothing))
             Assert.True(db.Close())
+            Assert.Equal(ConnectionState.Closed, db.ConnectionState)
             Assert.False(db.Close())
+            db.connectionstring = Cs
             Assert.True(db.Open())
             Assert.Equal(ConnectionState.Open, db.ConnectionState)
             db.Close()
