@@ -81,6 +81,67 @@ Public Class SocketsTests
     End Sub
 
     <Fact>
+    Public Sub ACharacterSplitOverTwoReadsArrivesWhole()
+        Dim listener = Listen()
+        Dim client = NewClient(CType(listener.LocalEndpoint, IPEndPoint).Port)
+        Dim frames As New Concurrent.BlockingCollection(Of String)
+        AddHandler client.EvDataRecieved, Sub(s, d) frames.Add(d)
+        Dim socket = client.Connect()
+        Dim server = listener.AcceptTcpClient().GetStream()
+        client.Receive(socket)
+        Dim bytes = Encoding.UTF8.GetBytes("caffè" & vbCrLf)
+        server.Write(bytes, 0, 5)
+        Thread.Sleep(300)
+        server.Write(bytes, 5, bytes.Length - 5)
+        Dim frame As String = Nothing
+        Assert.True(frames.TryTake(frame, 5000))
+        Assert.Equal("caffè", frame)
+        client.Dispose()
+        listener.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub RetriesResumeAfterDisconnectWithoutReconnectIsLifted()
+        Dim listener = Listen()
+        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
+        listener.Stop()
+        Dim failed As New AutoResetEvent(False)
+        Dim client As New AsyncClient With {.IpAddress = "127.0.0.1", .Port = port, .keepalive = 0, .PollingTimerAfterNoConnection = 200}
+        AddHandler client.EvConnectCallbackError, Sub(e, s) failed.Set()
+        client.Connect()
+        Assert.True(failed.WaitOne(5000))
+        ' The pending retry finds reconnecting turned off.
+        client.Disconnect(True)
+        Thread.Sleep(500)
+        client.Disconnect(False)
+        client.Connect()
+        Assert.True(failed.WaitOne(5000))
+        listener = New TcpListener(IPAddress.Loopback, port)
+        listener.Start()
+        Assert.True(listener.AcceptTcpClientAsync().Wait(5000))
+        client.Dispose()
+        listener.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub ADisposedClientRetriesNoMore()
+        Dim listener = Listen()
+        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
+        listener.Stop()
+        Dim failed As New ManualResetEvent(False)
+        Dim client As New AsyncClient With {.IpAddress = "127.0.0.1", .Port = port, .keepalive = 0, .PollingTimerAfterNoConnection = 300}
+        AddHandler client.EvConnectCallbackError, Sub(e, s) failed.Set()
+        client.Connect()
+        Assert.True(failed.WaitOne(5000))
+        client.Dispose()
+        listener = New TcpListener(IPAddress.Loopback, port)
+        listener.Start()
+        Thread.Sleep(1000)
+        Assert.False(listener.Pending())
+        listener.Stop()
+    End Sub
+
+    <Fact>
     Public Sub SyncClientSendsARequestAndReturnsTheReply()
         Dim listener = Listen()
         Dim serverTask = Task.Run(Sub()
@@ -93,6 +154,36 @@ Public Class SocketsTests
         Assert.Equal("re:ping?", client.Send("ping?"))
         Assert.True(client.Close())
         serverTask.Wait(5000)
+        listener.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub SyncClientReturnsALongReplyWhole()
+        Dim listener = Listen()
+        Dim longReply = New String("è"c, 300)
+        Dim serverTask = Task.Run(Sub()
+                                      Dim s = listener.AcceptTcpClient().GetStream()
+                                      ReadUntil(s, "?")
+                                      Dim bytes = Encoding.UTF8.GetBytes(longReply)
+                                      s.Write(bytes, 0, bytes.Length)
+                                  End Sub)
+        Dim client As New SyncClient
+        Assert.True(client.Connect("127.0.0.1", CType(listener.LocalEndpoint, IPEndPoint).Port.ToString()))
+        Assert.Equal(longReply, client.Send("long?"))
+        Assert.True(client.Close())
+        serverTask.Wait(5000)
+        listener.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub SyncClientClosedBeforeAnySendEndsItsConnection()
+        Dim listener = Listen()
+        Dim client As New SyncClient
+        Assert.True(client.Connect("127.0.0.1", CType(listener.LocalEndpoint, IPEndPoint).Port.ToString()))
+        Dim server = listener.AcceptTcpClient().GetStream()
+        Assert.True(client.Close())
+        server.ReadTimeout = 5000
+        Assert.Equal(0, server.Read(New Byte(0) {}, 0, 1))
         listener.Stop()
     End Sub
 

@@ -150,9 +150,10 @@ Public Class AsyncClient
     End Sub
 
     Private Sub mTimer_Elapsed(sender As Object, e As ElapsedEventArgs) Handles mTimer.Elapsed
-        If pDoNotTriggerReconnect Then Exit Sub
-        ' Cleared before Connect so that a failure inside it can schedule the next retry.
+        ' Cleared first, also when reconnecting is turned off, so that a later error (or a failure
+        ' inside Connect) can schedule the next retry.
         reconnectingInProgress = False
+        If pDoNotTriggerReconnect Then Exit Sub
         ConnectionTried += 1
         Connect()
     End Sub
@@ -266,8 +267,13 @@ Public Class AsyncClient
     End Sub
 
     Public Overrides Sub Dispose()
-        ' Disconnects before dropping the reference, and the base dispose runs last.
+        ' Stops retrying and releases both timers, disconnects and closes the socket before
+        ' dropping the reference, and the base dispose runs last.
+        pDoNotTriggerReconnect = True
+        mTimer.Dispose()
+        KeepAliveTimer.Dispose()
         If Client IsNot Nothing AndAlso Client.Connected Then Client.Disconnect(False)
+        If Client IsNot Nothing Then Client.Close()
         MainSocket = Nothing
         MyBase.Dispose()
     End Sub

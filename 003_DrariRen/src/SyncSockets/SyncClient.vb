@@ -84,19 +84,27 @@ Namespace SyncSockets
             stream = client.GetStream()
             stream.Write(buffer, 0, buffer.Length)
 
-            ' VB sizes arrays by upper bound, so this holds 257 bytes. A single Read returns only
-            ' what has arrived, so a longer reply is cut off, and a UTF-8 character split at the
-            ' end may not decode. If the server has closed, Read returns 0 and the reply is empty.
+            ' VB sizes arrays by upper bound, so this holds 257 bytes. Reads go on while more of the
+            ' reply has arrived, and the whole reply is decoded at once, so a UTF-8 character split
+            ' between reads stays whole. If the server has closed, Read returns 0 and the reply is
+            ' empty.
             buffer = New [Byte](256) {}
+            Dim received As New IO.MemoryStream
             Dim bytesread As Int32 = stream.Read(buffer, 0, buffer.Length)
-            Dim reply As String = Encoding.UTF8.GetString(buffer, 0, bytesread)
+            received.Write(buffer, 0, bytesread)
+            Do While bytesread > 0 AndAlso stream.DataAvailable
+                bytesread = stream.Read(buffer, 0, buffer.Length)
+                received.Write(buffer, 0, bytesread)
+            Loop
+            Dim reply As String = Encoding.UTF8.GetString(received.ToArray())
             Me.BuildLog(logs.Level.debug, "Received " + reply, Me.defaultLogFileName)
             Return reply
         End Function
 
         Public Function Close() As Boolean
             Try
-                stream.Close()
+                ' stream is Nothing until the first Send.
+                If stream IsNot Nothing Then stream.Close()
                 client.Close()
                 Return True
             Catch ex As Exception
