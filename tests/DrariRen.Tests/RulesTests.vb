@@ -25,6 +25,9 @@ Public Class RulesTests
         cp.Remove("2")
         Assert.Equal("144", cp("3").pattern)
         Assert.True(cp.can("8991234"))
+        ' An id that is not there removes nothing.
+        cp.Remove("9")
+        Assert.Equal("0039", cp("1").pattern)
         cp.Add(New call_pattern With {.ID = "4", .pattern = ""})
         Assert.False(cp.can("0612345"))
     End Sub

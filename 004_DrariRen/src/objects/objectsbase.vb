@@ -38,6 +38,8 @@ Public MustInherit Class objectsbase
     ''' </summary>
     ''' <param name="key">item id</param>
     Public Sub Remove(key As String)
+        ' An id that is not in the collection removes nothing.
+        If Not dictionary.ContainsKey(key) Then Exit Sub
         Dim index As Integer = CInt(dictionary(key))
         Collection.RemoveAt(index)
         dictionary.Remove(key)
