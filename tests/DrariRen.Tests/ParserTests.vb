@@ -47,6 +47,11 @@ Public Class ParserTests
     End Sub
 
     <Fact>
+    Public Sub ParseObjectsRaisesTextThatCannotBeConverted()
+        Assert.Throws(Of InvalidCastException)(Function() New parser().ParseObjects(<row><port>abc</port></row>, New station))
+    End Sub
+
+    <Fact>
     Public Sub ParseconfigSetsSharedSettingsAndCountsMissingOrUnknownOnes()
         Dim doc As New XmlDocument
         doc.LoadXml("<DocumentElement>" &
@@ -60,6 +65,9 @@ Public Class ParserTests
         Assert.Equal("127.0.0.1", config.ami.host)
         Assert.Equal(5038, config.ami.port)
         Assert.True(config.ami.secure)
+        ' A value that cannot be converted counts as not set.
+        doc.SelectSingleNode("//parameter[name='port']/value").InnerText = "abc"
+        Assert.Equal(3, New parser().parseconfig(doc, New config()))
         Assert.Equal(999, New parser().parseconfig(doc, Nothing))
     End Sub
 End Class

@@ -16,8 +16,7 @@ Public Class parser
         Dim props As PropertyInfo()
         Dim objType As Type = OBJtOfILL.GetType
         props = objType.GetProperties
-        ' Any exception outside the DateTime branch ends the whole loop. Later properties stay
-        ' unset, and the partly filled object is still returned.
+        ' Any exception outside the DateTime branch ends the whole loop and reaches the caller.
         Try
             For Each prop In props
                 ' Enum properties report their underlying TypeCode, so they land in the integer
@@ -98,7 +97,7 @@ Public Class parser
                 If prop.CanWrite = True AndAlso x IsNot Nothing Then prop.SetValue(OBJtOfILL, x)
             Next
         Catch ex As Exception
-
+            Throw
         End Try
 
         Return OBJtOfILL
@@ -127,7 +126,7 @@ Public Class parser
                             Select Case prop.PropertyType.FullName
                                 Case "System.Enum", "System.Integer", "System.Int32"
                                     ' A missing value element or text CInt cannot convert throws
-                                    ' here. The failure is logged but not added to the count.
+                                    ' here. The failure is logged and added to the count.
                                     prop.SetValue(Nothing, CInt(nodes(0)("value").InnerText))
                                     BuildLog(Level.LOG_DUMP, Obj.Name & "." & prop.Name & " SET TO:" & nodes(0)("value").InnerText)
                                 Case "System.String"
@@ -164,8 +163,9 @@ Public Class parser
                             Throw New missingparameterexception(prop.Name, Obj.Name)
                         End If
                     Catch ex As Exception
-                        ' Per-property failures are logged and parsing continues with the next
-                        ' property.
+                        ' Per-property failures are logged and counted, and parsing continues with
+                        ' the next property.
+                        If Not TypeOf ex Is missingparameterexception AndAlso Not TypeOf ex Is UnknownTypeexception Then returnv += 1
                         BuildLog(Level.LOG_DUMP, ex)
                     End Try
 
