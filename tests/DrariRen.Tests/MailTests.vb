@@ -63,4 +63,24 @@ Public Class MailTests
             Assert.IsAssignableFrom(Of SmtpException)(m.send())
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AFailedAsyncSendCompletesWithItsError()
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Dim closedPort = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        listener.Stop()
+        Dim completed As New ManualResetEvent(False)
+        Dim failure As Exception = Nothing
+        Using m = NewMail("never async")
+            m.smtp.port = closedPort
+            AddHandler m.SendCompleted, Sub(s, e)
+                                            failure = DirectCast(e, mail.SendCompletedEventArgs).exception
+                                            completed.Set()
+                                        End Sub
+            Assert.Null(m.sendAsync("43"))
+            Assert.True(completed.WaitOne(10000))
+        End Using
+        Assert.IsAssignableFrom(Of SmtpException)(failure)
+    End Sub
 End Class

@@ -328,11 +328,9 @@ Public Class mail
     End Function
 
     Private Sub lsmtpClient_SendCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles smtp.sendcompleted
-        ' Only sends that finished without an error raise SendCompleted, so the exception in the
-        ' arguments is always Nothing here. CStr turns the user state back into the id.
-        If e.Error Is Nothing Then
-            RaiseEvent SendCompleted(Me, New SendCompletedEventArgs(CStr(e.UserState), e.Error))
-        End If
+        ' Every send raises SendCompleted, a failed one with its error in the arguments' exception.
+        ' CStr turns the user state back into the id.
+        RaiseEvent SendCompleted(Me, New SendCompletedEventArgs(CStr(e.UserState), e.Error))
 
     End Sub
 
