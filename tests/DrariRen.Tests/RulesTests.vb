@@ -25,8 +25,9 @@ Public Class RulesTests
         cp.Remove("2")
         Assert.Equal("144", cp("3").pattern)
         Assert.True(cp.can("8991234"))
-        ' An id that is not there removes nothing.
+        ' An id that is not there removes and replaces nothing.
         cp.Remove("9")
+        cp("9") = New call_pattern With {.ID = "9", .pattern = "555"}
         Assert.Equal("0039", cp("1").pattern)
         cp.Add(New call_pattern With {.ID = "4", .pattern = ""})
         Assert.False(cp.can("0612345"))

@@ -29,7 +29,8 @@ Public MustInherit Class objectsbase
         End Get
         Set(value As Object)
             ' Only the object is replaced. Its index stays filed under key, whatever the new
-            ' object's id.
+            ' object's id. An id that is not in the collection sets nothing.
+            If Not dictionary.ContainsKey(key) Then Exit Property
             Collection(dictionary(key)) = value
         End Set
     End Property
