@@ -17,6 +17,8 @@ Friend Class StateObject
     Private disposed As Boolean
     ' Received data string.
     Public sb As New StringBuilder
+    ' Decodes the received bytes, keeping a UTF-8 character split between two reads whole.
+    Public decoder As Decoder = Encoding.UTF8.GetDecoder()
     Private NDispose As Boolean
 
     'Implement IDisposable.

@@ -16,8 +16,6 @@ Namespace AsyncSockets
         Private lLogLevel As Level = Level.INFO
         Friend allDone As New ManualResetEvent(False)
         Friend mloopsocket As Socket
-        ' One UTF-8 decoder per receive, so a character split between two reads decodes whole.
-        Private decoders As New Runtime.CompilerServices.ConditionalWeakTable(Of StateObject, Decoder)
 
         Private _eosend As Boolean
         Public Property eosend As Boolean
@@ -89,9 +87,8 @@ Namespace AsyncSockets
                     Exit Sub
                 End If
                 If readCount > 0 Then
-                    Dim decoder As Decoder = decoders.GetValue(stateObj, Function(state) Encoding.UTF8.GetDecoder())
-                    Dim chars(decoder.GetCharCount(stateObj.buffer, 0, readCount) - 1) As Char
-                    stateObj.sb.Append(chars, 0, decoder.GetChars(stateObj.buffer, 0, readCount, chars, 0))
+                    Dim chars(stateObj.decoder.GetCharCount(stateObj.buffer, 0, readCount) - 1) As Char
+                    stateObj.sb.Append(chars, 0, stateObj.decoder.GetChars(stateObj.buffer, 0, readCount, chars, 0))
                     If stateObj.sb.Length > 0 Then
                         Dim handlingdata As String = stateObj.sb.ToString()
                         handlingdata = Replace(handlingdata, "{KEEPALIVE}", "")
