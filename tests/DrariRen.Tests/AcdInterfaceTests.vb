@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Net.Sockets
+Imports System.Reflection
 Imports System.Threading
 Imports DrariRen.ACD
 Imports DrariRen.objects
@@ -191,6 +192,21 @@ Public Class AcdInterfaceTests
             server.Seen("Event: Hangup", "Channel: " & trunkChannel, "Cause: 16")
             server.Seen("Event: Hangup", "Channel: " & zombieChannel, "Cause: 16")
         End Using
+    End Sub
+
+    ''' <summary>Hands the interface one server event, as its connection does.</summary>
+    Private Sub Raise(handler As String, e As DrariRen.Ami.Manager.Event.ManagerEvent)
+        GetType([interface]).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(acd, {Nothing, e})
+    End Sub
+
+    <Fact>
+    Public Sub EventsOfLinesNotHereAndOfOtherTechnologiesAreLeftAlone()
+        ' A zombie and a trunk that no line of this server stands for, bridged or sent to a meetme.
+        Raise("connection_BridgeEvent", New DrariRen.Ami.Manager.Event.BridgeEvent With {.Channel1 = "Local/z9@zombies-00000001;1", .Channel2 = "SIP/101-00000002"})
+        Raise("connection_BridgeEvent", New DrariRen.Ami.Manager.Event.BridgeEvent With {.Channel1 = "DAHDI/2-00000003", .Channel2 = "SIP/101-00000002"})
+        Raise("connection_MeetMeJoin", New DrariRen.Ami.Manager.Event.MeetmeJoinEvent With {.Channel = "DAHDI/2-00000003", .Meetme = "101"})
+        Assert.Equal(ChannelType.NONE, acd.getchanneltype("IAX2/peer-00000004"))
+        Assert.Empty(got)
     End Sub
 
     <Fact>

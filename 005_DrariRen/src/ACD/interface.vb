@@ -452,9 +452,10 @@ Public Class [interface]
     End Function
 
     Function getchanneltype(channel As String) As ChannelType
-        ' Enum.Parse is case-sensitive here. A prefix that is not an AsteriskChannelType name, or
-        ' a channel with no "/", throws ArgumentException.
-        Dim type = CType([Enum].Parse(GetType(AsteriskChannelType), Mid(channel, 1, InStr(channel, "/") - 1)), AsteriskChannelType)
+        ' Enum.TryParse is case-sensitive here. A prefix that is not an AsteriskChannelType name
+        ' gives NONE; a channel with no "/" throws ArgumentException.
+        Dim type As AsteriskChannelType
+        [Enum].TryParse(Mid(channel, 1, InStr(channel, "/") - 1), type)
         'SIP/12345-000002a0
         Select Case type
             Case AsteriskChannelType.Local
@@ -625,7 +626,7 @@ Public Class [interface]
         If type = ChannelType.Local AndAlso type2 = ChannelType.Station Then
 
             Dim zombie = DelegateGetZombie(getchannelnr(StationID))
-            If zombie.EventHandler Is Nothing = False Then
+            If Not zombie Is Nothing AndAlso zombie.EventHandler Is Nothing = False Then
 
                 zombie.EventHandler.Invoke(Me, New events.Station_Zombie_BridgeEvent(CStr(interfaceid), e.Channel1, e.CallerId1, e.Channel2, e.CallerId2))
 
@@ -635,7 +636,7 @@ Public Class [interface]
 
             Dim trunk As trunk = DelegateGetTrunkByChannelId(interfaceid, StationID)
 
-            If trunk.EventHandler Is Nothing = False Then
+            If Not trunk Is Nothing AndAlso trunk.EventHandler Is Nothing = False Then
 
                 trunk.EventHandler.Invoke(Me, New events.Trunk_Station_BridgeEvent(CStr(interfaceid), e.Channel1, trunk.id, e.Channel2, e.CallerId2))
             End If
@@ -753,7 +754,7 @@ Public Class [interface]
             End If
         ElseIf type = ACD.ChannelType.Trunk Then
             Dim trunk As trunk = DelegateGetTrunkByChannelId(interfaceid, e.Channel)
-            If trunk.EventHandler Is Nothing = False Then
+            If Not trunk Is Nothing AndAlso trunk.EventHandler Is Nothing = False Then
                 trunk.EventHandler.Invoke(Me, New events.MeetMeEvent(CStr(interfaceid), trunk.id, type, e.Meetme, e.UniqueId))
 
             End If
