@@ -122,6 +122,7 @@ Public Class BillingTests
         pl.add(New Calls.Item With {.idlistino = "L1", .provider_name = "P1", .path = "3906", .price = 0.08, .cost = 0.03})
         pl.add(New Calls.Item With {.idlistino = "L1", .provider_name = "P1", .path = "39", .price = 9, .cost = 9})
         pl.add(New Calls.Item With {.idlistino = "L2", .provider_name = "P2", .path = "3906", .price = 0.07, .cost = 0.02})
+        pl.add(New Calls.Item With {.idlistino = "L1", .provider_name = "P1", .path = "1", .price = 0.02, .cost = 0.01})
         Return pl
     End Function
 
@@ -134,6 +135,10 @@ Public Class BillingTests
         Assert.Equal("3906", pl.getratecomplete("00390612345", "L1").path)
         Assert.Equal(0.15, pl.getcost("+393471234567", "P1"))
         Assert.Equal(0.05, pl.getcost("0039021234", "P1"))
+        ' A one-digit country code.
+        Assert.Equal(0.02, pl.getrate("0012125551234", "L1"))
+        Assert.Equal("1", pl.getratecomplete("+12125551234", "L1").path)
+        Assert.Equal(0.01, pl.getcost("12125551234", "P1"))
     End Sub
 
     <Fact>

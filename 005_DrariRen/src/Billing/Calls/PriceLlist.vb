@@ -35,8 +35,8 @@ Public Class PriceLlist
             num = Mid(num, 2)
         End If
         If Not Pricelist.ContainsKey(idlistino) Then Throw New PricelistNotFoundException(idlistino, Mid(num, 1, 2))
-        ' Only paths that share the first two digits are searched.
-        Dim candidates = (From el In Pricelist.Item(idlistino) Where el.Key.StartsWith(Mid(num, 1, 2)) Select el.Value).ToList
+        ' Only paths that share the first two digits, or are the first digit alone, are searched.
+        Dim candidates = (From el In Pricelist.Item(idlistino) Where el.Key.StartsWith(Mid(num, 1, 2)) OrElse el.Key = Mid(num, 1, 1) Select el.Value).ToList
         If candidates.Count = 0 Then Throw New RateNotFoundException(idlistino, num)
         Dim longest As Integer = 0
 
@@ -68,7 +68,7 @@ Public Class PriceLlist
             num = Mid(num, 2)
         End If
         If Not Pricelist.ContainsKey(idlistino) Then Throw New PricelistNotFoundException(idlistino, Mid(num, 1, 2))
-        Dim candidates = Pricelist.Item(idlistino).Where(Function(el) el.Key.StartsWith(Mid(num, 1, 2))).Select(Function(el) el.Value).ToList
+        Dim candidates = Pricelist.Item(idlistino).Where(Function(el) el.Key.StartsWith(Mid(num, 1, 2)) OrElse el.Key = Mid(num, 1, 1)).Select(Function(el) el.Value).ToList
         If candidates.Count = 0 Then Throw New RateNotFoundException(idlistino, num)
         Try
 
@@ -110,7 +110,7 @@ Public Class PriceLlist
         ElseIf num.StartsWith("+") Then
             num = Mid(num, 2)
         End If
-        Dim candidates = (From el In ProviderList.Item(provider) Where el.Key.StartsWith(Mid(num, 1, 2)) Select el.Value).ToList
+        Dim candidates = (From el In ProviderList.Item(provider) Where el.Key.StartsWith(Mid(num, 1, 2)) OrElse el.Key = Mid(num, 1, 1) Select el.Value).ToList
 
         If candidates.Count = 0 Then Throw New RateNotFoundException(provider, num)
         Dim longest As Integer = 0
