@@ -26,6 +26,10 @@ Public Class LinesTests
 
         Assert.True(p.SetMultiple("101", "SIP/101-0001", "555", "DAHDI/1-1", ChannelType.Trunk, line.status.CONNECTED, "1", "9", "7", line.owners.OM_MANUAL))
         Assert.Same(st, p.GetByChannelID("1", "SIP/101-0001"))
+        ' A new channel id takes the old one's place in the map.
+        Assert.True(p.SetMultiple("101", "SIP/101-0002", "555", "DAHDI/1-1", ChannelType.Trunk, line.status.CONNECTED, "1", "9", "7", line.owners.OM_MANUAL))
+        Assert.Null(p.GetByChannelID("1", "SIP/101-0001"))
+        Assert.Same(st, p.GetByChannelID("1", "SIP/101-0002"))
         Assert.Same(st, p.GetByNumber("101"))
         Dim changed = DirectCast(events.Last, lines.OnChangeEvent)
         Assert.Equal(line.status.CONNECTED, changed.state)
@@ -37,7 +41,7 @@ Public Class LinesTests
         Assert.Equal(station.appStatus.NONE, st.applicationStatus)
         Assert.Equal(1, st.attempts)
         Assert.Equal(line.status.FREE, st.state)
-        Assert.Null(p.GetByChannelID("1", "SIP/101-0001"))
+        Assert.Null(p.GetByChannelID("1", "SIP/101-0002"))
         Assert.Equal(0, p.channelDictx.Count)
         Assert.Equal(line.status.FREE, DirectCast(events.Last, lines.OnChangeEvent).state)
         Assert.False(p.reset("999"))

@@ -510,14 +510,17 @@ Public MustInherit Class lines
         Return True
     End Function
     ''' <summary>
-    ''' Only two changes touch the map. Going from Nothing to an id adds or overwrites the entry for
-    ''' the new key. Going from an id to Nothing removes the old key. A change between two ids, or
-    ''' from Nothing to Nothing, leaves the map as it is. Keys keep the case they arrive in.
+    ''' A new id adds or overwrites the entry for the new key, and an old id's key is removed. A
+    ''' change from Nothing to Nothing leaves the map as it is. Keys keep the case they arrive in.
     ''' </summary>
     Private Sub DelegateChannelIdChanging(ServerId As String, oldchannelId As String, newChannelId As String, channelNr As String)
         Dim key As String = ServerId + newChannelId
         Dim keyold As String = ServerId + oldchannelId
-        If oldchannelId Is Nothing AndAlso Not newChannelId Is Nothing Then
+        If Not newChannelId Is Nothing Then
+            If Not oldchannelId Is Nothing Then
+                Dim dummy As String
+                channelDictx.TryRemove(keyold, dummy)
+            End If
             If channelDictx.ContainsKey(key) Then
                 channelDictx(key) = channelNr
             Else
