@@ -67,6 +67,16 @@ Public Class UsersTests
     End Sub
 
     <Fact>
+    Public Sub AUserRemovedTwiceCanJoinAgain()
+        Dim a = Agent("u1", "7", "9", 1)
+        reg.Remove(a)
+        reg.Remove(a)
+        reg.bindable = New ComponentModel.BindingList(Of objects.User)
+        reg.Add(a)
+        Assert.Same(a, reg.bindable.Single)
+    End Sub
+
+    <Fact>
     Public Sub FollowerFlagsPickAgentsByCustomerCampaignAndGroup()
         Agent("u1", "7", "9", 1)
         Agent("u2", "7", "5", 2)

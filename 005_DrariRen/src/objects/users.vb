@@ -326,7 +326,8 @@ Public Class users
         End If
 
 
-        Collection.TryRemove(user.id, user)
+        Dim dummy As User = Nothing
+        Collection.TryRemove(user.id, dummy)
         station_campaign.Remove(user.station)
         user_customer.Remove(user.id)
 
