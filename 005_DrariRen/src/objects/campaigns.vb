@@ -85,8 +85,8 @@ Partial Public Class campaigns
     Public Property DelegateCampaignAdded As DlgCampaignAdded
 
     Public Sub Add(newone As campaign)
-        ' Callbacks are wired before insertion, so a campaign rejected as a duplicate still points
-        ' back to this collection.
+        ' Callbacks are wired before insertion and cleared again for a campaign rejected as a
+        ' duplicate or for a missing id.
         newone.DelegateIntChanged = AddressOf DelegateIntChanged
         newone.DelegateCampaignAdded = AddressOf CampaignAdded
 
@@ -95,6 +95,8 @@ Partial Public Class campaigns
         Try
             Collection.Add(newone.id, newone)
         Catch ex As Exception
+            newone.DelegateIntChanged = Nothing
+            newone.DelegateCampaignAdded = Nothing
             newone = Nothing
             hasError = True
         End Try
