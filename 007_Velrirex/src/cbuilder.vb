@@ -98,7 +98,7 @@ Public Class cbuilder
                         If Not font Is Nothing Then .Font = font
                         .Tag = "anagrafica"
                     End With
-                Case DrariRen.objects.datatemplates.field_base.type.list
+                Case DrariRen.objects.datatemplates.field_base.type.list, DrariRen.objects.datatemplates.field_base.type.dlist
                     ctrl = New ListBox With {.Name = f.field_name, .Width = 300, .Tag = "anagrafica"}
                     For Each item In f.enum_collection
                         ctrl.Items.Add(item.value)
