@@ -61,11 +61,11 @@ Public Class cmainBuilder
     End Sub
     ''' <summary>
     ''' Shows time t in cmbH and cmbM, rounding the minute to a five-minute slot. 9:41 becomes "09"
-    ''' and "40", and 9:43 becomes "09" and "45". Minutes 57 to 59 show "00" and the hour stays as
-    ''' it is.
+    ''' and "40", and 9:43 becomes "09" and "45". Minutes 57 to 59 show "00" of the next hour, so
+    ''' 9:58 becomes "10" and "00".
     ''' </summary>
     Private Sub setHM(t As Date)
-        cmbH.SelectedItem = t.Hour.ToString("00")
+        cmbH.SelectedItem = t.AddMinutes(3).Hour.ToString("00")
         ' Setting an item that is not in the list leaves no selection, so hours outside 08 to 21
         ' fall back to "08".
         If cmbH.SelectedItem = Nothing Then
@@ -206,7 +206,7 @@ Public Class cmainBuilder
     ''' of xcontact. Children are handled in document order.
     ''' </summary>
     Public Sub LoadContact(xcontact As XElement, selectednumber As String, template_id As String, _callresult As DrariRen.objects.line.CallResults, _xxismanual As Boolean)
-        ' reset must run first. It clears the numbers of the previous template and sets
+        ' reset must run first. It clears the fields and numbers of the previous template and sets
         ' current_template_id to 0, which the next lines overwrite.
         Me.reset()
         Me.IsManual = _xxismanual
@@ -384,7 +384,6 @@ Public Class cmainBuilder
         MainContactId = Nothing
         IsPersonalRecall = False
         current_list_id = 0
-        current_template_id = 0
         OldEdito = 0
         For Each t In TableLayoutPanel3.Controls
             If TypeOf (t) Is CheckBox Then
@@ -427,12 +426,14 @@ Public Class cmainBuilder
                     ch.Value = Now()
                     ch = Nothing
                 ElseIf TypeOf (tr) Is ComboBox Then
+                    ' A template combo goes back to its first entry, "Non impostato".
                     Dim ch As ComboBox = DirectCast(tr, ComboBox)
-                    ch.SelectedIndex = -1
+                    ch.SelectedIndex = 0
                     ch = Nothing
                 ElseIf TypeOf (tr) Is ListBox Then
+                    ' A template list keeps its entries and loses its selection.
                     Dim ch As ListBox = DirectCast(tr, ListBox)
-                    ch.Items.Clear()
+                    ch.ClearSelected()
                     ch = Nothing
                 ElseIf TypeOf (tr) Is TextBox Then
                     Dim ch As TextBox = DirectCast(tr, TextBox)
@@ -446,6 +447,7 @@ Public Class cmainBuilder
                 End If
             Next
         End If
+        current_template_id = 0
         Me.esito_richiamo.Checked = False
         Me.esito_10.Checked = False ' = "10"
         Me.esito_20.Checked = False ' = "304"
@@ -623,13 +625,16 @@ Public Class cmainBuilder
         ' Example with maxattempts 3: the same outcome as last time with attempts 1 sends attempts
         ' 2 and enabled 1, and with attempts 2 it sends 3 and enabled 0. maxattempts stays 0
         ' unless the chosen outcome set it, and then any attempts of 0 or more takes the second
-        ' branch. callresult <> Nothing means the call result is not 0.
+        ' branch; Non gestita and the recalls, which leave maxattempts at 0 to be called again,
+        ' keep the contact enabled there. callresult <> Nothing means the call result is not 0.
         If esito = OldEdito AndAlso callresult <> Nothing AndAlso Me.attempts + 1 < maxattempts Then
             mainstruct.Add(New XElement("attempts", Me.attempts + 1))
             mainstruct.Add(New XElement("enabled", "1"))
         ElseIf Me.attempts + 1 >= maxattempts Then
             mainstruct.Add(New XElement("attempts", Me.attempts + 1))
-            mainstruct.Add(New XElement("enabled", "0"))
+            If esito <> DrariRen.objects.contact_base.esiti.KO_Non_gestita AndAlso esito <> DrariRen.objects.contact_base.esiti.NeedRecallPersonal AndAlso esito <> DrariRen.objects.contact_base.esiti.NeedRecallCampaign Then
+                mainstruct.Add(New XElement("enabled", "0"))
+            End If
         Else
             mainstruct.Add(New XElement("attempts", "0"))
         End If
