@@ -867,26 +867,31 @@ Class main
 
     End Sub
     Private Sub getThread()
-        Dim client As New BarSvc.barClient()
-        client.Open()
-        Dim recallsx As XElement = client.GetRecalls(sessionid)
-        Dim parser As New objects.parser()
-        ' recallist is cleared and refilled on this worker thread, then handed to the UI thread
-        ' for binding.
-        Velrirex.recallist.Clear()
-        For Each xcall As XElement In recallsx...<recall>
-            recallist.Add(parser.ParseObjects(xcall, New objects.recall))
-        Next
-        Dim arg(0) As Object
-        arg(0) = Velrirex.recallist
-        Me.BeginInvoke(PtrdelegateLoadRecalls, arg)
-        client.Close()
-        client = Nothing
+        Try
+            Dim client As New BarSvc.barClient()
+            client.Open()
+            Dim recallsx As XElement = client.GetRecalls(sessionid)
+            Dim parser As New objects.parser()
+            ' A new list is filled on this worker thread, then handed to the UI thread, which
+            ' makes it recallist and binds it.
+            Dim recalls As New List(Of DrariRen.objects.recall)
+            For Each xcall As XElement In recallsx...<recall>
+                recalls.Add(parser.ParseObjects(xcall, New objects.recall))
+            Next
+            Dim arg(0) As Object
+            arg(0) = recalls
+            Me.BeginInvoke(PtrdelegateLoadRecalls, arg)
+            client.Close()
+            client = Nothing
+        Catch ex As Exception
+            ' The service is out of reach or failed: the list stays as it was.
+        End Try
 
     End Sub
     Private Delegate Sub delegateLoadRecalls(ByVal recalls As List(Of DrariRen.objects.recall))
     Private PtrdelegateLoadRecalls As New delegateLoadRecalls(AddressOf LoadRecalls)
     Private Sub LoadRecalls(ByVal recalls As List(Of DrariRen.objects.recall))
+        Velrirex.recallist = recalls
         Try
             If Not Frecalls Is Nothing Then
                 ' The grid shows a copy sorted by uts. The column names must match the recall
@@ -1013,7 +1018,8 @@ Class main
         Velrirex.lastcalls = calls
 
 
-        Flastcalls.DataGridView1.DataSource = Velrirex.lastcalls.OrderByDescending(Function(x) x.ts).ToList
+        ' The window may have been closed while the calls were fetched.
+        If Flastcalls IsNot Nothing Then Flastcalls.DataGridView1.DataSource = Velrirex.lastcalls.OrderByDescending(Function(x) x.ts).ToList
     End Sub
     Public Sub CrossShowMessage(ByVal message As Comet.AttachMessage)
         Dim arg(0) As Object
@@ -1078,7 +1084,8 @@ Class main
 
     Private Sub OnPingCompleted(sender As Object, e As PingCompletedEventArgs)
         Dim pingSender As Ping = CType(e.UserState, Ping)
-        Dim x = e.Reply.RoundtripTime
+        ' A ping that failed (no reply) or was lost counts as the slowest and shows one bar.
+        Dim x = If(e.Reply IsNot Nothing AndAlso e.Reply.Status = IPStatus.Success, e.Reply.RoundtripTime, Long.MaxValue)
         ' Round trip above 100 ms shows one bar and 25 ms or less shows six. For example, 60 ms
         ' falls in the "> 50" band and shows signal3.
         If x > 100 Then
@@ -1095,10 +1102,10 @@ Class main
             ToolStripButton1.Image = My.Resources.signal6
         End If
 
-        Select Case e.Reply.Status
+        Select Case e.Reply?.Status
             Case IPStatus.Success
             Case Else
-                ' Each failed reply is timestamped into pingLost.
+                ' Each failed or missing reply is timestamped into pingLost.
                 pingLost.Add(TimeSpan.FromTicks(Now.Ticks))
         End Select
 
