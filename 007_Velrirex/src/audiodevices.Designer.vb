@@ -1,6 +1,13 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Public Class audiodevices
-    Inherits System.Windows.Forms.ToolStripItem
+    Inherits System.Windows.Forms.ToolStripControlHost
+
+    'The item hosts a panel that holds the table of pickers and meters.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Public Sub New()
+        MyBase.New(New System.Windows.Forms.Panel())
+        InitializeComponent()
+    End Sub
 
     'ToolStripItem esegue l'override del metodo Dispose per pulire l'elenco dei componenti.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -105,6 +112,13 @@ Public Class audiodevices
         Me.Label1.Size = New System.Drawing.Size(54, 13)
         Me.Label1.TabIndex = 4
         Me.Label1.Text = "Microfono"
+        '
+        'audiodevices
+        '
+        Me.Control.Controls.Add(Me.TableLayoutPanel1)
+        Me.Size = New System.Drawing.Size(410, 53)
+        Me.TableLayoutPanel1.ResumeLayout(False)
+        Me.TableLayoutPanel1.PerformLayout()
 
     End Sub
 
