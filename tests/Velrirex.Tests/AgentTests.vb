@@ -47,6 +47,14 @@ Partial Public Class DesktopTests
         Assert.True(Desktop.Until(Function() app.main.LvlMic.Value = Vars.Vax.GetMicSoundLevel()))
         Desktop.UI(app.main, Sub() app.main.Button2.PerformClick())
         Assert.False(Vars.IsMicMuted)
+        ' The audio devices item shows its pickers in the tool strip it is put in.
+        Dim item As audiodevices = Nothing
+        Desktop.UI(app.main, Sub()
+                                 item = New audiodevices
+                                 app.main.ToolStrip1.Items.Add(item)
+                             End Sub)
+        Assert.Same(app.main, item.cmbinput.FindForm())
+        Desktop.UI(app.main, Sub() item.Dispose())
     End Sub
 
     <Fact>
@@ -55,6 +63,11 @@ Partial Public Class DesktopTests
         Dim ttl = Vars.options.Ttl
         Assert.True(Desktop.Until(Function() app.main.ToolStripButton1.Image IsNot before AndAlso Vars.options.Ttl > ttl))
         Assert.Empty(app.main.pingLost)
+        ' A ping that fails without a reply counts as lost.
+        Dim failed = Activator.CreateInstance(GetType(Net.NetworkInformation.PingCompletedEventArgs), Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing,
+                                              {New Net.NetworkInformation.PingException("unreachable"), False, Vars.ping, Nothing}, Nothing)
+        Desktop.UI(app.main, Sub() GetType(Net.NetworkInformation.Ping).GetMethod("OnPingCompleted", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Vars.ping, {failed}))
+        Assert.Single(app.main.pingLost)
     End Sub
 
     <Fact>
@@ -97,6 +110,7 @@ Partial Public Class DesktopTests
         Assert.True(Desktop.Field("indirizzo").Text.StartsWith("Via Roma"))
         Assert.Equal(4, DirectCast(Desktop.Field("offerta"), ComboBox).Items.Count)
         Assert.Equal("2700", Desktop.Field("consumo_annuo").Text)
+        Assert.Equal({"Mattina"}, DirectCast(Desktop.Field("fascia_contatto"), ListBox).Items.Cast(Of String))
         Assert.Equal(2, DirectCast(Desktop.Field("numbers"), numbers).cmbNumbers.Items.Count)
         Assert.Equal("Preferisce essere chiamata al mattino", Vars.frmContact.CmainBuilder1.Notes1.unotes.Single.note)
         Assert.Equal(3, Vars.frmContact.CmainBuilder1.CmbObjection.Items.Count - 1)
@@ -173,6 +187,7 @@ Partial Public Class DesktopTests
         Dim saved = Desktop.Stored("1001")
         Assert.Equal("-15", saved.<esito>.Value)
         Assert.Equal("101", saved.@scheduled_op)
+        Assert.Equal("1", saved.@enabled)
         Assert.Equal("Neri Bianchi", saved.<cognome>.Value)
         Assert.Equal("2", saved.<offerta>.Value)
         Assert.Contains("3339998887", saved.<numbers>.<number>.Select(Function(n) n.Value))
@@ -183,6 +198,17 @@ Partial Public Class DesktopTests
         Assert.DoesNotContain("ready", Desktop.Sent("202").Skip(before))
         Assert.Equal(4, CInt(CallCentre.Host.Frames("202").Skip(before).First(Function(f) f.data.event = "notready" AndAlso CInt(f.data.attach("mode")) <> 5).data.attach("mode")))
         Assert.Equal(UserBase.Status.NONE, Vars.reservedStatus)
+
+        ' Reopened while the service is out of reach, the recalls window stays, and so does the list.
+        Desktop.UI(Vars.Frecalls, Sub() Vars.Frecalls.Close())
+        Dim soap = GetType(CallCentre.Host).GetField("soap", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic)
+        Dim server = soap.GetValue(Nothing)
+        server.Close()
+        Press(app.main.btRecalls)
+        Threading.Thread.Sleep(2000)
+        soap.SetValue(Nothing, Activator.CreateInstance(server.GetType, True))
+        Assert.NotNull(Vars.Frecalls)
+        Assert.Contains(Vars.recallist, Function(r) r.contact_id = "1001")
     End Sub
 
     <Fact>
@@ -272,6 +298,23 @@ Partial Public Class DesktopTests
         Assert.True(Opened("1004"))
         Assert.True(Vars.frmContact.CmainBuilder1.IsManual)
         Assert.True(StatusIs(UserBase.Status.ready_manual, "Pronto (Manuale)"))
+        ' The next contact of the same template starts from empty fields and numbers; its recall at 10:58 shows 11:00.
+        Dim numbers = DirectCast(Desktop.Field("numbers"), numbers)
+        Desktop.Act(numbers, Sub() numbers.btAdd.PerformClick())
+        Desktop.Type("Inserisci il nuovo numero", "3339998887")
+        Assert.True(Desktop.Until(Function() numbers.NumberAdded.Contains("3339998887")))
+        Desktop.UI(numbers, Sub() Desktop.Field("note_campagna").Text = "Solo luce")
+        SyncLock CallCentre.Host.Lock
+            CallCentre.Host.Data.Root.Element("contacts").Elements("contact").Single(Function(c) c.<contact_id>.Value = "1005").SetElementValue("schedule", "2030-01-15 10:58:00")
+        End SyncLock
+        CallCentre.Host.Command("incoming 202 1005")
+        Assert.True(Opened("1005"))
+        Dim builder = Vars.frmContact.CmainBuilder1
+        Desktop.UI(builder, Sub()
+                                Assert.Equal("", Desktop.Field("note_campagna").Text)
+                                Assert.Empty(DirectCast(Desktop.Field("numbers"), numbers).NumberAdded)
+                                Assert.Equal({"11", "00"}, {builder.cmbH.Text, builder.cmbM.Text})
+                            End Sub)
         Desktop.Act(Vars.frmContact, Sub() Vars.frmContact.Close())
         Desktop.Answer("Contatto non salvato", "Yes")
         Assert.True(StatusIs(UserBase.Status.notready_email, "Non Pronto"))
@@ -285,6 +328,7 @@ Partial Public Class DesktopTests
         Desktop.Act(search, Sub() search.Button1.PerformClick())
         Assert.True(Opened("1006"))
         Assert.Equal("Rossi Impianti srl", Desktop.Field("ragione_sociale").Text)
+        Assert.Equal({"Edilizia"}, DirectCast(Desktop.Field("settore"), ListBox).Items.Cast(Of String))
         Assert.True(StatusIs(UserBase.Status.ready_manual, "Pronto (Manuale)"))
         Desktop.Act(Vars.frmContact, Sub() Vars.frmContact.Close())
         Desktop.Answer("Contatto non salvato", "Yes")
