@@ -95,7 +95,10 @@ Module mSocket
                 Try
                     messageBase = DirectCast(JsonConvert.DeserializeObject(dataThis, GetType(Comet.Message)), Comet.Message)
                 Catch ex As Exception
-                    Dim r As String = ""
+                    ' A piece that is not a whole message, for example a frame split across two
+                    ' chunks, is logged and skipped.
+                    log_thread.LogConcentrator(New logs.LogStruct("appl", "frame not read: " & ex.Message, logs.Level.ERROR))
+                    Continue For
                 End Try
 
                 Select Case messageBase.data.[event]
@@ -187,9 +190,10 @@ Module mSocket
 
                     Case Comet.Event.Dial.ToString()
                         Dim attachData As AttachCall = DirectCast(JsonConvert.DeserializeObject(messageBase.data.attach.ToString, GetType(AttachCall)), AttachCall)
-                        ' Results not listed here leave the state unchanged. A nonexistent number
-                        ' also sends notready_wrapup_manual to the server. A blacklisted number
-                        ' changes only the local status.
+                        ' The other results (call setup, busy, no answer, ...) are handled below with
+                        ' those that end a call. A nonexistent number also sends
+                        ' notready_wrapup_manual to the server. A blacklisted number changes only the
+                        ' local status.
                         Select Case CType(attachData.esito, line.CallResults)
                             Case line.CallResults.RisultatoErroreUtenteInesistente, line.CallResults.closed
                                 setnotready(Comet.Mode.notready_wrapup_manual)
@@ -211,6 +215,8 @@ Module mSocket
                                 Vars.mainform.CrossSetStatus(objects.UserBase.Status.in_call)
                                 If Vars.pht IsNot Nothing Then Vars.pht.CrosssUpdateStatus()
                                 If Vars.Phone IsNot Nothing Then Vars.Phone.Phone1.CrosssUpdateStatus()
+                            Case Else
+                                GoTo callresult
                         End Select
 
                     Case Comet.Event.notready.ToString()
@@ -266,7 +272,7 @@ Module mSocket
                         End If
 
                     Case Comet.Event.hangupAfterIncoming.ToString(), Comet.Event.Dial.ToString()
-
+callresult:
                         Dim attachData As AttachCall = DirectCast(JsonConvert.DeserializeObject(messageBase.data.attach.ToString, GetType(AttachCall)), AttachCall)
                         Vars.Last_call_result = CType(attachData.esito, line.CallResults)
                         ' A call-setup result stores the call id so that later end messages

@@ -49,7 +49,7 @@ Public Class phone
                     Vars.hangrequest = True
                     mSocket.Hang()
                     Return True
-                ElseIf Not Vars.Status = UserBase.Status.Talking Then
+                ElseIf Not Vars.Status = UserBase.Status.Talking AndAlso TextBox1.Text <> "" Then
                     Vars.Status = objects.UserBase.Status.Dialing
                     PrivUpdateStatus()
                     Vars.mainform.CrossSetStatus(objects.UserBase.Status.Dialing)
@@ -82,7 +82,7 @@ Public Class phone
             If Not Vars.Status = objects.UserBase.Status.Dialing Then bthang.Enabled = False
             RaiseEvent Dial(TextBox1.Text)
         Else
-            If Vars.Status = UserBase.Status.Talking Then
+            If Vars.Status = UserBase.Status.Talking AndAlso Regex.IsMatch(e.KeyChar, "^\d$") Then
                 RaiseEvent Dtmf(e.KeyChar)
             End If
         End If
@@ -233,7 +233,7 @@ Public Class phone
     End Sub
 
     Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles TextBox1.TextChanged
-        ' This runs on every text change, whatever the call status.
-        bthang.Enabled = Not TextBox1.Text = ""
+        ' An empty number leaves nothing to dial, but a call or a dialing still has its hang-up.
+        bthang.Enabled = Not TextBox1.Text = "" OrElse Vars.Status = UserBase.Status.Talking OrElse Vars.Status = UserBase.Status.Dialing
     End Sub
 End Class

@@ -228,11 +228,23 @@ Partial Public Class DesktopTests
         Desktop.Act(pad, Sub() pad.bthang.PerformClick())
     End Sub
 
+    ''' <summary>
+    ''' Hands the desktop a chunk as its socket reads it: the text before, then a frame of the event.
+    ''' </summary>
+    Private Sub Receive(before As String, ev As String, attach As Object)
+        Dim frame = Newtonsoft.Json.JsonConvert.SerializeObject(New DrariRen.Comet.Message With {.channel = "/chat/202", .data = New DrariRen.Comet.DataStructure With {.event = ev, .attach = attach}})
+        Desktop.Act(app.main, Sub() mSocket.EvDataRecieved(Vars.Socket.Client, before & frame & "-----"))
+    End Sub
+
     <Fact>
     Public Sub B6_ThePhoneWindowDialsShowsEachResultRedialsSendsDtmfAndHangsUp()
         Dim before = CallCentre.Host.Frames("202").Count
         Press(app.main.btPhone)
         Assert.True(Desktop.Until(Function() Vars.Phone IsNot Nothing AndAlso Vars.Phone.Visible))
+        ' Enter with no number dials nothing.
+        Dim pad = Vars.Phone.Phone1
+        Desktop.UI(pad, Sub() pad.GetType.GetMethod("ProcessDialogKey", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(pad, {Keys.Enter}))
+        Assert.NotEqual(UserBase.Status.Dialing, Vars.Status)
         ' The agent's hang-up of the connected call is still remembered: the first unanswered call shows nothing.
         Dial("0601123456")
         Assert.True(Desktop.Until(Function() Vars.current_call.stato = "Nessuna Risposta" AndAlso Not Vars.hangrequest))
@@ -248,12 +260,20 @@ Partial Public Class DesktopTests
         Dial("0666666666")
         Assert.Equal("Numero BLACKLIST !", Desktop.Answer("Risultato"))
         Assert.Equal("BlackList", Vars.current_call.stato)
+        ' A busy result may also answer the Dial itself.
+        Receive("", "Dial", New DrariRen.Comet.AttachCall With {.esito = 302, .callid = "C-busy"})
+        Assert.Equal("Utente Occupato", Desktop.Answer("Risultato", "Cancel"))
 
         Dial("0612345678")
         Assert.True(Desktop.Until(Function() Vars.Status = UserBase.Status.TALKING))
-        Dim pad = Vars.Phone.Phone1
+        ' Only digits are tones: a letter typed in the box is not sent.
+        Desktop.UI(pad, Sub() GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(pad.TextBox1, {New KeyPressEventArgs("a"c)}))
         Desktop.UI(pad, Sub() pad.Button5.PerformClick())
         Assert.True(Desktop.Until(Function() CallCentre.Host.Frames("202").Any(Function(f) f.data.event = "Dtmf" AndAlso CStr(f.data.attach("digit")) = "5")))
+        Assert.Equal({"5"}, CallCentre.Host.Frames("202").Skip(before).Where(Function(f) f.data.event = "Dtmf").Select(Function(f) CStr(f.data.attach("digit"))))
+        ' With the number cleared the call still hangs up from the button.
+        Desktop.UI(pad, Sub() pad.TextBox1.Text = "")
+        Assert.True(pad.bthang.Enabled)
         Desktop.Act(pad, Sub() pad.bthang.PerformClick())
         Assert.True(Desktop.Until(Function() Vars.Status = UserBase.Status.wrapup_manual AndAlso Vars.current_call.stato = "Collegata"))
         Desktop.UI(Vars.Phone, Sub() Vars.Phone.Close())
@@ -327,6 +347,11 @@ Partial Public Class DesktopTests
         CallCentre.Host.Command("message 202 Riunione alle 15")
         Assert.True(Desktop.Until(Function() Application.OpenForms.OfType(Of message).Any(Function(m) m.Label1.Text = "Riunione alle 15")))
         Dim shown = Application.OpenForms.OfType(Of message).First(Function(m) m.Label1.Text = "Riunione alle 15")
+        Desktop.UI(shown, Sub() shown.Close())
+        ' The tail of a frame split across two reads is skipped, and the frames after it are handled.
+        Receive("text"":""Riunione alle 15""}}}-----", "Message", New DrariRen.Comet.AttachMessage With {.mode = DrariRen.Comet.messasgeMode.popup, .text = "Riunione rinviata"})
+        Assert.True(Desktop.Until(Function() Application.OpenForms.OfType(Of message).Any(Function(m) m.Label1.Text = "Riunione rinviata")))
+        shown = Application.OpenForms.OfType(Of message).First(Function(m) m.Label1.Text = "Riunione rinviata")
         Desktop.UI(shown, Sub() shown.Close())
 
         CallCentre.Host.Command("logout 202")
