@@ -38,7 +38,7 @@ Public Class Search
                 If Errorcode = mix.constants.Errors.success Then
                     Dim attachmentincoming As New Comet.AttachIncoming
                     attachmentincoming.contactid = TextBox1.Text
-                    attachmentincoming.campaignid = campaign_id
+                    attachmentincoming.campaignid = ComboBox1.SelectedItem.key
                     attachmentincoming.templateid = Response.Elements(tId).Value
 
                     oldStatusIsAuto = False
@@ -53,8 +53,10 @@ Public Class Search
                 End If
 
             Catch ex As Exception
-
+                MsgBox(ex.Message, MsgBoxStyle.Critical, "Errore")
             End Try
+        ElseIf ComboBox1.SelectedItem Is Nothing Then
+            MsgBox("Selezionare una campagna")
         Else
             Dim Response = bar.getcontactbyphone(sessionid, ComboBox1.SelectedItem.Key, TextBox1.Text, Cuid)
             Dim Errorcode As mix.constants.Errors = CInt(Response.Elements(errorname).Value)
@@ -63,7 +65,7 @@ Public Class Search
                 ' Value on a Descendants sequence takes the first match at any depth. It gives
                 ' Nothing when the reply lacks that element.
                 attachmentincoming.contactid = Response.Descendants(cId).Value
-                attachmentincoming.campaignid = campaign_id
+                attachmentincoming.campaignid = ComboBox1.SelectedItem.Key
                 attachmentincoming.templateid = Response.Descendants(tId).Value
 
                 oldStatusIsAuto = False

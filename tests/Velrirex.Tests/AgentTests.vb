@@ -298,13 +298,19 @@ Partial Public Class DesktopTests
 
         Press(app.main.btSearch)
         search = Desktop.Find(Of Search)()
+        ' With no campaign chosen the phone search asks for one; then it opens the contact in the campaign chosen.
         Desktop.UI(search, Sub()
                                search.RadioButton2.Checked = True
-                               search.TextBox1.Text = "0612340006"
+                               search.ComboBox1.SelectedIndex = -1
+                               search.TextBox1.Text = "0612342001"
                            End Sub)
         Desktop.Act(search, Sub() search.Button1.PerformClick())
-        Assert.True(Opened("1006"))
-        Assert.Equal("Rossi Impianti srl", Desktop.Field("ragione_sociale").Text)
+        Assert.Equal("Selezionare una campagna", Desktop.Answer("Velrirex"))
+        Desktop.UI(search, Sub() search.ComboBox1.SelectedIndex = 1)
+        Desktop.Act(search, Sub() search.Button1.PerformClick())
+        Assert.True(Opened("2001"))
+        Assert.Equal(2, CInt(Vars.current_call.campaign_id))
+        Assert.Equal("Bianchi Costruzioni spa", Desktop.Field("ragione_sociale").Text)
         Assert.True(StatusIs(UserBase.Status.ready_manual, "Pronto (Manuale)"))
         Desktop.Act(Vars.frmContact, Sub() Vars.frmContact.Close())
         Desktop.Answer("Contatto non salvato", "Yes")
