@@ -10,8 +10,9 @@ Public Class numbers
             Dim NewNumber As New Label
             If Not i.StartsWith("0039") Then
                 NewNumber.Text = "0039" & i
+            Else
+                NewNumber.Text = i
             End If
-            NewNumber.Text = i
             NewNumber.Tag = "New"
             cmbNumbers.Items.Add(NewNumber)
             cmbNumbers.SelectedItem = NewNumber

@@ -152,6 +152,7 @@ Partial Public Class DesktopTests
         Desktop.Type("Inserisci il nuovo numero", "3339998887")
         ' The window's thread may run the next clicks before the input box returns: the number is kept first.
         Assert.True(Desktop.Until(Function() numbers.NumberAdded.Contains("3339998887")))
+        Assert.Equal("00393339998887", DirectCast(numbers.cmbNumbers.SelectedItem, Label).Text)
         Desktop.UI(builder, Sub()
                                 Desktop.Field("cognome").Text = "Neri Bianchi"
                                 DirectCast(Desktop.Field("offerta"), ComboBox).SelectedIndex = 2
