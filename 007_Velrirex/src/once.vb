@@ -21,13 +21,21 @@ Public Class once
         ' With campaign_id 0 nothing is fetched, but the callback below still fires.
         If Not campaign_id = 0 Then
             Dim b As New BarSvc.barClient
-            b.Open()
+            Try
+                b.Open()
 
-            templates = b.gettemplates(sessionid, campaign_id)
+                templates = b.gettemplates(sessionid, campaign_id)
 
-            campaignDS = b.getcampaigndatastruct(sessionid, campaign_id)
-            objections = b.getobjections(sessionid, campaign_id)
-            calltreatment = b.GetCallTreatments(sessionid, campaign_id)
+                campaignDS = b.getcampaigndatastruct(sessionid, campaign_id)
+                objections = b.getobjections(sessionid, campaign_id)
+                calltreatment = b.GetCallTreatments(sessionid, campaign_id)
+            Catch ex As Exception
+                ' A call that fails, on a network fault for example, aborts the client and is
+                ' logged; the callback below does not fire, as the campaign was not loaded.
+                b.Abort()
+                log_thread.LogConcentrator(New LogStruct("appl", "campaign not loaded: " & ex.Message, Level.fatal))
+                Exit Sub
+            End Try
 
             ' Only Nothing from the service is logged as fatal. An empty set logs nothing.
             If Not calltreatment Is Nothing Then

@@ -125,4 +125,17 @@ Partial Public Class DesktopTests
         Global.Velrirex.My.Settings.Reload()
         Assert.Equal(volume, Global.Velrirex.My.Settings.MicVolume)
     End Sub
+
+    <Fact>
+    Public Sub ZA_ACampaignLoadThatFailsOnTheNetworkIsLoggedAndEndsNothing()
+        ' The day is over and the call centre's services are gone: the campaign's load fails, with the log window closed.
+        CallCentre.Host.StopAll()
+        Dim logged As New Concurrent.ConcurrentQueue(Of String)
+        handlers.log_thread.delegateLoggerForm = Sub(l) logged.Enqueue(l.text)
+        Dim called = False
+        Vars.conce.pload_contacts_objects_call_back = Sub() called = True
+        Vars.conce.load_async_contacts_objects()
+        Assert.True(Desktop.Until(Function() logged.Any(Function(l) l.StartsWith("campaign not loaded"))))
+        Assert.False(called)
+    End Sub
 End Class
