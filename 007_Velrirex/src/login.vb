@@ -58,7 +58,6 @@ Public Class Login
                     userid = res.Descendants(xUid).Value
                     nome = res.Descendants(xName).Value
                     cognome = res.Descendants(xSurname).Value
-                    loglevel = CType(4, DrariRen.logs.Level)
                     Cuid = res.Descendants(xCuid).Value
                     ' Example: Cuid "7" and user "agent" give "7_agent".
                     username = Cuid & "_" & UsernameTextBox.Text
