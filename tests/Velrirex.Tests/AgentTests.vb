@@ -73,10 +73,15 @@ Partial Public Class DesktopTests
         Assert.Equal({4, 6, 7, 3}, CallCentre.Host.Frames("202").Where(Function(f) f.data.event = "notready").Reverse.Take(4).Reverse.Select(Function(f) CInt(f.data.attach("mode"))))
         ' The label times the status.
         Assert.True(Desktop.Until(Function() app.main.ToolStripLabel1.Text Like "Non Pronto 00:0[1-9]"))
-        ' The server's check is answered with a keepalive it can read.
+        ' The server's check is answered with a keepalive it can read, ending at its separator.
         Dim alive = Desktop.Sent("202").Where(Function(e) e = "keepalive").Count
+        Dim written As New Concurrent.ConcurrentQueue(Of String)
+        Dim sending As New DrariRen.SocketsEventsDelegates.EvDataSendingEventHandler(Sub(h, d) written.Enqueue(d))
+        AddHandler Vars.Socket.EvDataSending, sending
         CallCentre.Host.Command("check 202")
         Assert.True(Desktop.Until(Function() Desktop.Sent("202").Where(Function(e) e = "keepalive").Count > alive))
+        RemoveHandler Vars.Socket.EvDataSending, sending
+        Assert.EndsWith("}}-----", written.First(Function(d) d.Contains("keepalive")))
 
         ' A reservation locks the buttons and blinks the label until it ends.
         CallCentre.Host.Command("reserve 202")
