@@ -120,6 +120,7 @@ Public Class phone
             btrec.Enabled = False
         Else 'idle
             bthang.Image = My.Resources.call32
+            bthang.Enabled = Not TextBox1.Text = ""
             btrec.Image = My.Resources.record32
             btpause.Image = My.Resources.pausa_chiamata1
             btpause.Enabled = False

@@ -282,6 +282,8 @@ Partial Public Class DesktopTests
         Assert.True(pad.bthang.Enabled)
         Desktop.Act(pad, Sub() pad.bthang.PerformClick())
         Assert.True(Desktop.Until(Function() Vars.Status = UserBase.Status.wrapup_manual AndAlso Vars.current_call.stato = "Collegata"))
+        ' Ended, the call leaves no empty number to dial.
+        Assert.True(Desktop.Until(Function() Not pad.bthang.Enabled))
         Desktop.UI(Vars.Phone, Sub() Vars.Phone.Close())
         Assert.True(StatusIs(UserBase.Status.notready_email, "Non Pronto"))
     End Sub
