@@ -86,10 +86,15 @@ Partial Public Class DesktopTests
         Assert.Equal({4, 6, 7, 3}, CallCentre.Host.Frames("202").Where(Function(f) f.data.event = "notready").Reverse.Take(4).Reverse.Select(Function(f) CInt(f.data.attach("mode"))))
         ' The label times the status.
         Assert.True(Desktop.Until(Function() app.main.ToolStripLabel1.Text Like "Non Pronto 00:0[1-9]"))
-        ' The server's check is answered with a keepalive it can read.
+        ' The server's check is answered with a keepalive it can read, ending at its separator.
         Dim alive = Desktop.Sent("202").Where(Function(e) e = "keepalive").Count
+        Dim written As New Concurrent.ConcurrentQueue(Of String)
+        Dim sending As New DrariRen.SocketsEventsDelegates.EvDataSendingEventHandler(Sub(h, d) written.Enqueue(d))
+        AddHandler Vars.Socket.EvDataSending, sending
         CallCentre.Host.Command("check 202")
         Assert.True(Desktop.Until(Function() Desktop.Sent("202").Where(Function(e) e = "keepalive").Count > alive))
+        RemoveHandler Vars.Socket.EvDataSending, sending
+        Assert.EndsWith("}}-----", written.First(Function(d) d.Contains("keepalive")))
 
         ' A reservation locks the buttons and blinks the label until it ends.
         CallCentre.Host.Command("reserve 202")
@@ -166,6 +171,7 @@ Partial Public Class DesktopTests
         Desktop.Type("Inserisci il nuovo numero", "3339998887")
         ' The window's thread may run the next clicks before the input box returns: the number is kept first.
         Assert.True(Desktop.Until(Function() numbers.NumberAdded.Contains("3339998887")))
+        Assert.Equal("00393339998887", DirectCast(numbers.cmbNumbers.SelectedItem, Label).Text)
         Desktop.UI(builder, Sub()
                                 Desktop.Field("cognome").Text = "Neri Bianchi"
                                 DirectCast(Desktop.Field("offerta"), ComboBox).SelectedIndex = 2
@@ -254,11 +260,23 @@ Partial Public Class DesktopTests
         Desktop.Act(pad, Sub() pad.bthang.PerformClick())
     End Sub
 
+    ''' <summary>
+    ''' Hands the desktop a chunk as its socket reads it: the text before, then a frame of the event.
+    ''' </summary>
+    Private Sub Receive(before As String, ev As String, attach As Object)
+        Dim frame = Newtonsoft.Json.JsonConvert.SerializeObject(New DrariRen.Comet.Message With {.channel = "/chat/202", .data = New DrariRen.Comet.DataStructure With {.event = ev, .attach = attach}})
+        Desktop.Act(app.main, Sub() mSocket.EvDataRecieved(Vars.Socket.Client, before & frame & "-----"))
+    End Sub
+
     <Fact>
     Public Sub B6_ThePhoneWindowDialsShowsEachResultRedialsSendsDtmfAndHangsUp()
         Dim before = CallCentre.Host.Frames("202").Count
         Press(app.main.btPhone)
         Assert.True(Desktop.Until(Function() Vars.Phone IsNot Nothing AndAlso Vars.Phone.Visible))
+        ' Enter with no number dials nothing.
+        Dim pad = Vars.Phone.Phone1
+        Desktop.UI(pad, Sub() pad.GetType.GetMethod("ProcessDialogKey", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(pad, {Keys.Enter}))
+        Assert.NotEqual(UserBase.Status.Dialing, Vars.Status)
         ' The agent's hang-up of the connected call is still remembered: the first unanswered call shows nothing.
         Dial("0601123456")
         Assert.True(Desktop.Until(Function() Vars.current_call.stato = "Nessuna Risposta" AndAlso Not Vars.hangrequest))
@@ -274,14 +292,24 @@ Partial Public Class DesktopTests
         Dial("0666666666")
         Assert.Equal("Numero BLACKLIST !", Desktop.Answer("Risultato"))
         Assert.Equal("BlackList", Vars.current_call.stato)
+        ' A busy result may also answer the Dial itself.
+        Receive("", "Dial", New DrariRen.Comet.AttachCall With {.esito = 302, .callid = "C-busy"})
+        Assert.Equal("Utente Occupato", Desktop.Answer("Risultato", "Cancel"))
 
         Dial("0612345678")
         Assert.True(Desktop.Until(Function() Vars.Status = UserBase.Status.TALKING))
-        Dim pad = Vars.Phone.Phone1
+        ' Only digits are tones: a letter typed in the box is not sent.
+        Desktop.UI(pad, Sub() GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(pad.TextBox1, {New KeyPressEventArgs("a"c)}))
         Desktop.UI(pad, Sub() pad.Button5.PerformClick())
         Assert.True(Desktop.Until(Function() CallCentre.Host.Frames("202").Any(Function(f) f.data.event = "Dtmf" AndAlso CStr(f.data.attach("digit")) = "5")))
+        Assert.Equal({"5"}, CallCentre.Host.Frames("202").Skip(before).Where(Function(f) f.data.event = "Dtmf").Select(Function(f) CStr(f.data.attach("digit"))))
+        ' With the number cleared the call still hangs up from the button.
+        Desktop.UI(pad, Sub() pad.TextBox1.Text = "")
+        Assert.True(pad.bthang.Enabled)
         Desktop.Act(pad, Sub() pad.bthang.PerformClick())
         Assert.True(Desktop.Until(Function() Vars.Status = UserBase.Status.wrapup_manual AndAlso Vars.current_call.stato = "Collegata"))
+        ' Ended, the call leaves no empty number to dial.
+        Assert.True(Desktop.Until(Function() Not pad.bthang.Enabled))
         Desktop.UI(Vars.Phone, Sub() Vars.Phone.Close())
         Assert.True(StatusIs(UserBase.Status.notready_email, "Non Pronto"))
     End Sub
@@ -321,13 +349,19 @@ Partial Public Class DesktopTests
 
         Press(app.main.btSearch)
         search = Desktop.Find(Of Search)()
+        ' With no campaign chosen the phone search asks for one; then it opens the contact in the campaign chosen.
         Desktop.UI(search, Sub()
                                search.RadioButton2.Checked = True
-                               search.TextBox1.Text = "0612340006"
+                               search.ComboBox1.SelectedIndex = -1
+                               search.TextBox1.Text = "0612342001"
                            End Sub)
         Desktop.Act(search, Sub() search.Button1.PerformClick())
-        Assert.True(Opened("1006"))
-        Assert.Equal("Rossi Impianti srl", Desktop.Field("ragione_sociale").Text)
+        Assert.Equal("Selezionare una campagna", Desktop.Answer("Velrirex"))
+        Desktop.UI(search, Sub() search.ComboBox1.SelectedIndex = 1)
+        Desktop.Act(search, Sub() search.Button1.PerformClick())
+        Assert.True(Opened("2001"))
+        Assert.Equal(2, CInt(Vars.current_call.campaign_id))
+        Assert.Equal("Bianchi Costruzioni spa", Desktop.Field("ragione_sociale").Text)
         Assert.Equal({"Edilizia"}, DirectCast(Desktop.Field("settore"), ListBox).Items.Cast(Of String))
         Assert.True(StatusIs(UserBase.Status.ready_manual, "Pronto (Manuale)"))
         Desktop.Act(Vars.frmContact, Sub() Vars.frmContact.Close())
@@ -371,6 +405,11 @@ Partial Public Class DesktopTests
         CallCentre.Host.Command("message 202 Riunione alle 15")
         Assert.True(Desktop.Until(Function() Application.OpenForms.OfType(Of message).Any(Function(m) m.Label1.Text = "Riunione alle 15")))
         Dim shown = Application.OpenForms.OfType(Of message).First(Function(m) m.Label1.Text = "Riunione alle 15")
+        Desktop.UI(shown, Sub() shown.Close())
+        ' The tail of a frame split across two reads is skipped, and the frames after it are handled.
+        Receive("text"":""Riunione alle 15""}}}-----", "Message", New DrariRen.Comet.AttachMessage With {.mode = DrariRen.Comet.messasgeMode.popup, .text = "Riunione rinviata"})
+        Assert.True(Desktop.Until(Function() Application.OpenForms.OfType(Of message).Any(Function(m) m.Label1.Text = "Riunione rinviata")))
+        shown = Application.OpenForms.OfType(Of message).First(Function(m) m.Label1.Text = "Riunione rinviata")
         Desktop.UI(shown, Sub() shown.Close())
 
         CallCentre.Host.Command("logout 202")
