@@ -335,6 +335,24 @@ Public Class AdminViewsTests
     End Sub
 
     <Fact>
+    Public Sub AlarmsPanelKeepsTheAlarmsAddedAndRemovedFromSeveralThreadsAtOnce()
+        Dim host = Open(New Form())
+        Dim panel As New alarmsMgr With {.Dock = DockStyle.Fill}
+        host.Controls.Add(panel)
+        ' Four pools raise 100 alarms each at the same time and drop every other one.
+        Dim raise = Sub(pool As String)
+                        For i = 1 To 100
+                            panel.add(New alarm With {.level = 1, .owner = pool, .id = CStr(i), .type = "busy", .info = "all lines busy"})
+                            If i Mod 2 = 0 Then panel.remove(pool, CStr(i - 1))
+                        Next
+                    End Sub
+        Task.WaitAll({"a", "b", "c", "d"}.Select(Function(pool) Task.Run(Sub() raise(pool))).ToArray())
+        Assert.Equal(200, panel.alarmDict.Count)
+        Application.DoEvents()
+        Assert.Empty(uiErrors)
+    End Sub
+
+    <Fact>
     Public Sub CustomersAndServersWindowsOpen()
         Dim customers = Open(New DrariRen.frmCustomers())
         Assert.Equal(3, customers.DataGridView1.ColumnCount)

@@ -6,8 +6,9 @@ Imports DrariRen.objects
 
 Namespace monitoring
 ''' <summary>
-''' Keeps alarms in alarmDict and mirrors them in ListView1. List changes are marshalled to the UI
-''' thread so that add and remove can be called from background threads.
+''' Keeps alarms in alarmDict and mirrors them in ListView1. alarmDict is changed under its own lock
+''' and list changes are marshalled to the UI thread, so that add and remove can be called from
+''' background threads.
 ''' </summary>
 Public Class alarmsMgr
 
@@ -17,7 +18,9 @@ Public Class alarmsMgr
 
     Public Sub add(ByVal alarm As alarm)
 
-        alarmDict.Add(alarm)
+        SyncLock alarmDict
+            alarmDict.Add(alarm)
+        End SyncLock
         ' The alarm level is the image index: 0 is the green flag, 1 yellow and 2 red in
         ' ImageList1.
         Dim item As New ListViewItem(alarm.time.ToString, alarm.level)
@@ -41,15 +44,17 @@ Public Class alarmsMgr
     Public Sub remove(ByVal owner As String, ByVal id As String)
         ' Each pass removes one matching alarm and queues one row removal, so duplicate owner/id
         ' pairs are all cleared.
-        While 1
-            Dim q As alarm = Aggregate el In alarmDict Where el.id = id And el.owner = owner Into FirstOrDefault
-            If Not q Is Nothing Then
-                CrossThreadRemoveByTag(owner & "@" & id)
-                alarmDict.Remove(q)
-            Else
-                Exit While
-            End If
-        End While
+        SyncLock alarmDict
+            While 1
+                Dim q As alarm = Aggregate el In alarmDict Where el.id = id And el.owner = owner Into FirstOrDefault
+                If Not q Is Nothing Then
+                    CrossThreadRemoveByTag(owner & "@" & id)
+                    alarmDict.Remove(q)
+                Else
+                    Exit While
+                End If
+            End While
+        End SyncLock
     End Sub
 
     Private Sub CrossThreadAddItem(ByVal item As ListViewItem)
@@ -83,17 +88,21 @@ Public Class alarmsMgr
         If Not ListView1.SelectedItems Is Nothing AndAlso ListView1.SelectedItems.Count > 0 Then
             ' The owner and id are rebuilt from the tag. The row is removed even when no matching
             ' alarm is found.
-            Dim q As alarm = Aggregate el In alarmDict Where el.id = Mid(ListView1.SelectedItems.Item(0).Tag, InStr(ListView1.SelectedItems.Item(0).Tag, "@") + 1) And el.owner = Mid(ListView1.SelectedItems.Item(0).Tag, 1, InStr(ListView1.SelectedItems.Item(0).Tag, "@") - 1) Into FirstOrDefault
-            If Not q Is Nothing Then
-                alarmDict.Remove(q)
-            End If
+            SyncLock alarmDict
+                Dim q As alarm = Aggregate el In alarmDict Where el.id = Mid(ListView1.SelectedItems.Item(0).Tag, InStr(ListView1.SelectedItems.Item(0).Tag, "@") + 1) And el.owner = Mid(ListView1.SelectedItems.Item(0).Tag, 1, InStr(ListView1.SelectedItems.Item(0).Tag, "@") - 1) Into FirstOrDefault
+                If Not q Is Nothing Then
+                    alarmDict.Remove(q)
+                End If
+            End SyncLock
             ListView1.Items.Remove(ListView1.SelectedItems.Item(0))
         End If
     End Sub
 
     Private Sub EliminaTuttiToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EliminaTuttiToolStripMenuItem.Click
         ListView1.Items.Clear()
-        alarmDict.Clear()
+        SyncLock alarmDict
+            alarmDict.Clear()
+        End SyncLock
     End Sub
 
     Private Delegate Sub _add()
