@@ -142,15 +142,7 @@ Public Class AdminViewsTests
     <Fact>
     Public Sub LinesViewDrawsEachStateAndCleansRemovesAndFindsStations()
         Dim view = Open(New frmLines(ChannelType.Station, Columns(LineColumns)))
-        ' Art of the test's own, one colour per icon, in place of the blank placeholders.
-        view.ImageList1.Images.Clear()
-        For Each c In {Color.Green, Color.Blue, Color.Yellow, Color.Red, Color.Gray}
-            Dim art As New Bitmap(16, 16)
-            Using g = Graphics.FromImage(art)
-                g.Clear(c)
-            End Using
-            view.ImageList1.Images.Add(art)
-        Next
+        Paint(view)
         Dim s101 As New station With {.id = "101"}, s102 As New station With {.id = "102", .state = line.status.CONNECTED}, s103 As New station With {.id = "103"}
         For Each s In {s101, s102, s103}
             s.eventdispatcher.state = True
@@ -182,6 +174,52 @@ Public Class AdminViewsTests
         view.CercaToolStripMenuItem.PerformClick()
         Assert.True(grid.Rows(2).Selected)
         Assert.False(grid.Rows(0).Selected)
+        Assert.Empty(uiErrors)
+    End Sub
+
+    ''' <summary>Art of the test's own, one colour per icon, in place of the blank placeholders.</summary>
+    Private Shared Sub Paint(view As frmLines)
+        view.ImageList1.Images.Clear()
+        For Each c In {Color.Green, Color.Blue, Color.Yellow, Color.Red, Color.Gray}
+            Dim art As New Bitmap(16, 16)
+            Using g = Graphics.FromImage(art)
+                g.Clear(c)
+            End Using
+            view.ImageList1.Images.Add(art)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub LinesViewFollowsEachLinesStateAndTimeWhenColumnsAreHiddenOrSorted()
+        Dim view = Open(New frmLines(ChannelType.Station, Columns(LineColumns)))
+        Paint(view)
+        Dim free As New station With {.id = "101"}, busy As New station With {.id = "102", .state = line.status.CONNECTED}
+        For Each s In {free, busy}
+            s.eventdispatcher.state = True
+            view.list.Add(s)
+        Next
+        Dim grid = view.DataGridView1
+        Dim icon = Function(row As Integer) DirectCast(grid.Rows(row).Cells(0).Value, Bitmap).GetPixel(8, 8).ToArgb()
+        ' With the id column hidden the icons and the timers still read each line's state: the
+        ' connected line counts its seconds, the free one does not.
+        view.SelezionaColonneToolStripMenuItem.DropDownItems("id").PerformClick()
+        Assert.Equal(Color.Red.ToArgb(), icon(1))
+        WaitUntil(Function() grid.Rows(1).Cells(2).Value > 0, "the connected line counted nothing")
+        Assert.Equal(0, grid.Rows(0).Cells(2).Value)
+        ' Sorted, each line keeps its own seconds.
+        Dim counted = grid.Rows(1).Cells(2).Value
+        grid.Sort(grid.Columns(1), ComponentModel.ListSortDirection.Descending)
+        Assert.Same(busy, view.list(0))
+        Assert.Equal(counted, grid.Rows(0).Cells(2).Value)
+        ' With the time column hidden, a line's state still changes.
+        view.SelezionaColonneToolStripMenuItem.DropDownItems("time").PerformClick()
+        free.state = line.status.RINGING
+        Assert.Equal(Color.Yellow.ToArgb(), icon(1))
+        ' Columns shown again go back to their places.
+        For Each name In {"state", "time", "state"}
+            view.SelezionaColonneToolStripMenuItem.DropDownItems(name).PerformClick()
+        Next
+        Assert.Equal({"status", "state", "time"}, grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) CStr(c.Tag)))
         Assert.Empty(uiErrors)
     End Sub
 
@@ -310,6 +348,17 @@ Public Class AdminViewsTests
         view.ChiudiFinestraToolStripMenuItem.PerformClick()
         Assert.False(view.Visible)
         Assert.Empty(uiErrors)
+    End Sub
+
+    <Fact>
+    Public Sub DataprovidersViewShowsAColumnAgainInItsPlace()
+        Dim view = Open(New frmDataproviders(Columns("<status type=""image"">true</status><id type=""string"" bind=""id"">true</id>" &
+            "<state type=""string"" bind=""state"">true</state>")))
+        Dim items = view.SelezionaColonneToolStripMenuItem.DropDownItems
+        items(0).PerformClick()
+        items(1).PerformClick()
+        items(1).PerformClick()
+        Assert.Equal({"id", "state"}, view.DataGridView1.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) CStr(c.Tag)))
     End Sub
 
     <Fact>

@@ -180,13 +180,12 @@ Public Class frmDataproviders
                 If c Is node Then
                     Exit For
                 End If
-                position = position + 1
+                If Me.DataGridView1.Columns.Cast(Of DataGridViewColumn)().Any(Function(col) col.Tag = c.Name) Then position = position + 1
 
             Next
 
-            ' position counts every node before this one, hidden ones too, so it can pass the
-            ' grid's end. With a node at index 4 and 2 columns shown, it becomes 2 and the column
-            ' is appended.
+            ' position counts the nodes before this one that have a column in the grid, so the
+            ' column goes back to its place in the XML order; it never passes the grid's end.
             If position > Me.DataGridView1.Columns.Count - 1 Then position = Me.DataGridView1.Columns.Count
 
             createColumn(node, cIndex, position)

@@ -32,10 +32,10 @@ Public Class frmLines
     Dim Position As Integer = 0
     Dim _columns As XmlNodeList
     ''' <summary>
-    ''' Maps grid row index to the seconds counted for that row. It backs the timer column in
-    ''' virtual mode, so a row keeps its count by index.
+    ''' Maps the line shown in a grid row to the seconds counted for it. It backs the timer column
+    ''' in virtual mode, so a line keeps its count wherever its row moves.
     ''' </summary>
-    Private timeCollection As New Dictionary(Of Integer, Integer)
+    Private timeCollection As New Dictionary(Of line, Integer)
 
     Private _DelegateHang As DlgHang
     Public Property DelegateHang() As DlgHang
@@ -90,7 +90,8 @@ Public Class frmLines
 
     End Sub
     ''' <summary>
-    ''' -1 means the column is not shown. Both timers do nothing while the timer column is absent.
+    ''' -1 means the column is not shown. Both timers do nothing while the timer or the state column is
+    ''' absent.
     ''' </summary>
     Dim TimerPosition As Integer = -1
     Dim StatePosition As Integer = -1
@@ -130,6 +131,10 @@ Public Class frmLines
         If TimerPosition > -1 AndAlso position > -1 AndAlso position <= TimerPosition AndAlso Not veloce Then
             TimerPosition += 1
         End If
+        ' The same holds for the state column.
+        If StatePosition > -1 AndAlso position > -1 AndAlso position <= StatePosition AndAlso node.Name <> "state" Then
+            StatePosition += 1
+        End If
         If Not node.Attributes("bind") Is Nothing AndAlso node.Attributes("bind").Value <> "" Then c.DataPropertyName = node.Attributes("bind").Value
         If Not node.Attributes("text") Is Nothing Then c.HeaderText = node.Attributes("text").Value
 
@@ -156,11 +161,11 @@ Public Class frmLines
             Dim tcIndex As Integer = 0
             For Each chnnel As XmlNode In _columns
                 If chnnel Is item Then Exit For
-                tcIndex += 1
+                If DataGridView1.Columns.Cast(Of DataGridViewColumn)().Any(Function(col) col.Tag = chnnel.Name) Then tcIndex += 1
             Next
-            ' tcIndex is the node's place in the XML list, not in the grid. It is capped at the
-            ' column count so Insert stays in range. Example: 3 columns shown and the node at
-            ' place 6 gives an insert at 3, which is the end.
+            ' tcIndex counts the nodes before this one that have a column in the grid, so the
+            ' column goes back to its place in the XML order. It is capped at the column count so
+            ' Insert stays in range.
             If tcIndex > DataGridView1.Columns.Count - 1 Then tcIndex = DataGridView1.Columns.Count
             createColumn(item, cIndex, tcIndex)
             cIndex += 1
@@ -170,11 +175,16 @@ Public Class frmLines
                     Dim tpos = chnnel.Index
                     DataGridView1.Columns.Remove(chnnel)
                     ' Removing a column left of the timer moves the timer one place left. Removing
-                    ' the timer itself marks it as not shown.
+                    ' the timer itself marks it as not shown. The same holds for the state column.
                     If tpos < TimerPosition Then
                         TimerPosition -= 1
                     ElseIf tpos = TimerPosition Then
                         TimerPosition = -1
+                    End If
+                    If tpos < StatePosition Then
+                        StatePosition -= 1
+                    ElseIf tpos = StatePosition Then
+                        StatePosition = -1
                     End If
                     If item.Name = "state" Then
                         stateremoved = True
@@ -242,23 +252,23 @@ Public Class frmLines
             ' Column 0 is taken to be the status image column.
             Dim idcell As DataGridViewCell = DataGridView1.Rows(e.NewIndex).Cells(0)
             idcell.Value = getImage(list(e.NewIndex).state)
-            ' A state change restarts the per-line count. The write goes through CellValuePushed
-            ' into timeCollection.
-            DataGridView1.Rows(e.NewIndex).Cells(TimerPosition).Value = 0
+            ' A state change restarts the per-line count when the time column is shown. The write
+            ' goes through CellValuePushed into timeCollection.
+            If TimerPosition > -1 Then DataGridView1.Rows(e.NewIndex).Cells(TimerPosition).Value = 0
         End If
     End Sub
 
     Private Sub DataGridView1_CellValueNeeded(sender As Object, e As DataGridViewCellValueEventArgs) Handles DataGridView1.CellValueNeeded
         If e.ColumnIndex = 0 Then
             If Not DataGridView1.Rows(e.RowIndex) Is Nothing AndAlso e.RowIndex <= DataGridView1.RowCount - 1 Then
-                e.Value = getImage(DataGridView1.Rows(e.RowIndex).Cells(2).Value)
+                e.Value = getImage(list(e.RowIndex).state)
             Else
                 e.Value = ImageList1.Images.Item(4)
             End If
         ElseIf e.ColumnIndex = TimerPosition Then
             ' Rows with no stored count show 0.
-            If timeCollection.ContainsKey(e.RowIndex) Then
-                e.Value = timeCollection.Item(e.RowIndex)
+            If timeCollection.ContainsKey(list(e.RowIndex)) Then
+                e.Value = timeCollection.Item(list(e.RowIndex))
             Else
                 e.Value = 0
             End If
@@ -320,7 +330,7 @@ Public Class frmLines
     End Sub
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
-        If TimerPosition = -1 Then Exit Sub
+        If TimerPosition = -1 OrElse StatePosition = -1 Then Exit Sub
         For Each row As DataGridViewRow In DataGridView1.Rows
             ' FREE lines keep their count; every other state adds one each tick.
             If Not row.Cells(StatePosition).Value = line.status.FREE Then
@@ -333,10 +343,10 @@ Public Class frmLines
         Try
             If e.ColumnIndex = TimerPosition Then
 
-                If timeCollection.ContainsKey(e.RowIndex) Then
-                    timeCollection.Item(e.RowIndex) = e.Value
+                If timeCollection.ContainsKey(list(e.RowIndex)) Then
+                    timeCollection.Item(list(e.RowIndex)) = e.Value
                 Else
-                    timeCollection.Add(e.RowIndex, e.Value)
+                    timeCollection.Add(list(e.RowIndex), e.Value)
                 End If
             End If
         Catch ex As Exception
