@@ -68,6 +68,12 @@ Public Class AdminViewsTests
         t.Start()
     End Sub
 
+    ''' <summary>A click on a column header, as the grid raises it.</summary>
+    Private Shared Sub ClickHeader(grid As DataGridView, column As Integer)
+        GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid,
+            {New DataGridViewCellMouseEventArgs(column, -1, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))})
+    End Sub
+
     Private Shared Sub Choose(grid As DataGridView, ParamArray rows As Integer())
         grid.ClearSelection()
         For Each r In rows
@@ -113,6 +119,12 @@ Public Class AdminViewsTests
         WaitUntil(Function() pruned.Count = 1, "Prune reached no delegate")
         Assert.Same(ann, pruned.Single())
 
+        ' A message window closed without Invia sends nothing.
+        Choose(grid, 1)
+        OnNextDialog(Sub(dialog) dialog.Close())
+        view.MessageToolStripMenuItem.PerformClick()
+        Thread.Sleep(300)
+        Assert.Empty(sent)
         Choose(grid, 1)
         OnNextDialog(Sub(dialog)
                          Dim box = DirectCast(dialog, DrariRen.frmMessage)
@@ -134,8 +146,68 @@ Public Class AdminViewsTests
         WaitUntil(Function() grid.RowCount = 1, "cyd stayed in the filtered view")
         Assert.Equal("ann", grid.Rows(0).Cells(1).Value)
         Assert.Equal(UserBase.Status.TALKING, bob.stato)
+        ' After a click on a header, a user who logs in joins the view once, filtered or not.
+        ClickHeader(grid, 1)
+        registry.Add(New User With {.id = "4", .login = "dan", .station = "104", .customer_id = "7", .customer_name = "Acme", .stato = UserBase.Status.ready_auto})
+        Assert.Equal(2, grid.RowCount)
+        view.CustomerToolStripMenuItem.PerformClick()
+        view.CustomerToolStripMenuItem.DropDownItems(0).PerformClick()
+        registry.Add(New User With {.id = "5", .login = "eve", .station = "105", .customer_id = "8", .customer_name = "Beta", .stato = UserBase.Status.ready_auto})
+        Assert.Equal(5, grid.RowCount)
         view.ChiudiFinestraToolStripMenuItem.PerformClick()
         Assert.False(view.Visible)
+        Assert.Empty(uiErrors)
+    End Sub
+
+    <Fact>
+    Public Sub UsersViewKeepsEachUsersTimeAndIconThroughSortsFiltersAndHiddenColumns()
+        Dim view = Open(New frmUsers(Columns("<status type=""image"">true</status><login type=""string"" bind=""login"">true</login>" &
+            "<state type=""string"" bind=""stato"">true</state><time type=""integer"" istimer=""true"">true</time>")))
+        Dim registry As New users With {.bindable = view.list}
+        Dim ann As New User With {.id = "1", .login = "ann", .station = "101", .customer_id = "7", .stato = UserBase.Status.ready_auto}
+        Dim bob As New User With {.id = "2", .login = "bob", .station = "102", .customer_id = "8", .stato = UserBase.Status.TALKING}
+        Dim cyd As New User With {.id = "3", .login = "cyd", .station = "103", .customer_id = "7", .stato = UserBase.Status.ready_auto}
+        For Each u In {ann, bob, cyd}
+            registry.Add(u)
+        Next
+        Dim grid = view.DataGridView1
+        Dim times = Function() grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(1).Value & "=" & r.Cells(3).Value)
+        Dim filter = Sub(tag As String)
+                         view.CustomerToolStripMenuItem.PerformClick()
+                         view.CustomerToolStripMenuItem.DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) CStr(i.Tag) = tag).PerformClick()
+                     End Sub
+        For r = 0 To 2
+            grid.Rows(r).Cells(3).Value = 10 * (r + 1)
+        Next
+        grid.Sort(grid.Columns(1), ComponentModel.ListSortDirection.Descending)
+        Assert.Equal({"cyd=30", "bob=20", "ann=10"}, times())
+
+        ' A state change resets only its own user's time, whichever list the grid shows.
+        filter("7")
+        Assert.Equal({"cyd=30", "ann=10"}, times())
+        bob.stato = UserBase.Status.ready_auto
+        Assert.Equal({"cyd=30", "ann=10"}, times())
+        filter("-1")
+        ann.stato = UserBase.Status.TALKING
+        Assert.Equal({"cyd=30", "bob=20", "ann=0"}, times())
+
+        ' With the login column hidden, each row still draws the icon of its user's state.
+        view.SelezionaColonneToolStripMenuItem.DropDownItems("login").PerformClick()
+        Assert.NotNull(grid.Rows(0).Cells(0).Value)
+        Assert.Same(grid.Rows(0).Cells(0).Value, grid.Rows(1).Cells(0).Value)
+        Assert.NotSame(grid.Rows(0).Cells(0).Value, grid.Rows(2).Cells(0).Value)
+
+        ' With the time column hidden, a filtered user's state still changes.
+        view.SelezionaColonneToolStripMenuItem.DropDownItems("time").PerformClick()
+        filter("7")
+        cyd.stato = UserBase.Status.TALKING
+        Assert.Equal(UserBase.Status.TALKING, cyd.stato)
+
+        ' Columns shown again go back to their places.
+        For Each name In {"state", "time", "state"}
+            view.SelezionaColonneToolStripMenuItem.DropDownItems(name).PerformClick()
+        Next
+        Assert.Equal({"status", "state", "time"}, grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) CStr(c.Tag)))
         Assert.Empty(uiErrors)
     End Sub
 

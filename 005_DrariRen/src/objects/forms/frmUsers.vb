@@ -17,9 +17,9 @@ Public Class frmUsers
     Private cIndex As Integer = 0
     Private _columns As XmlNodeList
     ''' <summary>
-    ''' Keyed by grid row index, not by user; holds the timer cell's value in seconds for each row.
+    ''' Keyed by the user shown in the row; holds the timer cell's value in seconds for each user.
     ''' </summary>
-    Private timeCollection As New Dictionary(Of Integer, Integer)
+    Private timeCollection As New Dictionary(Of User, Integer)
     ''' <summary>
     ''' Keyed by the numeric status value; a status with no entry makes the lookup throw, and
     ''' CellValueNeeded swallows it.
@@ -57,11 +57,13 @@ Public Class frmUsers
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub MessageToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles MessageToolStripMenuItem.Click
-        ' The dialog is modal, so its controls are read only after it closes.
+        ' The dialog is modal, so its controls are read only after it closes. Only Invia closes it
+        ' with OK; a dialog closed otherwise sends nothing.
         Dim messagewindow As New DrariRen.frmMessage
+        messagewindow.Button1.DialogResult = DialogResult.OK
         Call messagewindow.ShowDialog(Me)
 
-        If Not DelegateMessage Is Nothing AndAlso DataGridView1.SelectedRows IsNot Nothing Then
+        If Not DelegateMessage Is Nothing AndAlso DataGridView1.SelectedRows IsNot Nothing AndAlso messagewindow.DialogResult = DialogResult.OK Then
             Dim message As Comet.AttachMessage
             Dim receivers As New List(Of User)
             If messagewindow.RadioSlide.Checked = True Then
@@ -118,14 +120,16 @@ Public Class frmUsers
         customeridFilter = sender.tag
         Try
             If Not customeridFilter = -1 Then
-                tmplist = New AsyncBindableList(Of User)
-                AddHandler tmplist.ListChanged, AddressOf TmpListChanged
+                tmplist = New AsyncBindableList(Of User)(Me.DataGridView1)
                 ' The filtered list is a snapshot; ListChanged adds later users of this customer,
                 ' and TmpListChanged removes those who log out.
                 For Each s As User In Me.list.Where(Function(el) el.customer_id = customeridFilter)
                     tmplist.Add(s)
                 Next
                 DataGridView1.DataSource = tmplist
+                ' Attached after the binding, so the grid takes each change in before the handler
+                ' re-sorts it.
+                AddHandler tmplist.ListChanged, AddressOf TmpListChanged
                 Me.Text = "Filtro customer  " + CType(sender, ToolStripMenuItem).Text
             Else
                 DataGridView1.DataSource = Me.list
@@ -175,7 +179,7 @@ Public Class frmUsers
             End With
             Me.SelezionaColonneToolStripMenuItem.DropDownItems.Add(ms)
         Next
-        ' Keys are status values, matched against the value in cell 2.
+        ' Keys are status values, matched against the stato of the row's user.
         imagecollection.Add(0, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_logged_in))
         imagecollection.Add(1, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_ready))
         imagecollection.Add(3, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_not_ready))
@@ -252,7 +256,7 @@ Public Class frmUsers
                 If nd Is node Then
                     Exit For
                 End If
-                pos += 1
+                If Me.DataGridView1.Columns.Cast(Of DataGridViewColumn)().Any(Function(col) col.Tag = nd.Name) Then pos += 1
             Next
             If pos > Me.DataGridView1.Columns.Count - 1 Then 'adjust position
                 pos = Me.DataGridView1.Columns.Count
@@ -308,9 +312,11 @@ Public Class frmUsers
         Me.Text = "Filtro customer disattivato"
         ' list exists only from Load on; the filter and action handlers read it.
         list = New AsyncBindableList(Of User)(Me.DataGridView1)
-        AddHandler list.ListChanged, AddressOf ListChanged
 
         Me.DataGridView1.DataSource = list
+        ' Attached after the binding, so the grid takes each change in before the handler
+        ' re-sorts it.
+        AddHandler list.ListChanged, AddressOf ListChanged
         ' Reports each bound column's initial visibility so listeners start in sync with the grid.
         For Each node As XmlNode In _columns
             Dim istrue As Boolean = (LCase(node.InnerText) = "true")
@@ -322,10 +328,10 @@ Public Class frmUsers
 
     Private Sub ListChanged(sender As Object, e As ListChangedEventArgs)
         Try
-            ' A stato change resets the user's timer. In virtual mode the write goes through
-            ' CellValuePushed into timeCollection. With no timer column, Cells(-1) throws and the
-            ' outer Try swallows it.
-            If e.ListChangedType = ListChangedType.ItemChanged AndAlso e.PropertyDescriptor.DisplayName = "stato" AndAlso Not DataGridView1.DataSource Is Nothing Then
+            ' A stato change resets the user's timer while the grid shows this list. In virtual mode
+            ' the write goes through CellValuePushed into timeCollection. With no timer column,
+            ' Cells(-1) throws and the outer Try swallows it.
+            If e.ListChangedType = ListChangedType.ItemChanged AndAlso e.PropertyDescriptor.DisplayName = "stato" AndAlso DataGridView1.DataSource Is sender Then
                 'rimetto a 0 il contatore
                 If (Not Me.list.Item(e.NewIndex).stato = UserBase.Status.LOGGED_OUT) Then
                     DataGridView1.Rows(e.NewIndex).Cells(TimerPosition).Value = 0
@@ -334,7 +340,8 @@ Public Class frmUsers
             ElseIf e.ListChangedType = ListChangedType.ItemAdded AndAlso Not currentorderCol Is Nothing Then
                 ' New rows are re-sorted by the last clicked column and direction.
                 Me.DataGridView1.Sort(currentorderCol, direction)
-            ElseIf e.ListChangedType = ListChangedType.ItemAdded Then
+            End If
+            If e.ListChangedType = ListChangedType.ItemAdded Then
                 Try
                     If (Not customeridFilter = -1) Then
                         Dim u As User = Me.list.Item(e.NewIndex)
@@ -356,16 +363,16 @@ Public Class frmUsers
 
     ''' <summary>
     ''' Mirrors ListChanged for the filtered list, and drops users who log out while the filter is
-    ''' on.
+    ''' on. A filtered list the grid no longer shows changes nothing.
     ''' </summary>
     Private Sub TmpListChanged(sender As Object, e As ListChangedEventArgs)
 
-        If e.ListChangedType = ListChangedType.ItemChanged AndAlso e.PropertyDescriptor.DisplayName = "stato" AndAlso Not DataGridView1.DataSource Is Nothing AndAlso Not tmplist.Item(e.NewIndex).stato = UserBase.Status.LOGGED_OUT Then
+        If e.ListChangedType = ListChangedType.ItemChanged AndAlso e.PropertyDescriptor.DisplayName = "stato" AndAlso DataGridView1.DataSource Is sender AndAlso Not tmplist.Item(e.NewIndex).stato = UserBase.Status.LOGGED_OUT AndAlso TimerPosition > -1 Then
             DataGridView1.Rows(e.NewIndex).Cells(TimerPosition).Value = 0
 
         ElseIf e.ListChangedType = ListChangedType.ItemAdded AndAlso Not currentorderCol Is Nothing Then
             Me.DataGridView1.Sort(currentorderCol, direction)
-        ElseIf e.ListChangedType = ListChangedType.ItemChanged AndAlso e.PropertyDescriptor.DisplayName = "stato" AndAlso Not DataGridView1.DataSource Is Nothing AndAlso tmplist.Item(e.NewIndex).stato = UserBase.Status.LOGGED_OUT Then
+        ElseIf e.ListChangedType = ListChangedType.ItemChanged AndAlso e.PropertyDescriptor.DisplayName = "stato" AndAlso DataGridView1.DataSource Is sender AndAlso tmplist.Item(e.NewIndex).stato = UserBase.Status.LOGGED_OUT Then
             tmplist.Remove(tmplist.Item(e.NewIndex))
 
         End If
@@ -375,13 +382,14 @@ Public Class frmUsers
         Try
             If e.ColumnIndex = 0 Then
                 If DataGridView1.Rows(e.RowIndex) IsNot Nothing AndAlso e.RowIndex <= DataGridView1.RowCount - 1 Then
-                    e.Value = imagecollection.Item(DataGridView1.Rows(e.RowIndex).Cells(2).Value)
+                    e.Value = imagecollection.Item(DataGridView1.DataSource(e.RowIndex).stato)
                 Else
                     e.Value = imagecollection.Item(0)
                 End If
             ElseIf e.ColumnIndex = Me.TimerPosition Then
-                If timeCollection.ContainsKey(e.RowIndex) Then
-                    e.Value = timeCollection.Item(e.RowIndex)
+                Dim u As User = DataGridView1.DataSource(e.RowIndex)
+                If timeCollection.ContainsKey(u) Then
+                    e.Value = timeCollection.Item(u)
                 Else
                     e.Value = 0
                 End If
@@ -416,12 +424,13 @@ Public Class frmUsers
     Private Sub DataGridView1_CellValuePushed(sender As Object, e As DataGridViewCellValueEventArgs) Handles DataGridView1.CellValuePushed
         Try
 
-            ' The value follows the row position, not the user shown in it.
+            ' The value follows the user shown in the row, not the row position.
             If e.ColumnIndex = TimerPosition Then
-                If timeCollection.ContainsKey(e.RowIndex) Then
-                    timeCollection.Item(e.RowIndex) = e.Value
+                Dim u As User = DataGridView1.DataSource(e.RowIndex)
+                If timeCollection.ContainsKey(u) Then
+                    timeCollection.Item(u) = e.Value
                 Else
-                    timeCollection.Add(e.RowIndex, e.Value)
+                    timeCollection.Add(u, e.Value)
                 End If
             End If
         Catch ex As Exception
