@@ -401,6 +401,16 @@ Public Class AdminViewsTests
         view.ImpostaPercCallsToolStripMenuItem.PerformClick()
         Assert.True(summer.PercCallAuto AndAlso autumn.PercCallAuto)
         Assert.Equal({2, 3}, recalculated.OrderBy(Function(id) id))
+
+        ' After a click on a header, a new campaign joins the view once.
+        ClickHeader(grid, 1)
+        view.list.Add(New campaign With {.id = "4", .name = "winter"})
+        Assert.Equal(4, grid.RowCount)
+        ' A column shown again goes back to its place.
+        For Each i In {1, 2, 2}
+            view.SelezionaColonneToolStripMenuItem.DropDownItems(i).PerformClick()
+        Next
+        Assert.Equal({"status", "enabled", "isopen"}, grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) CStr(c.Tag)))
         Assert.Empty(uiErrors)
     End Sub
 

@@ -108,15 +108,14 @@ Partial Public Class frmCampaigns
             Dim ci As Integer = 0
             For Each v As Xml.XmlNode In _columns
                 If v Is node Then Exit For
-                ci = ci + 1
+                If DataGridView1.Columns.Cast(Of DataGridViewColumn)().Any(Function(col) col.Tag = v.Name) Then ci = ci + 1
             Next
 
             If ci > DataGridView1.Columns.Count - 1 Then
                 ci = DataGridView1.Columns.Count
             End If
-            ' The column goes back to its configured place: ci is the node's index in the XML
-            ' list, clamped to the column count. With the node fifth of eight and three columns
-            ' shown, ci becomes 3 and the column is appended.
+            ' The column goes back to its configured place: ci counts the nodes before this one
+            ' that have a column in the grid, clamped to the column count.
             createColumn(node, cIndex, ci)
             cIndex = cIndex + 1
         Else
@@ -152,9 +151,11 @@ Partial Public Class frmCampaigns
 
     Private Sub frmCampaigns_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.list = New campaigns.AsyncBindableList(Of campaign)(Me.DataGridView1)
-        AddHandler Me.list.ListChanged, AddressOf ListChanged
         AddHandler Me.list.AddingNew, AddressOf ListAdded
         Me.DataGridView1.DataSource = Me.list
+        ' Attached after the binding, so the grid takes each change in before the handler
+        ' re-sorts it.
+        AddHandler Me.list.ListChanged, AddressOf ListChanged
 
         ' Every bound column is announced, hidden ones included, so listeners learn the starting
         ' visibility. This runs at Load because handlers can only be attached after New returns.
