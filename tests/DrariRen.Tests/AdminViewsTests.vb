@@ -68,6 +68,12 @@ Public Class AdminViewsTests
         t.Start()
     End Sub
 
+    ''' <summary>A click on a column header, as the grid raises it.</summary>
+    Private Shared Sub ClickHeader(grid As DataGridView, column As Integer)
+        GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid,
+            {New DataGridViewCellMouseEventArgs(column, -1, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))})
+    End Sub
+
     Private Shared Sub Choose(grid As DataGridView, ParamArray rows As Integer())
         grid.ClearSelection()
         For Each r In rows
@@ -113,6 +119,12 @@ Public Class AdminViewsTests
         WaitUntil(Function() pruned.Count = 1, "Prune reached no delegate")
         Assert.Same(ann, pruned.Single())
 
+        ' A message window closed without Invia sends nothing.
+        Choose(grid, 1)
+        OnNextDialog(Sub(dialog) dialog.Close())
+        view.MessageToolStripMenuItem.PerformClick()
+        Thread.Sleep(300)
+        Assert.Empty(sent)
         Choose(grid, 1)
         OnNextDialog(Sub(dialog)
                          Dim box = DirectCast(dialog, DrariRen.frmMessage)
@@ -134,23 +146,75 @@ Public Class AdminViewsTests
         WaitUntil(Function() grid.RowCount = 1, "cyd stayed in the filtered view")
         Assert.Equal("ann", grid.Rows(0).Cells(1).Value)
         Assert.Equal(UserBase.Status.TALKING, bob.stato)
+        ' After a click on a header, a user who logs in joins the view once, filtered or not.
+        ClickHeader(grid, 1)
+        registry.Add(New User With {.id = "4", .login = "dan", .station = "104", .customer_id = "7", .customer_name = "Acme", .stato = UserBase.Status.ready_auto})
+        Assert.Equal(2, grid.RowCount)
+        view.CustomerToolStripMenuItem.PerformClick()
+        view.CustomerToolStripMenuItem.DropDownItems(0).PerformClick()
+        registry.Add(New User With {.id = "5", .login = "eve", .station = "105", .customer_id = "8", .customer_name = "Beta", .stato = UserBase.Status.ready_auto})
+        Assert.Equal(5, grid.RowCount)
         view.ChiudiFinestraToolStripMenuItem.PerformClick()
         Assert.False(view.Visible)
         Assert.Empty(uiErrors)
     End Sub
 
     <Fact>
+    Public Sub UsersViewKeepsEachUsersTimeAndIconThroughSortsFiltersAndHiddenColumns()
+        Dim view = Open(New frmUsers(Columns("<status type=""image"">true</status><login type=""string"" bind=""login"">true</login>" &
+            "<state type=""string"" bind=""stato"">true</state><time type=""integer"" istimer=""true"">true</time>")))
+        Dim registry As New users With {.bindable = view.list}
+        Dim ann As New User With {.id = "1", .login = "ann", .station = "101", .customer_id = "7", .stato = UserBase.Status.ready_auto}
+        Dim bob As New User With {.id = "2", .login = "bob", .station = "102", .customer_id = "8", .stato = UserBase.Status.TALKING}
+        Dim cyd As New User With {.id = "3", .login = "cyd", .station = "103", .customer_id = "7", .stato = UserBase.Status.ready_auto}
+        For Each u In {ann, bob, cyd}
+            registry.Add(u)
+        Next
+        Dim grid = view.DataGridView1
+        Dim times = Function() grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(1).Value & "=" & r.Cells(3).Value)
+        Dim filter = Sub(tag As String)
+                         view.CustomerToolStripMenuItem.PerformClick()
+                         view.CustomerToolStripMenuItem.DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) CStr(i.Tag) = tag).PerformClick()
+                     End Sub
+        For r = 0 To 2
+            grid.Rows(r).Cells(3).Value = 10 * (r + 1)
+        Next
+        grid.Sort(grid.Columns(1), ComponentModel.ListSortDirection.Descending)
+        Assert.Equal({"cyd=30", "bob=20", "ann=10"}, times())
+
+        ' A state change resets only its own user's time, whichever list the grid shows.
+        filter("7")
+        Assert.Equal({"cyd=30", "ann=10"}, times())
+        bob.stato = UserBase.Status.ready_auto
+        Assert.Equal({"cyd=30", "ann=10"}, times())
+        filter("-1")
+        ann.stato = UserBase.Status.TALKING
+        Assert.Equal({"cyd=30", "bob=20", "ann=0"}, times())
+
+        ' With the login column hidden, each row still draws the icon of its user's state.
+        view.SelezionaColonneToolStripMenuItem.DropDownItems("login").PerformClick()
+        Assert.NotNull(grid.Rows(0).Cells(0).Value)
+        Assert.Same(grid.Rows(0).Cells(0).Value, grid.Rows(1).Cells(0).Value)
+        Assert.NotSame(grid.Rows(0).Cells(0).Value, grid.Rows(2).Cells(0).Value)
+
+        ' With the time column hidden, a filtered user's state still changes.
+        view.SelezionaColonneToolStripMenuItem.DropDownItems("time").PerformClick()
+        filter("7")
+        cyd.stato = UserBase.Status.TALKING
+        Assert.Equal(UserBase.Status.TALKING, cyd.stato)
+
+        ' Columns shown again go back to their places.
+        For Each name In {"state", "time", "state"}
+            view.SelezionaColonneToolStripMenuItem.DropDownItems(name).PerformClick()
+        Next
+        Assert.Equal({"status", "state", "time"}, grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) CStr(c.Tag)))
+        Assert.Empty(uiErrors)
+    End Sub
+
+    <Fact>
     Public Sub LinesViewDrawsEachStateAndCleansRemovesAndFindsStations()
         Dim view = Open(New frmLines(ChannelType.Station, Columns(LineColumns)))
-        ' Art of the test's own, one colour per icon, in place of the blank placeholders.
-        view.ImageList1.Images.Clear()
-        For Each c In {Color.Green, Color.Blue, Color.Yellow, Color.Red, Color.Gray}
-            Dim art As New Bitmap(16, 16)
-            Using g = Graphics.FromImage(art)
-                g.Clear(c)
-            End Using
-            view.ImageList1.Images.Add(art)
-        Next
+        Paint(view)
         Dim s101 As New station With {.id = "101"}, s102 As New station With {.id = "102", .state = line.status.CONNECTED}, s103 As New station With {.id = "103"}
         For Each s In {s101, s102, s103}
             s.eventdispatcher.state = True
@@ -182,6 +246,52 @@ Public Class AdminViewsTests
         view.CercaToolStripMenuItem.PerformClick()
         Assert.True(grid.Rows(2).Selected)
         Assert.False(grid.Rows(0).Selected)
+        Assert.Empty(uiErrors)
+    End Sub
+
+    ''' <summary>Art of the test's own, one colour per icon, in place of the blank placeholders.</summary>
+    Private Shared Sub Paint(view As frmLines)
+        view.ImageList1.Images.Clear()
+        For Each c In {Color.Green, Color.Blue, Color.Yellow, Color.Red, Color.Gray}
+            Dim art As New Bitmap(16, 16)
+            Using g = Graphics.FromImage(art)
+                g.Clear(c)
+            End Using
+            view.ImageList1.Images.Add(art)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub LinesViewFollowsEachLinesStateAndTimeWhenColumnsAreHiddenOrSorted()
+        Dim view = Open(New frmLines(ChannelType.Station, Columns(LineColumns)))
+        Paint(view)
+        Dim free As New station With {.id = "101"}, busy As New station With {.id = "102", .state = line.status.CONNECTED}
+        For Each s In {free, busy}
+            s.eventdispatcher.state = True
+            view.list.Add(s)
+        Next
+        Dim grid = view.DataGridView1
+        Dim icon = Function(row As Integer) DirectCast(grid.Rows(row).Cells(0).Value, Bitmap).GetPixel(8, 8).ToArgb()
+        ' With the id column hidden the icons and the timers still read each line's state: the
+        ' connected line counts its seconds, the free one does not.
+        view.SelezionaColonneToolStripMenuItem.DropDownItems("id").PerformClick()
+        Assert.Equal(Color.Red.ToArgb(), icon(1))
+        WaitUntil(Function() grid.Rows(1).Cells(2).Value > 0, "the connected line counted nothing")
+        Assert.Equal(0, grid.Rows(0).Cells(2).Value)
+        ' Sorted, each line keeps its own seconds.
+        Dim counted = grid.Rows(1).Cells(2).Value
+        grid.Sort(grid.Columns(1), ComponentModel.ListSortDirection.Descending)
+        Assert.Same(busy, view.list(0))
+        Assert.Equal(counted, grid.Rows(0).Cells(2).Value)
+        ' With the time column hidden, a line's state still changes.
+        view.SelezionaColonneToolStripMenuItem.DropDownItems("time").PerformClick()
+        free.state = line.status.RINGING
+        Assert.Equal(Color.Yellow.ToArgb(), icon(1))
+        ' Columns shown again go back to their places.
+        For Each name In {"state", "time", "state"}
+            view.SelezionaColonneToolStripMenuItem.DropDownItems(name).PerformClick()
+        Next
+        Assert.Equal({"status", "state", "time"}, grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) CStr(c.Tag)))
         Assert.Empty(uiErrors)
     End Sub
 
@@ -291,6 +401,16 @@ Public Class AdminViewsTests
         view.ImpostaPercCallsToolStripMenuItem.PerformClick()
         Assert.True(summer.PercCallAuto AndAlso autumn.PercCallAuto)
         Assert.Equal({2, 3}, recalculated.OrderBy(Function(id) id))
+
+        ' After a click on a header, a new campaign joins the view once.
+        ClickHeader(grid, 1)
+        view.list.Add(New campaign With {.id = "4", .name = "winter"})
+        Assert.Equal(4, grid.RowCount)
+        ' A column shown again goes back to its place.
+        For Each i In {1, 2, 2}
+            view.SelezionaColonneToolStripMenuItem.DropDownItems(i).PerformClick()
+        Next
+        Assert.Equal({"status", "enabled", "isopen"}, grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) CStr(c.Tag)))
         Assert.Empty(uiErrors)
     End Sub
 
@@ -313,6 +433,17 @@ Public Class AdminViewsTests
     End Sub
 
     <Fact>
+    Public Sub DataprovidersViewShowsAColumnAgainInItsPlace()
+        Dim view = Open(New frmDataproviders(Columns("<status type=""image"">true</status><id type=""string"" bind=""id"">true</id>" &
+            "<state type=""string"" bind=""state"">true</state>")))
+        Dim items = view.SelezionaColonneToolStripMenuItem.DropDownItems
+        items(0).PerformClick()
+        items(1).PerformClick()
+        items(1).PerformClick()
+        Assert.Equal({"id", "state"}, view.DataGridView1.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) CStr(c.Tag)))
+    End Sub
+
+    <Fact>
     Public Sub AlarmsPanelListsAlarmsAddedFromAnyThreadAndDropsThemByOwnerAndId()
         Dim host = Open(New Form())
         Dim panel As New alarmsMgr With {.Dock = DockStyle.Fill}
@@ -331,6 +462,24 @@ Public Class AdminViewsTests
         WaitUntil(Function() panel.ListView1.Items.Count = 1, "the trunk's alarms stayed")
         Assert.Equal("acd", panel.ListView1.Items(0).SubItems(2).Text)
         Assert.Equal("acd", panel.alarmDict.Single().owner)
+        Assert.Empty(uiErrors)
+    End Sub
+
+    <Fact>
+    Public Sub AlarmsPanelKeepsTheAlarmsAddedAndRemovedFromSeveralThreadsAtOnce()
+        Dim host = Open(New Form())
+        Dim panel As New alarmsMgr With {.Dock = DockStyle.Fill}
+        host.Controls.Add(panel)
+        ' Four pools raise 100 alarms each at the same time and drop every other one.
+        Dim raise = Sub(pool As String)
+                        For i = 1 To 100
+                            panel.add(New alarm With {.level = 1, .owner = pool, .id = CStr(i), .type = "busy", .info = "all lines busy"})
+                            If i Mod 2 = 0 Then panel.remove(pool, CStr(i - 1))
+                        Next
+                    End Sub
+        Task.WaitAll({"a", "b", "c", "d"}.Select(Function(pool) Task.Run(Sub() raise(pool))).ToArray())
+        Assert.Equal(200, panel.alarmDict.Count)
+        Application.DoEvents()
         Assert.Empty(uiErrors)
     End Sub
 
