@@ -62,14 +62,8 @@ Public Class MailTests
             m.smtp.port = closedPort
             Assert.IsAssignableFrom(Of SmtpException)(m.send())
         End Using
-    End Sub
 
-    <Fact>
-    Public Sub AFailedAsyncSendCompletesWithItsError()
-        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        listener.Start()
-        Dim closedPort = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
-        listener.Stop()
+        ' A failed asynchronous send completes too, with its error.
         Dim completed As New ManualResetEvent(False)
         Dim failure As Exception = Nothing
         Using m = NewMail("never async")

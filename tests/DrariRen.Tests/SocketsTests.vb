@@ -31,6 +31,22 @@ Public Class SocketsTests
                                      .DelegateConnectCallbackError = Sub(e, s) Return, .DelegateConnectionError = Sub(e, s) Return}
     End Function
 
+    Private Shared Function ClosedPort() As Integer
+        Dim listener = Listen()
+        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
+        listener.Stop()
+        Return port
+    End Function
+
+    ' A client left to retry every interval ms on its own, once its first connect to the closed port is refused.
+    Private Shared Function RefusedClient(port As Integer, interval As Integer, failed As EventWaitHandle) As AsyncClient
+        Dim client As New AsyncClient With {.IpAddress = "127.0.0.1", .Port = port, .keepalive = 0, .PollingTimerAfterNoConnection = interval}
+        AddHandler client.EvConnectCallbackError, Sub(e, s) failed.Set()
+        client.Connect()
+        Assert.True(failed.WaitOne(5000))
+        Return client
+    End Function
+
     <Fact>
     Public Sub AsyncClientConnectsSendsWithCrLfReceivesFramesAndKeepsAlive()
         Dim listener = Listen()
@@ -102,21 +118,16 @@ Public Class SocketsTests
 
     <Fact>
     Public Sub RetriesResumeAfterDisconnectWithoutReconnectIsLifted()
-        Dim listener = Listen()
-        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        listener.Stop()
+        Dim port = ClosedPort()
         Dim failed As New AutoResetEvent(False)
-        Dim client As New AsyncClient With {.IpAddress = "127.0.0.1", .Port = port, .keepalive = 0, .PollingTimerAfterNoConnection = 200}
-        AddHandler client.EvConnectCallbackError, Sub(e, s) failed.Set()
-        client.Connect()
-        Assert.True(failed.WaitOne(5000))
+        Dim client = RefusedClient(port, 200, failed)
         ' The pending retry finds reconnecting turned off.
         client.Disconnect(True)
         Thread.Sleep(500)
         client.Disconnect(False)
         client.Connect()
         Assert.True(failed.WaitOne(5000))
-        listener = New TcpListener(IPAddress.Loopback, port)
+        Dim listener As New TcpListener(IPAddress.Loopback, port)
         listener.Start()
         Assert.True(listener.AcceptTcpClientAsync().Wait(5000))
         client.Dispose()
@@ -125,16 +136,10 @@ Public Class SocketsTests
 
     <Fact>
     Public Sub ADisposedClientRetriesNoMore()
-        Dim listener = Listen()
-        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        listener.Stop()
-        Dim failed As New ManualResetEvent(False)
-        Dim client As New AsyncClient With {.IpAddress = "127.0.0.1", .Port = port, .keepalive = 0, .PollingTimerAfterNoConnection = 300}
-        AddHandler client.EvConnectCallbackError, Sub(e, s) failed.Set()
-        client.Connect()
-        Assert.True(failed.WaitOne(5000))
+        Dim port = ClosedPort()
+        Dim client = RefusedClient(port, 300, New ManualResetEvent(False))
         client.Dispose()
-        listener = New TcpListener(IPAddress.Loopback, port)
+        Dim listener As New TcpListener(IPAddress.Loopback, port)
         listener.Start()
         Thread.Sleep(1000)
         Assert.False(listener.Pending())
@@ -216,9 +221,7 @@ Public Class SocketsTests
 
     <Fact>
     Public Sub ConnectFailuresReachTheErrorDelegatesAndSyncConnectReportsFalse()
-        Dim listener = Listen()
-        Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        listener.Stop()
+        Dim port = ClosedPort()
         Dim refused As New ManualResetEvent(False)
         Dim client As New AsyncClient With {.IpAddress = "127.0.0.1", .Port = port, .keepalive = 0,
                                             .DelegateConnectCallbackError = Sub(e, s) refused.Set()}
