@@ -117,15 +117,15 @@ not_handled:
                             DataRecieved(client, handlingdata)
                         Else
                             BuildLog(Level.DEBUG, getClientHandle(client) & " -> Receiving partial:" & handlingdata, defaultlogfilename)
-                            client.BeginReceive(stateObj.buffer, 0, 1024, 0, AddressOf DefaultReadCallback, stateObj)
+                            client.BeginReceive(stateObj.buffer, 0, StateObject.BufferSize, SocketFlags.None, AddressOf DefaultReadCallback, stateObj)
 
                         End If
                     End If
                 Else
-                    client.BeginReceive(stateObj.buffer, 0, 1024, 0, AddressOf DefaultReadCallback, stateObj)
+                    client.BeginReceive(stateObj.buffer, 0, StateObject.BufferSize, SocketFlags.None, AddressOf DefaultReadCallback, stateObj)
                 End If
             Catch ex_ As SocketException
-                If ex_.ErrorCode = 10054 OrElse ex_.ErrorCode = 10053 Then
+                If ex_.ErrorCode = SocketError.ConnectionReset OrElse ex_.ErrorCode = SocketError.ConnectionAborted Then
                     BuildLog(Level.ERR, ex_, getClientHandle(client) & "-> SOCKET END. ERROR CODE: " & ex_.ErrorCode, defaultlogfilename)
                     SocketLost(client)
                 Else
@@ -143,7 +143,7 @@ not_handled:
                 Dim state As StateObject = New StateObject()
                 state.workSocket = client
                 BuildLog(Level.DEBUG, getClientHandle(client) & " -> Begin Receive", defaultlogfilename)
-                client.BeginReceive(state.buffer, 0, 1024, 0, AddressOf DefaultReadCallback, state)
+                client.BeginReceive(state.buffer, 0, StateObject.BufferSize, SocketFlags.None, AddressOf DefaultReadCallback, state)
                 ReceiveSet = True
             Catch ex As SocketException
                 BuildLog(Level.ERR, ex, getClientHandle(client) & "-> SOCKET ERROR CODE: " & ex.ErrorCode, defaultlogfilename)
@@ -162,7 +162,7 @@ not_handled:
                 logHandler?.BuildLog(Level.DEBUG, "Sending to " & logip & ": " & data & EndOfSentence, logHandler.defaultlogfilename)
 
                 byteData2 = Encoding.UTF8.GetBytes(data & EndOfSentence)
-                client.BeginSend(byteData2, 0, byteData2.Length, 0, sendcallback, client)
+                client.BeginSend(byteData2, 0, byteData2.Length, SocketFlags.None, sendcallback, client)
             Catch ex As Exception
 
                 logHandler?.BuildLog(Level.DEBUG, ex, "", IIf(logfilename Is Nothing, logHandler.defaultlogfilename, logfilename))
