@@ -212,8 +212,6 @@ Public Class AsyncClient
             ' IpAddress must be a literal address. A host name makes Parse throw, and that is
             ' reported through ConnectionError.
             Dim remoteEP As New IPEndPoint(Net.IPAddress.Parse(IpAddress), Port)
-            Dim addr As SocketAddress
-            addr = remoteEP.Serialize()
             ClientSocket = New Socket(remoteEP.AddressFamily, SocketType.Stream, ProtocolType.Tcp)
             BuildLog(Level.Trace, "Tentativo di connessione verso " & IpAddress & "sulla porta " & Port)
 

@@ -156,13 +156,12 @@ not_handled:
             If data Is Nothing Then
                 Exit Sub
             End If
-            Dim bytedata() As Byte = Encoding.UTF8.GetBytes(data)
-            Dim byteData2() As Byte
+            Dim byteData() As Byte
             Try
                 logHandler?.BuildLog(Level.DEBUG, "Sending to " & logip & ": " & data & EndOfSentence, logHandler.defaultlogfilename)
 
-                byteData2 = Encoding.UTF8.GetBytes(data & EndOfSentence)
-                client.BeginSend(byteData2, 0, byteData2.Length, SocketFlags.None, sendcallback, client)
+                byteData = Encoding.UTF8.GetBytes(data & EndOfSentence)
+                client.BeginSend(byteData, 0, byteData.Length, SocketFlags.None, sendcallback, client)
             Catch ex As Exception
 
                 logHandler?.BuildLog(Level.DEBUG, ex, "", IIf(logfilename Is Nothing, logHandler.defaultlogfilename, logfilename))
