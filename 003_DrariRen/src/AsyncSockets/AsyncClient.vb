@@ -30,7 +30,7 @@ Public Class AsyncClient
     Private MainSocket As Socket
     Friend connectDone As New ManualResetEvent(False)
     ' accessible only from itself
-    Private WithEvents mTimer As New Timers.Timer
+    Private WithEvents ReconnectTimer As New Timers.Timer
     Private WithEvents KeepAliveTimer As New Timers.Timer
     Private _keepalive As Integer = 10
     Private reconnectingInProgress As Boolean = False
@@ -141,15 +141,15 @@ Public Class AsyncClient
             reconnectingInProgress = True
             ' A new one-shot timer is created each time, and assigning the WithEvents field moves
             ' the Handles binding to it.
-            mTimer = New Timers.Timer()
-            mTimer.AutoReset = False
-            mTimer.Interval = PollingTimerAfterNoConnection
-            mTimer.Start()
+            ReconnectTimer = New Timers.Timer()
+            ReconnectTimer.AutoReset = False
+            ReconnectTimer.Interval = PollingTimerAfterNoConnection
+            ReconnectTimer.Start()
         End If
 
     End Sub
 
-    Private Sub mTimer_Elapsed(sender As Object, e As ElapsedEventArgs) Handles mTimer.Elapsed
+    Private Sub ReconnectTimer_Elapsed(sender As Object, e As ElapsedEventArgs) Handles ReconnectTimer.Elapsed
         ' Cleared first, also when reconnecting is turned off, so that a later error (or a failure
         ' inside Connect) can schedule the next retry.
         reconnectingInProgress = False
@@ -268,7 +268,7 @@ Public Class AsyncClient
         ' Stops retrying and releases both timers, disconnects and closes the socket before
         ' dropping the reference, and the base dispose runs last.
         pDoNotTriggerReconnect = True
-        mTimer.Dispose()
+        ReconnectTimer.Dispose()
         KeepAliveTimer.Dispose()
         If Client IsNot Nothing AndAlso Client.Connected Then Client.Disconnect(False)
         If Client IsNot Nothing Then Client.Close()
