@@ -1,4 +1,3 @@
-Imports VAXSIPUSERAGENTCOMLib.cVaxSIPUserAgent
 Imports VAXSIPUSERAGENTCOMLib
 ''' <summary>
 ''' Every member forwards to the shared Var.Phone, so all Main instances drive one engine.

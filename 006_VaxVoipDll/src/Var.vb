@@ -1,4 +1,3 @@
-Imports VAXSIPUSERAGENTCOMLib.cVaxSIPUserAgent
 Imports VAXSIPUSERAGENTCOMLib
 
 ''' <summary>
