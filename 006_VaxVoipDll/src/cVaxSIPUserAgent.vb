@@ -123,7 +123,7 @@ Class cVaxSIPUserAgent
                                   ByVal sSIPProxy As String, ByVal bUseSoundDevice As Boolean, _
                                   ByVal nTotalLine As Integer) As Boolean
         Dim bRet As Boolean
-        Dim iRet As Integer
+        Dim nListenPort As Integer
         Dim sMyIP As String
 
         bRet = False
@@ -132,8 +132,8 @@ Class cVaxSIPUserAgent
         ' Scans listen ports 6060 to 6999 and keeps the first one that the agent accepts. Only
         ' error VAX_LISTEN_PORT_ERROR moves on to the next port. Any other error shows a message
         ' and stops the scan, because a different port would not help.
-        For iRet = 6060 To 6999
-            bRet = InitializeEx(False, sMyIP, iRet, sUserName, _
+        For nListenPort = 6060 To 6999
+            bRet = InitializeEx(False, sMyIP, nListenPort, sUserName, _
                     sLogin, sLoginPwd, sDisplayName, sDomainRealm, _
                     sSIPProxy, "", bUseSoundDevice, nTotalLine)
             If bRet = True Then
@@ -146,10 +146,10 @@ Class cVaxSIPUserAgent
             End If
         Next
 
-        ' When the For loop runs to its end without Exit For, iRet is left at 7000, one past the
+        ' When the For loop runs to its end without Exit For, nListenPort is left at 7000, one past the
         ' last port. So this test catches the case where all 940 ports were busy. A port that
-        ' worked leaves iRet below 7000.
-        If iRet >= 7000 Then
+        ' worked leaves nListenPort below 7000.
+        If nListenPort >= 7000 Then
             MsgBox("Cann't open SIP communication port.")
             Return False
         End If
@@ -172,7 +172,7 @@ Class cVaxSIPUserAgent
 
     Private Function OpenLines(ByVal sMyIP As String, ByVal nTotalNoOfLine As Integer) As Boolean
         Dim bRet As Boolean
-        Dim iRet As Integer
+        Dim nLineNo As Integer
         Dim nRtpPort As Short
         Dim nCount As Integer
 
@@ -181,8 +181,8 @@ Class cVaxSIPUserAgent
         ' (6999), so the two port ranges never overlap.
         nRtpPort = 7000
         nCount = 0
-        For iRet = 0 To nTotalNoOfLine - 1 Step 1
-            bRet = OpenLine(iRet, False, sMyIP, nRtpPort)
+        For nLineNo = 0 To nTotalNoOfLine - 1 Step 1
+            bRet = OpenLine(nLineNo, False, sMyIP, nRtpPort)
             If bRet = False Then
                 If VAX_LISTEN_PORT_ERROR <> GetVaxObjectError() Then
                     ShowErrorMsg()
@@ -192,7 +192,7 @@ Class cVaxSIPUserAgent
                 ' A listen-port failure does not move on to the next line. Stepping the loop
                 ' counter back makes the same line number be tried again with the next RTP port.
                 ' Any other error ends the whole method at once.
-                iRet = iRet - 1
+                nLineNo = nLineNo - 1
             End If
 
             nRtpPort = nRtpPort + 2
