@@ -884,7 +884,7 @@ Class cVaxSIPUserAgent
         End If
         Return bRet
     End Function
-    Public Sub DeactivateQosSIP(nLineNo As Integer)
+    Public Sub DeactivateQosRTP(nLineNo As Integer)
         m_objVaxVoIP.DeactivateQosRTP(nLineNo)
     End Sub
     Public Function GetAudioInDevId(ByVal nDeviceId As Integer) As Integer
@@ -949,7 +949,7 @@ Class cVaxSIPUserAgent
         Return m_objVaxVoIP.SelectVideoCodec(nCodecNo, m_nVideoQuality)
     End Function
 
-    Public Function DeSelectVideoCodecs(ByVal nCodecNo As Integer) As Boolean
+    Public Function DeselectVideoCodec(ByVal nCodecNo As Integer) As Boolean
         Return m_objVaxVoIP.DeselectVideoCodec(nCodecNo)
     End Function
 
