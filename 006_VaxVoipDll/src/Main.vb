@@ -103,11 +103,11 @@ Public Class Main
     End Function
 
     Sub SetMicVolume(ByVal value As Integer)
-        Dim bRes = Var.Phone.SetMicVolume(value)
+        Var.Phone.SetMicVolume(value)
     End Sub
 
     Sub SetSpkVolume(ByVal value As Integer)
-        Dim bRes = Var.Phone.SetSpkVolume(value)
+        Var.Phone.SetSpkVolume(value)
     End Sub
 
     Sub SetMicBoost(ByVal value As Boolean)
@@ -135,14 +135,11 @@ Public Class Main
     End Sub
 
     Function AcceptCall(ByVal nLineNo As Integer, ByVal sCallId As String, ByVal nInputDeviceId As Integer, ByVal nOutputDeviceId As Integer) As Boolean
-        ' If the engine returns a number, any nonzero value becomes True.
-        Dim bStatus = Convert.ToBoolean(Var.Phone.AcceptCall(nLineNo, sCallId, nInputDeviceId, nOutputDeviceId))
-        Return bStatus
+        Return Var.Phone.AcceptCall(nLineNo, sCallId, nInputDeviceId, nOutputDeviceId)
     End Function
 
     Function Hang(ByVal nLineNo As Integer) As Boolean
-        Dim bStatus = Convert.ToBoolean(Var.Phone.Disconnect(nLineNo))
-        Return bStatus
+        Return Var.Phone.Disconnect(nLineNo)
     End Function
 
     Function GetMicSoundLevel() As Integer
