@@ -233,16 +233,11 @@ Class cVaxSIPUserAgent
     End Sub
 
     Public Function UnRegisterToProxyREC() As Boolean
-        Dim bRet As Boolean
-        Dim bEnable As Boolean
-
-        bEnable = m_bEnableREC
-        If Not (bEnable) Then
+        If Not m_bEnableREC Then
             Return False
         End If
 
-        bRet = m_objVaxVoIP.UnRegisterToProxyREC
-        Return bRet
+        Return m_objVaxVoIP.UnRegisterToProxyREC
     End Function
 
     Public Function RegisterToProxyREC(ByVal bRegister As Boolean, ByVal nExpire As Integer, ByVal sUserName As String, _
@@ -380,10 +375,7 @@ Class cVaxSIPUserAgent
     End Function
 
     Public Function RegisterToProxy(ByVal nExpire As Integer) As Boolean
-        Dim bRet As Boolean
-
-        bRet = m_objVaxVoIP.RegisterToProxy(nExpire)
-        If bRet = False Then
+        If m_objVaxVoIP.RegisterToProxy(nExpire) = False Then
             ShowErrorMsg()
             Return False
         End If
