@@ -327,7 +327,7 @@ Public Class mail
         Return Nothing
     End Function
 
-    Private Sub lsmtpClient_SendCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles smtp.sendcompleted
+    Private Sub smtp_SendCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles smtp.sendcompleted
         ' Every send raises SendCompleted, a failed one with its error in the arguments' exception.
         ' CStr turns the user state back into the id.
         RaiseEvent SendCompleted(Me, New SendCompletedEventArgs(CStr(e.UserState), e.Error))
