@@ -108,18 +108,18 @@ Public Class parser
     Public Function parseconfig(xml As XmlNode, ByRef paramClass As Object) As Integer
         Dim returnv As Integer = 0
         Try
-            Dim ParamObj As Type = paramClass.GetType
+            Dim paramType As Type = paramClass.GetType
             ' Each nested type is a category. Its properties are set with a Nothing target, so
             ' they must be Shared.
-            Dim categories As Type() = ParamObj.GetNestedTypes
-            For Each Obj In categories
-                BuildLog(Level.LOG_DUMP, "PARSING CATEGORY:" & Obj.Name)
-                Dim fields As PropertyInfo() = Obj.GetProperties
-                For Each prop In fields
+            Dim categories As Type() = paramType.GetNestedTypes
+            For Each category In categories
+                BuildLog(Level.LOG_DUMP, "PARSING CATEGORY:" & category.Name)
+                Dim props As PropertyInfo() = category.GetProperties
+                For Each prop In props
                     BuildLog(Level.LOG_DUMP, "PARSING FIELD:" & prop.Name)
                     ' Matches parameter rows whose process is the nested type's name and whose
                     ' name is the property name.
-                    Dim nodes As XmlNodeList = xml.SelectNodes(".//DocumentElement/parameter[process = """ & Obj.Name & """ and name = """ & prop.Name & """]")
+                    Dim nodes As XmlNodeList = xml.SelectNodes(".//DocumentElement/parameter[process = """ & category.Name & """ and name = """ & prop.Name & """]")
                     Try
                         ' No matching row and several matching rows both count as missing.
                         If nodes.Count = 1 Then
@@ -128,30 +128,30 @@ Public Class parser
                                     ' A missing value element or text CInt cannot convert throws
                                     ' here. The failure is logged and added to the count.
                                     prop.SetValue(Nothing, CInt(nodes(0)("value").InnerText))
-                                    BuildLog(Level.LOG_DUMP, Obj.Name & "." & prop.Name & " SET TO:" & nodes(0)("value").InnerText)
+                                    BuildLog(Level.LOG_DUMP, category.Name & "." & prop.Name & " SET TO:" & nodes(0)("value").InnerText)
                                 Case "System.String"
                                     If nodes(0)("value") IsNot Nothing Then
                                         prop.SetValue(Nothing, nodes(0)("value").InnerText)
-                                        BuildLog(Level.LOG_DUMP, Obj.Name & "." & prop.Name & " SET TO:" & nodes(0)("value").InnerText)
+                                        BuildLog(Level.LOG_DUMP, category.Name & "." & prop.Name & " SET TO:" & nodes(0)("value").InnerText)
                                     Else
                                         ' Only string properties accept a row without a value
                                         ' element; they are set to Nothing.
                                         prop.SetValue(Nothing, Nothing)
-                                        BuildLog(Level.LOG_DUMP, Obj.Name & "." & prop.Name & " SET TO: Nothing")
+                                        BuildLog(Level.LOG_DUMP, category.Name & "." & prop.Name & " SET TO: Nothing")
                                     End If
                                 Case "System.Double"
                                     prop.SetValue(Nothing, CDbl(nodes(0)("value").InnerText))
-                                    BuildLog(Level.LOG_DUMP, Obj.Name & "." & prop.Name & " SET TO:" & nodes(0)("value").InnerText)
+                                    BuildLog(Level.LOG_DUMP, category.Name & "." & prop.Name & " SET TO:" & nodes(0)("value").InnerText)
                                 Case "System.Boolean"
                                     prop.SetValue(Nothing, CBool(nodes(0)("value").InnerText))
-                                    BuildLog(Level.LOG_DUMP, Obj.Name & "." & prop.Name & " SET TO:" & nodes(0)("value").InnerText)
+                                    BuildLog(Level.LOG_DUMP, category.Name & "." & prop.Name & " SET TO:" & nodes(0)("value").InnerText)
                                 Case Else
                                     ' Any other type is accepted only if it is an enum, which is
                                     ' stored from the integer text.
                                     Select Case prop.PropertyType.BaseType.FullName
                                         Case "System.Enum"
                                             prop.SetValue(Nothing, CInt(nodes(0)("value").InnerText))
-                                            BuildLog(Level.LOG_DUMP, Obj.Name & "." & prop.Name & " SET TO:" & nodes(0)("value").InnerText)
+                                            BuildLog(Level.LOG_DUMP, category.Name & "." & prop.Name & " SET TO:" & nodes(0)("value").InnerText)
                                         Case Else
                                             returnv += 1
                                             BuildLog(Level.LOG_MAJO, "Parsing FAILED UNKNOWN TYPE FOR:" & prop.Name)
@@ -160,7 +160,7 @@ Public Class parser
                             End Select
                         Else
                             returnv += 1
-                            Throw New missingparameterexception(prop.Name, Obj.Name)
+                            Throw New missingparameterexception(prop.Name, category.Name)
                         End If
                     Catch ex As Exception
                         ' Per-property failures are logged and counted, and parsing continues with
