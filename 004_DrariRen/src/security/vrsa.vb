@@ -16,7 +16,7 @@ Public Class VRSA
         Public [private] As Object
     End Structure
     Private oRSA As New DrariRen.RSA.RSACrypto
-    Private syncProvider As RSACryptoServiceProvider
+    Private rsaProvider As RSACryptoServiceProvider
     Public Sub New()
     End Sub
     ''' <summary>
@@ -55,8 +55,8 @@ Public Class VRSA
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not disposedValue Then
             If disposing Then
-                If Me.syncProvider IsNot Nothing Then
-                    Me.syncProvider.Dispose()
+                If Me.rsaProvider IsNot Nothing Then
+                    Me.rsaProvider.Dispose()
                 End If
             End If
         End If
@@ -75,17 +75,17 @@ Public Class VRSA
     End Function
     Public Function getRsaParamWS() As PrivateAndPublicKey
         Dim returnvalue As New PrivateAndPublicKey
-        ' syncProvider is Nothing until GenerateKeySL or GenerateKeyWS has run.
-        returnvalue.private = Me.syncProvider.ExportParameters(True)
-        returnvalue.public = Me.syncProvider.ToXmlString(False)
+        ' rsaProvider is Nothing until GenerateKeySL or GenerateKeyWS has run.
+        returnvalue.private = Me.rsaProvider.ExportParameters(True)
+        returnvalue.public = Me.rsaProvider.ToXmlString(False)
         Return returnvalue
     End Function
     Public Function GenerateKeySL() As Boolean
         Try
             ' The new provider's private parameters are copied into oRSA, so both getters then
             ' return the same key.
-            Me.syncProvider = New RSACryptoServiceProvider
-            Dim source As RSAParameters = Me.syncProvider.ExportParameters(True)
+            Me.rsaProvider = New RSACryptoServiceProvider
+            Dim source As RSAParameters = Me.rsaProvider.ExportParameters(True)
             Dim dest As New DrariRen.RSA.RSAParameters
             dest.D = source.D
             dest.DP = source.DP
@@ -99,7 +99,7 @@ Public Class VRSA
             Me.oRSA.ImportParameters(dest)
             Return True
         Catch ex As Exception
-            ' If the import fails, syncProvider already holds the new provider while oRSA keeps
+            ' If the import fails, rsaProvider already holds the new provider while oRSA keeps
             ' its old key.
             Return False
         End Try
@@ -108,14 +108,14 @@ Public Class VRSA
         Try
             ' Only the provider gets a new key. oRSA keeps its previous key, so the two getters
             ' then differ.
-            Me.syncProvider = New RSACryptoServiceProvider
+            Me.rsaProvider = New RSACryptoServiceProvider
             Return True
         Catch ex As Exception
             Return False
         End Try
     End Function
     Public Function getRsaProvider() As RSACryptoServiceProvider
-        Return Me.syncProvider
+        Return Me.rsaProvider
     End Function
     ''' <summary>
     ''' set la clé priver, retourne la clé public correspondant
