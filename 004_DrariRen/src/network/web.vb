@@ -18,10 +18,8 @@ Public Class web
             ' there are fewer than two entries, the lookup throws and the catch handles it.
             If endpoint.Address = "127.0.0.1" Then
                 Dim strHostName As String
-                Dim strIPAddress As String
                 strHostName = System.Net.Dns.GetHostName()
-                strIPAddress = System.Net.Dns.GetHostEntry(strHostName).AddressList(1).ToString()
-                Return strIPAddress
+                Return System.Net.Dns.GetHostEntry(strHostName).AddressList(1).ToString()
             Else
                 Return endpoint.Address
             End If

@@ -11,8 +11,7 @@ Public Module images
         Dim bytes_array As Byte() = DirectCast(bytes, Byte())
         ' The stream stays open because GDI+ reads it for the Bitmap's whole lifetime.
         Dim stream As New IO.MemoryStream(bytes_array)
-        Dim toreturn As New Bitmap(stream)
-        Return toreturn
+        Return New Bitmap(stream)
     End Function
 End Module
 End Namespace

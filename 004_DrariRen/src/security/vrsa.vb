@@ -28,15 +28,13 @@ Public Class VRSA
         ' A fresh RSACrypto is used per call, so oRSA's key is neither used nor changed.
         Dim orsa1 As New DrariRen.RSA.RSACrypto
         orsa1.ImportParameters(RSAKeyInfo)
-        Dim tocrypt = orsa1.Encrypt(sourceb)
-        Return tocrypt
+        Return orsa1.Encrypt(sourceb)
     End Function
     Public Function Encrypt(Source As String, RSAKeyInfo As String) As Byte()
         Dim sourceb As Byte() = Encoding.UTF8.GetBytes(Source)
         Dim orsa1 As New DrariRen.RSA.RSACrypto
         orsa1.FromXmlString(RSAKeyInfo)
-        Dim tocrypt = orsa1.Encrypt(sourceb)
-        Return tocrypt
+        Return orsa1.Encrypt(sourceb)
     End Function
 
     Public Function Decrypt(source As Byte(), RSAKeyInfo As String) As String
