@@ -61,7 +61,7 @@ Public Class Form1
         Label2.Text = String.Format("Launcher v{0}", Application.ProductVersion)
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles buttonExit.Click
+    Private Sub buttonExit_Click(sender As Object, e As EventArgs) Handles buttonExit.Click
         Dispose()
         Application.Exit()
     End Sub
