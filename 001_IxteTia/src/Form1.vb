@@ -1,7 +1,5 @@
-Imports Microsoft.Win32
 Imports System.IO
 Imports System.Net
-Imports System.Security.Cryptography
 
 Public Class Form1
     #Region "Control Movement"
