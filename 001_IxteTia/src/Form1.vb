@@ -34,12 +34,11 @@ Public Class Form1
         Dim reader As New StreamReader(response)
         Dim responseread As String = reader.ReadToEnd()
 
-        Dim strToSearch As String = Version
         Dim nWhichPart As Integer = 0
         Dim nPos As Integer
 
         Do While (nWhichPart < 1000)
-            nPos = responseread.IndexOf(strToSearch)
+            nPos = responseread.IndexOf(Version)
             ' Only a match past index 0 counts. Version then takes the whole remote text, not just
             ' the matched part.
             If (nPos > 0) Then
