@@ -24,7 +24,7 @@ Partial Class Form1
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Form1))
-        Me.Label2 = New System.Windows.Forms.Label()
+        Me.labelVersion = New System.Windows.Forms.Label()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.buttonExit = New System.Windows.Forms.PictureBox()
         Me.picLogo = New System.Windows.Forms.PictureBox()
@@ -35,16 +35,16 @@ Partial Class Form1
         CType(Me.titleBar, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
-        'Label2
+        'labelVersion
         '
-        Me.Label2.AutoSize = True
-        Me.Label2.Font = New System.Drawing.Font("Corbel Light", 18.0!)
-        Me.Label2.ForeColor = System.Drawing.Color.DarkGray
-        Me.Label2.Location = New System.Drawing.Point(12, 42)
-        Me.Label2.Name = "Label2"
-        Me.Label2.Size = New System.Drawing.Size(161, 30)
-        Me.Label2.TabIndex = 2
-        Me.Label2.Text = "Launcher v{0}"
+        Me.labelVersion.AutoSize = True
+        Me.labelVersion.Font = New System.Drawing.Font("Corbel Light", 18.0!)
+        Me.labelVersion.ForeColor = System.Drawing.Color.DarkGray
+        Me.labelVersion.Location = New System.Drawing.Point(12, 42)
+        Me.labelVersion.Name = "labelVersion"
+        Me.labelVersion.Size = New System.Drawing.Size(161, 30)
+        Me.labelVersion.TabIndex = 2
+        Me.labelVersion.Text = "Launcher v{0}"
         '
         'Label1
         '
@@ -100,7 +100,7 @@ Partial Class Form1
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(34, Byte), Integer), CType(CType(42, Byte), Integer), CType(CType(49, Byte), Integer))
         Me.ClientSize = New System.Drawing.Size(800, 500)
-        Me.Controls.Add(Me.Label2)
+        Me.Controls.Add(Me.labelVersion)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.buttonExit)
         Me.Controls.Add(Me.titleBar)
@@ -116,7 +116,7 @@ Partial Class Form1
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents Label2 As Label
+    Friend WithEvents labelVersion As Label
     Friend WithEvents Label1 As Label
     Friend WithEvents buttonExit As PictureBox
     Friend WithEvents picLogo As PictureBox

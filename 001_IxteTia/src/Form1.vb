@@ -16,7 +16,7 @@ Public Class Form1
     ''' <summary>
     ''' The labels and logo start the same window drag. The exit image does not, so its Click closes the window.
     ''' </summary>
-    Private Sub control_MouseDown(sender As Object, e As MouseEventArgs) Handles picLogo.MouseDown, Label2.MouseDown, Label1.MouseDown
+    Private Sub control_MouseDown(sender As Object, e As MouseEventArgs) Handles picLogo.MouseDown, labelVersion.MouseDown, Label1.MouseDown
         ReleaseCapture()
         SendMessage(Me.Handle, &HA1, 2, 0)
     End Sub
@@ -55,7 +55,7 @@ Public Class Form1
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
         Me.Location = New Point(187, 500)
         ' Shows the assembly's product version, not the Version resource.
-        Label2.Text = String.Format("Launcher v{0}", Application.ProductVersion)
+        labelVersion.Text = String.Format("Launcher v{0}", Application.ProductVersion)
     End Sub
 
     Private Sub buttonExit_Click(sender As Object, e As EventArgs) Handles buttonExit.Click

@@ -12,7 +12,7 @@ Public Class LauncherTests
         Assert.Equal("1.0.0.0", FileVersionInfo.GetVersionInfo(GetType(IxteTia.Form1).Assembly.Location).ProductVersion)
         Dim form As New IxteTia.Form1()
         form.Show()
-        Assert.Equal("Launcher v1.0.0.0", form.Controls("Label2").Text)
+        Assert.Equal("Launcher v1.0.0.0", form.Controls("labelVersion").Text)
         Dim exitImage = DirectCast(form.Controls("buttonExit"), PictureBox)
         ' The press on the exit image starts no window drag, which would take the release its Click needs.
         GetType(PictureBox).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(exitImage, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
