@@ -1,10 +1,8 @@
 Imports MySql.Data.MySqlClient
-Imports DrariRen.idnt
 Imports DrariRen.logs
 Imports MySql.Data
 Imports System.Xml
 Imports System.Xml.Linq
-Imports Base
 Imports System.Data.SqlClient
 
 Public Class MySql
