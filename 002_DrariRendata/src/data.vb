@@ -1,9 +1,5 @@
 Imports MySql.Data.MySqlClient
 Imports DrariRen.logs
-Imports MySql.Data
-Imports System.Xml
-Imports System.Xml.Linq
-Imports System.Data.SqlClient
 
 Public Class MySql
     Inherits drariRenComponentBase
