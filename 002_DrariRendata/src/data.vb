@@ -28,9 +28,6 @@ Public Class MySql
         If conn_string IsNot Nothing Then
             connectionstring = conn_string
         End If
-        Dim st As StackTrace
-        st = New StackTrace()
-        Dim sfp As StackFrame = st.GetFrame(1)
     End Sub
     ''' <summary>
     ''' Returns True if the connection was already open or was opened here. On False, LastError
