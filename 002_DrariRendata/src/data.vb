@@ -199,12 +199,10 @@ Public Class MySql
             End If
             Dim dc As MySqlCommand
             dc = New MySqlCommand(Query, cn)
-            Dim dr As MySqlDataReader
             ' The reader holds the connection until it is closed. Connector/NET refuses
             ' another command on the same connection while a reader is open, so callers should
             ' close it, for example with CheckDatareaderAndCloseIt.
-            dr = dc.ExecuteReader()
-            Return dr
+            Return dc.ExecuteReader()
         Catch ex As Exception
             LastError = ex
             BuildLog(Level.Error, ex, , logfilename)
