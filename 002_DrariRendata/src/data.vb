@@ -274,7 +274,7 @@ Public Class MySql
         Catch ex As MySqlException
             ' 1062 is MySQL's duplicate-entry error. It is logged as a warning rather than an
             ' error, but the caller still gets -1 either way.
-            If ex.Number = 1062 Then
+            If ex.Number = MySqlErrorCode.DuplicateKeyEntry Then
                 LastError = ex
                 BuildLog(Level.Warning, ex, , logfilename)
                 Return -1
