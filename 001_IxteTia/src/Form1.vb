@@ -1,7 +1,5 @@
-Imports Microsoft.Win32
 Imports System.IO
 Imports System.Net
-Imports System.Security.Cryptography
 
 Public Class Form1
     #Region "Control Movement"
@@ -18,7 +16,7 @@ Public Class Form1
     ''' <summary>
     ''' The labels and logo start the same window drag. The exit image does not, so its Click closes the window.
     ''' </summary>
-    Private Sub control_MouseDown(sender As Object, e As MouseEventArgs) Handles picLogo.MouseDown, Label2.MouseDown, Label1.MouseDown
+    Private Sub control_MouseDown(sender As Object, e As MouseEventArgs) Handles picLogo.MouseDown, labelVersion.MouseDown, Label1.MouseDown
         ReleaseCapture()
         SendMessage(Me.Handle, &HA1, 2, 0)
     End Sub
@@ -36,12 +34,11 @@ Public Class Form1
         Dim reader As New StreamReader(response)
         Dim responseread As String = reader.ReadToEnd()
 
-        Dim strToSearch As String = Version
         Dim nWhichPart As Integer = 0
         Dim nPos As Integer
 
         Do While (nWhichPart < 1000)
-            nPos = responseread.IndexOf(strToSearch)
+            nPos = responseread.IndexOf(Version)
             ' Only a match past index 0 counts. Version then takes the whole remote text, not just
             ' the matched part.
             If (nPos > 0) Then
@@ -58,10 +55,10 @@ Public Class Form1
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
         Me.Location = New Point(187, 500)
         ' Shows the assembly's product version, not the Version resource.
-        Label2.Text = String.Format("Launcher v{0}", Application.ProductVersion)
+        labelVersion.Text = String.Format("Launcher v{0}", Application.ProductVersion)
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles buttonExit.Click
+    Private Sub buttonExit_Click(sender As Object, e As EventArgs) Handles buttonExit.Click
         Dispose()
         Application.Exit()
     End Sub

@@ -1,11 +1,5 @@
 Imports MySql.Data.MySqlClient
-Imports DrariRen.idnt
 Imports DrariRen.logs
-Imports MySql.Data
-Imports System.Xml
-Imports System.Xml.Linq
-Imports Base
-Imports System.Data.SqlClient
 
 Public Class MySql
     Inherits drariRenComponentBase
@@ -34,9 +28,6 @@ Public Class MySql
         If conn_string IsNot Nothing Then
             connectionstring = conn_string
         End If
-        Dim st As StackTrace
-        st = New StackTrace()
-        Dim sfp As StackFrame = st.GetFrame(1)
     End Sub
     ''' <summary>
     ''' Returns True if the connection was already open or was opened here. On False, LastError
@@ -208,12 +199,10 @@ Public Class MySql
             End If
             Dim dc As MySqlCommand
             dc = New MySqlCommand(Query, cn)
-            Dim dr As MySqlDataReader
             ' The reader holds the connection until it is closed. Connector/NET refuses
             ' another command on the same connection while a reader is open, so callers should
             ' close it, for example with CheckDatareaderAndCloseIt.
-            dr = dc.ExecuteReader()
-            Return dr
+            Return dc.ExecuteReader()
         Catch ex As Exception
             LastError = ex
             BuildLog(Level.Error, ex, , logfilename)
@@ -285,7 +274,7 @@ Public Class MySql
         Catch ex As MySqlException
             ' 1062 is MySQL's duplicate-entry error. It is logged as a warning rather than an
             ' error, but the caller still gets -1 either way.
-            If ex.Number = 1062 Then
+            If ex.Number = MySqlErrorCode.DuplicateKeyEntry Then
                 LastError = ex
                 BuildLog(Level.Warning, ex, , logfilename)
                 Return -1
