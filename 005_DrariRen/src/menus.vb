@@ -1,5 +1,3 @@
-Imports DrariRen.amicode
-
 ''' <summary>
 ''' It holds only the items enum, read as menus.items, and a sample menu tree.
 ''' </summary>

@@ -1,6 +1,5 @@
 Option Strict Off
 
-Imports Base, Base.WI, Base.cm
 Imports DrariRen.objects
 
 

@@ -1,7 +1,6 @@
 Option Strict Off
 Imports DrariRen.objects
 Imports DrariRen.Ami
-Imports DrariRen.ami.events
 
 Namespace ACD.events
 
