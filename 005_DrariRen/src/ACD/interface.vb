@@ -234,10 +234,7 @@ Public Class [interface]
 
         ' This call is synchronous and needs a prior login. The concise listing has one line per
         ' active channel.
-        Dim Modus = CType(connection.SendAction(New CommandAction("core show channels concise")), CommandResponse)
-
-
-        Return Modus.Result
+        Return CType(connection.SendAction(New CommandAction("core show channels concise")), CommandResponse).Result
 
 
     End Function
@@ -435,7 +432,7 @@ Public Class [interface]
         Try
             ' The handler id is discarded. True only means the action was written without an
             ' exception, not that Asterisk accepted it.
-            Dim responseHandler As Integer = connection.SendAction(Action, New ResponseHandler(Action, New AutoResetEvent(False)))
+            connection.SendAction(Action, New ResponseHandler(Action, New AutoResetEvent(False)))
             Return True
         Catch exc As Exception
             BuildLog(Level.ERROR_, exc)

@@ -887,7 +887,6 @@ Namespace Billing
                         html.Add(templatebank)
                     End With
 
-                    Dim paytdtest = (From el In html.Descendants("td") Where el.Value.StartsWith("[") AndAlso el.Value.EndsWith("]") Select el)
                     ' This runs after every table is in the tree, so header placeholders in the
                     ' details, totals and bank tables are all translated. Only td cells are
                     ' scanned, because the h1 subject is filled earlier. Any td whose text starts
@@ -904,16 +903,12 @@ Namespace Billing
                     Next
                 End With
 
-                Dim ris As New StringBuilder
-                ris.Append(html.ToString)
                 ' Append is False, so any existing file at filename is replaced; the same holds
                 ' for the local copy.
                 Dim sfilebuild As New StreamWriter(filename, False)
-                sfilebuild.Write(ris.ToString)
+                sfilebuild.Write(html.ToString)
                 sfilebuild.Flush()
                 sfilebuild.Close()
-                Dim pos As Integer = InStrRev(filename, "\")
-                Dim ris1 As New StringBuilder
                 Dim tmp As String
                 ' The local copy is edited as serialized text, so this match only works while id
                 ' is the first attribute written on the PayPal cell. The added hidden attribute
@@ -922,12 +917,11 @@ Namespace Billing
                 ' Points the logo host at localhost:8080 in the local copy only. The logo src must
                 ' keep the literal host invoices.example:8080 for this swap to apply.
                 tmp = Replace(tmp, "invoices.example:8080", "localhost:8080")
-                ris1.Append(tmp)
                 ' The local copy gets an underscore before the file name: "C:\inv\A12.html"
                 ' becomes "C:\inv\_A12.html". With no backslash InStrRev gives 0, so "A12.html"
                 ' becomes "_A12.html".
                 Dim sfile As New StreamWriter(filename.Insert(InStrRev(filename, "\"), "_"), False)
-                sfile.Write(ris1.ToString)
+                sfile.Write(tmp)
                 sfile.Flush()
                 sfile.Close()
                 ' Same amount as summaintotal and the PayPal button, stored as Decimal.

@@ -199,7 +199,7 @@ Public Class businesshour
                 Dim tstop As String = (From element In el.Elements("tstop") Select element.Value)(0)
 
                 If tstart IsNot Nothing AndAlso tstop IsNot Nothing Then
-                    Dim add As Boolean = (From item As DayAndMonthSlot In ExceptionSlotCollection
+                    Call (From item As DayAndMonthSlot In ExceptionSlotCollection
                                  Where item.Day = _data(0) AndAlso item.Month = _data(1)
                                  Select item)(0).AddTimeSlot(tstart, tstop)
                 End If
