@@ -600,25 +600,25 @@ Namespace Billing
                         ' Each cell is found by its placeholder id and renamed to "ID@rowid", so
                         ' ids stay unique across rows, e.g. row id 17 gives "PRODUCTCODE@17". The
                         ' placeholder text is then overwritten with the row data.
-                        Dim colproduct = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "PRODUCTCODE" Select b).First()
+                        Dim colproduct = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "PRODUCTCODE" Select b).First()
 
                         '   impostazione id della colonna
                         colproduct.SetAttributeValue("id", "PRODUCTCODE" & "@" & row.id)
                         '   popolamento della colonna 
                         colproduct.Value = row.path
-                        Dim col_desc = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "DESC" Select b).First()
+                        Dim col_desc = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "DESC" Select b).First()
 
                         '   impostazione id della colonna
                         col_desc.SetAttributeValue("id", "DESC" & "@" & row.id)
                         '   popolamento della colonna 
                         col_desc.Value = row.pathdesc
-                        Dim col_q = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "Q" Select b).First()
+                        Dim col_q = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "Q" Select b).First()
 
                         '   impostazione id della colonna
                         col_q.SetAttributeValue("id", "Q" & "@" & row.id)
                         '   popolamento della colonna 
                         col_q.Value = CStr(row.quantity)
-                        Dim col_up = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "UNITPRICE" Select b).First()
+                        Dim col_up = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "UNITPRICE" Select b).First()
 
                         col_up.SetAttributeValue("id", "UNITPRICE" & "@" & row.id)
                         ' "####.00" prints no thousands separator, always two decimals, and no
@@ -626,25 +626,25 @@ Namespace Billing
                         ' ".00". The decimal mark comes from info_supplier, so with "it-IT" 1234.5
                         ' gives "1234,50".
                         col_up.Value = row.price.ToString("####.00", info_supplier)
-                        Dim col_sub = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "SUBTOT" Select b).First()
+                        Dim col_sub = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "SUBTOT" Select b).First()
 
                         col_sub.SetAttributeValue("id", "SUBTOT" & "@" & row.id)
                         ' The subtotal is taken before discount: quantity 3 at 10.00 gives 30.00,
                         ' and the same amount feeds supTot.
                         col_sub.Value = (row.quantity * row.price).ToString("####.00", info_supplier)
                         supTot = supTot + row.quantity * row.price
-                        Dim col_discount = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "DISCOUNT" Select b).First()
+                        Dim col_discount = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "DISCOUNT" Select b).First()
 
                         col_discount.SetAttributeValue("id", "DISCOUNT" & "@" & row.id)
                         ' The discount column is discountabs per unit times quantity: 1.50 × 3
                         ' gives 4.50.
                         col_discount.Value = (row.discountabs * CType(row.quantity, Double)).ToString("####.00", info_supplier)
                         TotSupTerms = TotSupTerms + row.discountabs * row.quantity
-                        Dim col_tot = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "TOTAL" Select b).First()
+                        Dim col_tot = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "TOTAL" Select b).First()
 
                         col_tot.SetAttributeValue("id", "TOTAL" & "@" & row.id)
                         col_tot.Value = (row.price * row.quantity - row.discountabs * row.quantity).ToString("####.00", info_supplier)
-                        Dim col_vat = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "VAT" Select b).First()
+                        Dim col_vat = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "VAT" Select b).First()
 
                         col_vat.SetAttributeValue("id", "VAT" & "@" & row.id)
                         If Me.applyvat Then
@@ -655,7 +655,7 @@ Namespace Billing
                         Else
                             ' Without VAT the column shows a zero rate and nothing is added to the
                             ' VAT sum. If no row adds tax, the VAT total then prints as ".00".
-                            col_vat.Value = CInt(0).ToString("####.00", info_supplier) & "  %"
+                            col_vat.Value = 0.ToString("####.00", info_supplier) & "  %"
                         End If
 
                         ' Appends to the details table after its header row, keeping the order of
@@ -875,7 +875,7 @@ Namespace Billing
                         ''********************Add paypal button
                         Dim paypalstr = paypal.GetButton(Me.id,
                                     supTot - TotSupTerms + VAT,
-                                    CStr(Me.rows(0).currency), info_supplier, Nothing, Nothing,
+                                    Me.rows(0).currency, info_supplier, Nothing, Nothing,
                                     supplier.paypalbusiness)
                         ' The button is built for every document but added only to pro-formas.
                         ' Reading rows(0) needs at least one row; with an empty list the build
