@@ -511,8 +511,8 @@ Public Class [interface]
     Private Sub connection_Dial(sender As Object, e As DialEvent)
         ' These two lines run outside the Try, so an unparseable channel name is not logged by
         ' this handler.
-        Dim StationID = CleanChannel(e.Channel)
-        Dim type = getchanneltype(StationID)
+        Dim channelID = CleanChannel(e.Channel)
+        Dim type = getchanneltype(channelID)
 
         Try
 
@@ -525,7 +525,7 @@ Public Class [interface]
                         Case ACD.ChannelType.Local
 
                             If DelegateGetZombie Is Nothing = False Then
-                                Dim zombie = DelegateGetZombie(getchannelnr(StationID))
+                                Dim zombie = DelegateGetZombie(getchannelnr(channelID))
                                 If zombie Is Nothing = False Then
                                     If Not zombie.EventHandler Is Nothing Then
                                         Dim dialednumber As String = Nothing
@@ -548,7 +548,7 @@ Public Class [interface]
                                             Dim trunk As trunk = DelegateGetTrunkByNumber(zombie.JoinedChannelNR)
                                             With trunk
                                                 .channelid = e.Destination 'channel trunk connected
-                                                .JoinedChannelID = StationID 'zombie channel
+                                                .JoinedChannelID = channelID 'zombie channel
                                                 .JoinedChannelNR = zombie.id  'zombie
                                                 .JoinedChannelType = ACD.ChannelType.Local
                                                 .contact = zombie.contact
@@ -562,7 +562,7 @@ Public Class [interface]
 
                                         End If
 
-                                        zombie.EventHandler.Invoke(Me, New events.ZombieJoinEvent(CStr(interfaceid), StationID, zombie.id, dialednumber, e.Destination, destinationType, e.UniqueId))
+                                        zombie.EventHandler.Invoke(Me, New events.ZombieJoinEvent(CStr(interfaceid), channelID, zombie.id, dialednumber, e.Destination, destinationType, e.UniqueId))
 
                                     Else
 
@@ -586,7 +586,7 @@ Public Class [interface]
                             ' here, including a zombie that was not found, is swallowed.
                             Case "cancel", "noanswer", "busy", "answer", "congestion"
                                 Try
-                                    zombie.EventHandler.Invoke(Me, New events.HangUpEvent(CStr(interfaceid), StationID, zombie.id, type, CType([Enum].Parse(GetType(line.CallResults), e.DialStatus), line.CallResults), events.HangUpEvent.Mode.DIAL_END, e.UniqueId))
+                                    zombie.EventHandler.Invoke(Me, New events.HangUpEvent(CStr(interfaceid), channelID, zombie.id, type, CType([Enum].Parse(GetType(line.CallResults), e.DialStatus), line.CallResults), events.HangUpEvent.Mode.DIAL_END, e.UniqueId))
 
                                 Catch
 
@@ -612,17 +612,17 @@ Public Class [interface]
     Private Sub connection_BridgeEvent(sender As Object, e As BridgeEvent) Handles connection.BridgeEvent
         BuildLog(Level.NOTICE, "Bridge Event", "AsteriskIface")
 
-        Dim StationID = CleanChannel(e.Channel1)
+        Dim channelID = CleanChannel(e.Channel1)
 
-        Dim type = getchanneltype(StationID)
+        Dim type = getchanneltype(channelID)
 
-        Dim StationID2 = CleanChannel(e.Channel2)
+        Dim channelID2 = CleanChannel(e.Channel2)
 
-        Dim type2 = getchanneltype(StationID2)
+        Dim type2 = getchanneltype(channelID2)
 
         If type = ChannelType.Local AndAlso type2 = ChannelType.Station Then
 
-            Dim zombie = DelegateGetZombie(getchannelnr(StationID))
+            Dim zombie = DelegateGetZombie(getchannelnr(channelID))
             If Not zombie Is Nothing AndAlso zombie.EventHandler Is Nothing = False Then
 
                 zombie.EventHandler.Invoke(Me, New events.Station_Zombie_BridgeEvent(CStr(interfaceid), e.Channel1, e.CallerId1, e.Channel2, e.CallerId2))
@@ -631,7 +631,7 @@ Public Class [interface]
 
         ElseIf type = ChannelType.Trunk AndAlso type2 = ChannelType.Station Then
 
-            Dim trunk As trunk = DelegateGetTrunkByChannelId(interfaceid, StationID)
+            Dim trunk As trunk = DelegateGetTrunkByChannelId(interfaceid, channelID)
 
             If Not trunk Is Nothing AndAlso trunk.EventHandler Is Nothing = False Then
 
@@ -661,16 +661,16 @@ Public Class [interface]
             Catch ex As Exception
 
             End Try
-            Dim StationID = CleanChannel(e.Channel)
-            Dim type = getchanneltype(StationID)
+            Dim channelID = CleanChannel(e.Channel)
+            Dim type = getchanneltype(channelID)
             Dim zombie As Zombie
             Select Case type
                 Case ChannelType.Local
-                    zombie = DelegateGetZombieByChannelId(interfaceid, StationID)
+                    zombie = DelegateGetZombieByChannelId(interfaceid, channelID)
                     If zombie Is Nothing Then
                         ' This is a fallback for zombies not yet tied to a channel. For example,
                         ' "Local/1234@ctx-00a1" becomes "1234@ctx-00a1" and then "1234".
-                        Dim zombieid = Replace(StationID, "Local/", "")
+                        Dim zombieid = Replace(channelID, "Local/", "")
                         zombieid = Mid(zombieid, 1, InStr(zombieid, "@") - 1)
                         zombie = DelegateGetZombie(zombieid)
                         BuildLog(Level.NOTICE, CType(LogAction.CALC_ZOMBIE_BECAUSE_NOT_INITIALIZED, Integer), CStr(interfaceid), , e.Channel, , , , e.CallerIdNum, , CInt(TranslateCause(e.Cause)), "asterisk", New StackFrame(True), "ZOMBIE IS NOTHING. CALCULATE BY PARSING CHANNEL")
@@ -679,7 +679,7 @@ Public Class [interface]
                     If Not zombie Is Nothing Then
                         BuildLog(Level.NOTICE, CType(LogAction.COMMON_EVENT, Integer), CStr(interfaceid), , e.Channel, , , , e.CallerIdNum, , CInt(TranslateCause(e.Cause)), "asterisk", New StackFrame(True), "EVENT IS RAISED")
 
-                        zombie.EventHandler.Invoke(Me, New events.HangUpEvent(CStr(interfaceid), StationID, zombie.id, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId))
+                        zombie.EventHandler.Invoke(Me, New events.HangUpEvent(CStr(interfaceid), channelID, zombie.id, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId))
 
                     Else
                         BuildLog(Level.NOTICE, CType(LogAction.COMMON_EVENT, Integer), CStr(interfaceid), , e.Channel, , , , e.CallerIdNum, , CInt(TranslateCause(e.Cause)), "asterisk", New StackFrame(True), "ZOMBIE IS STILL NOTHING. EVENT NOT RAISED")
@@ -690,7 +690,7 @@ Public Class [interface]
                     ' Stations are found by caller ID number, not by channel name.
                     Dim station As station = DelegateGetStationByNumber(e.CallerIdNum)
                     If station Is Nothing = False Then
-                        station.EventHandler.Invoke(Me, New events.HangUpEvent(CStr(interfaceid), StationID, e.CallerIdNum, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId))
+                        station.EventHandler.Invoke(Me, New events.HangUpEvent(CStr(interfaceid), channelID, e.CallerIdNum, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId))
                     End If
 
                 Case ChannelType.Trunk
@@ -704,11 +704,11 @@ Public Class [interface]
                     If trunk Is Nothing = False Then
                         BuildLog(Level.NOTICE, CType(LogAction.COMMON_EVENT, Integer), CStr(interfaceid), , e.Channel, , , , e.CallerIdNum, , CInt(TranslateCause(e.Cause)), "asterisk", New StackFrame(True), "EVENT IS RAISED")
 
-                        trunk.EventHandler.Invoke(Me, New events.HangUpEvent(CStr(interfaceid), StationID, e.Channel, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId))
+                        trunk.EventHandler.Invoke(Me, New events.HangUpEvent(CStr(interfaceid), channelID, e.Channel, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId))
                     Else
                         ' Trunks with no registered owner still report their hangup through
                         ' UnmanagedEventHandler, together with the caller number.
-                        UnmanagedEventHandler.Invoke(Me, New events.HangUpEvent(CStr(interfaceid), StationID, e.Channel, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId, e.CallerIdNum))
+                        UnmanagedEventHandler.Invoke(Me, New events.HangUpEvent(CStr(interfaceid), channelID, e.Channel, type, TranslateCause(e.Cause), cause, events.HangUpEvent.Mode.HANGUP, e.UniqueId, e.CallerIdNum))
 
                     End If
                 Case ChannelType.ResultService
@@ -737,8 +737,8 @@ Public Class [interface]
     Private Sub connection_MeetMeJoin(sender As Object, e As MeetmeJoinEvent) Handles connection.MeetMeJoin
         BuildLog(Level.NOTICE, "Meet me =", "AsteriskIface")
 
-        Dim stationID = CleanChannel(e.Channel)
-        Dim type = getchanneltype(stationID)
+        Dim channelID = CleanChannel(e.Channel)
+        Dim type = getchanneltype(channelID)
 
         If type = ACD.ChannelType.Station Then
 
@@ -835,8 +835,8 @@ Public Class [interface]
 
     Private Sub connection_NewExten(sender As Object, e As NewExtenEvent) Handles connection.NewExten
 
-        Dim StationID = CleanChannel(e.Channel)
-        Dim type = getchanneltype(StationID)
+        Dim channelID = CleanChannel(e.Channel)
+        Dim type = getchanneltype(channelID)
         If type = ChannelType.Trunk Then
             Dim trunk As trunk = Nothing
             If DelegateGetTrunkByChannelId Is Nothing = False Then

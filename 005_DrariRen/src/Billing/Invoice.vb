@@ -504,10 +504,10 @@ Namespace Billing
                 ' "details" and be unique in the document.
                 Dim templaterow = (From el In html.Descendants() Where (el.Name.LocalName) = "table" And el.Attribute("id") = "details" Select el)(0)
 
-                ' supTot sums quantity × price before discounts, TotSupTerms sums discountabs ×
+                ' supTot sums quantity × price before discounts, totDiscounts sums discountabs ×
                 ' quantity, and VAT sums per-row tax only while applyvat is set.
-                Dim supTot, TotSupTerms As Double
-                TotSupTerms = 0
+                Dim supTot, totDiscounts As Double
+                totDiscounts = 0
                 supTot = 0
                 Dim VAT = 0.0
                 With templaterow
@@ -639,7 +639,7 @@ Namespace Billing
                         ' The discount column is discountabs per unit times quantity: 1.50 × 3
                         ' gives 4.50.
                         col_discount.Value = (row.discountabs * CType(row.quantity, Double)).ToString("####.00", info_supplier)
-                        TotSupTerms = TotSupTerms + row.discountabs * row.quantity
+                        totDiscounts = totDiscounts + row.discountabs * row.quantity
                         Dim col_tot = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "TOTAL" Select b).First()
 
                         col_tot.SetAttributeValue("id", "TOTAL" & "@" & row.id)
@@ -735,12 +735,12 @@ Namespace Billing
                     Dim templatetotpay = (From el In templateTotals.Descendants() Where (el.Name.LocalName) = "td" And el.Attribute("id") = "summaintotal" Select el)(0)
                     Dim templatediscount = (From el In templateTotals.Descendants() Where (el.Name.LocalName) = "td" And el.Attribute("id") = "totaldiscount" Select el)(0)
 
-                    templatediscount.Value = TotSupTerms.ToString("####.00", info_supplier)
+                    templatediscount.Value = totDiscounts.ToString("####.00", info_supplier)
                     templatetotnovat.Value = supTot.ToString("####.00", info_supplier)
                     templatetotvat.Value = VAT.ToString("####.00", info_supplier)
                     ' Total to pay is gross less discounts plus VAT. For one row of quantity 1,
                     ' price 100, discountabs 10 and 22% VAT: 100 − 10 + 19.80 = 109.80.
-                    templatetotpay.Value = ((supTot - TotSupTerms + VAT)).ToString("####.00", info_supplier)
+                    templatetotpay.Value = ((supTot - totDiscounts + VAT)).ToString("####.00", info_supplier)
 
                     ' The totals and bank tables are appended to the html element after body, not
                     ' inside it. The later html.Descendants searches still reach them.
@@ -874,7 +874,7 @@ Namespace Billing
 
                         ''********************Add paypal button
                         Dim paypalstr = paypal.GetButton(Me.id,
-                                    supTot - TotSupTerms + VAT,
+                                    supTot - totDiscounts + VAT,
                                     Me.rows(0).currency, info_supplier, Nothing, Nothing,
                                     supplier.paypalbusiness)
                         ' The button is built for every document but added only to pro-formas.
@@ -925,7 +925,7 @@ Namespace Billing
                 sfile.Flush()
                 sfile.Close()
                 ' Same amount as summaintotal and the PayPal button, stored as Decimal.
-                res.total = supTot - TotSupTerms + VAT
+                res.total = supTot - totDiscounts + VAT
                 Return res
             Catch ex As Exception
                 res.exception = ex

@@ -62,11 +62,11 @@ Namespace Billing
                     New XAttribute(inputTypeName, "hidden"),
                     New XAttribute(inputNameName, "bn"),
                     New XAttribute(inputValueName, "PP-BuyNowBF:btn_buynowCC_LG.gif:NonHosted")))
-            Dim f1b As XElement = form
+            Dim button As XElement = form
             ' This converts the form to text, replaces the placeholder and parses it back, which
-            ' gives a new element, so everything below is added to f1b. Without paypalbusiness,
-            ' f1b is the same object as form and the placeholder stays.
-            If paypalbusiness IsNot Nothing Then f1b = XElement.Parse(Replace(f1b.ToString, "YOUR_PAYPAL_MERCHANT_ID", paypalbusiness))
+            ' gives a new element, so everything below is added to button. Without paypalbusiness,
+            ' button is the same object as form and the placeholder stays.
+            If paypalbusiness IsNot Nothing Then button = XElement.Parse(Replace(button.ToString, "YOUR_PAYPAL_MERCHANT_ID", paypalbusiness))
 
             ' Each input is created with an empty name and value and then filled in. Because the
             ' namespace is empty, these writes replace those attributes rather than adding second
@@ -76,7 +76,7 @@ Namespace Billing
                 .SetAttributeValue("value", currency)
                 .SetAttributeValue("name", "currency_code")
             End With
-            f1b.Add(form)
+            button.Add(form)
 
             form = New XElement(inputName, New XAttribute(inputTypeName, "hidden"), New XAttribute(inputNameName, ""), New XAttribute(inputValueName, ""))
             With form
@@ -87,20 +87,20 @@ Namespace Billing
                 .SetAttributeValue("value", Replace(amount.ToString("####.##"), ",", "."))
                 .SetAttributeValue("name", "amount")
             End With
-            f1b.Add(form)
+            button.Add(form)
 
             form = New XElement(inputName, New XAttribute(inputTypeName, "hidden"), New XAttribute(inputNameName, ""), New XAttribute(inputValueName, ""))
             With form
                 .SetAttributeValue("value", invoice)
                 .SetAttributeValue("name", "invoice")
             End With
-            f1b.Add(form)
+            button.Add(form)
             form = New XElement(inputName, New XAttribute(inputTypeName, "hidden"), New XAttribute(inputNameName, ""), New XAttribute(inputValueName, ""))
             With form
                 .SetAttributeValue("value", resources.strings._fattura_proforma & " " & invoice)
                 .SetAttributeValue("name", "item_name")
             End With
-            f1b.Add(form)
+            button.Add(form)
             ' The return and cancel fields are sent only when a URL is given.
             If successbackurl IsNot Nothing Then
                 form = New XElement(inputName, New XAttribute(inputTypeName, "hidden"), New XAttribute(inputNameName, ""), New XAttribute(inputValueName, ""))
@@ -108,7 +108,7 @@ Namespace Billing
                     .SetAttributeValue("value", successbackurl)
                     .SetAttributeValue("name", "return")
                 End With
-                f1b.Add(form)
+                button.Add(form)
             End If
             If cancelbackurl IsNot Nothing Then
                 form = New XElement(inputName, New XAttribute(inputTypeName, "hidden"), New XAttribute(inputNameName, ""), New XAttribute(inputValueName, ""))
@@ -117,7 +117,7 @@ Namespace Billing
                     .SetAttributeValue("value", cancelbackurl)
                     .SetAttributeValue("name", "cancel_return")
                 End With
-                f1b.Add(form)
+                button.Add(form)
             End If
             form = New XElement(inputName, New XAttribute(inputTypeName, "hidden"), New XAttribute(inputNameName, ""), New XAttribute(inputValueName, ""))
 
@@ -127,22 +127,22 @@ Namespace Billing
                 .SetAttributeValue("value", resmanager.strings.get("PAYPAL_lc", culture))
                 .SetAttributeValue("name", "lc")
             End With
-            f1b.Add(form)
+            button.Add(form)
 
 
             form = New XElement(inputName, New XAttribute(inputTypeName, "image"), New XAttribute(imgSrcName, ""), New XAttribute(imgBorderName, "0"), New XAttribute(inputNameName, "submit"), New XAttribute(imgAltName, ""))
             With form
                 .SetAttributeValue("src", resmanager.strings.get("PAYPAL_image1", culture))
             End With
-            f1b.Add(form)
+            button.Add(form)
             form = New XElement(imgName, New XAttribute(imgAltName, ""), New XAttribute(imgBorderName, "0"), New XAttribute(imgSrcName, ""), New XAttribute(imgWidthName, "1"), New XAttribute(imgHeightName, "1"))
             With form
                 .SetAttributeValue("src", resmanager.strings.get("PAYPAL_image2", culture))
             End With
-            f1b.Add(form)
+            button.Add(form)
 
 
-            Return f1b
+            Return button
         End Function
     End Class
 

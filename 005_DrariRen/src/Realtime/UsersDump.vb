@@ -16,8 +16,8 @@ Public Class UsersDump
     Public Sub add(ByVal u As User)
         ' A user whose id is already present is ignored, so ids stay unique and the first entry is
         ' kept, not updated.
-        Dim ts As User() = (From el In Me.collection Where el.id = u.id Select el).ToArray
-        If ts.Length = 0 Then
+        Dim found As User() = (From el In Me.collection Where el.id = u.id Select el).ToArray
+        If found.Length = 0 Then
             collection.Add(u)
         End If
     End Sub
@@ -27,9 +27,9 @@ Public Class UsersDump
     ''' </summary>
     Public Sub remove(ByVal id As String)
         ' An unknown id is a no-op, and only the first match is removed.
-        Dim ts As User() = (From el In Me.collection Where el.id = id Select el).ToArray
-        If ts.Length > 0 Then
-            collection.Remove(ts.First)
+        Dim found As User() = (From el In Me.collection Where el.id = id Select el).ToArray
+        If found.Length > 0 Then
+            collection.Remove(found.First)
         End If
     End Sub
 

@@ -145,16 +145,16 @@ Public Class businesshour
                     [customer_id] = (From element In el.Elements("customerid") Select element.Value)(0)
                 End If
 
-                Dim _item As Integer = (From element In el.Elements("day") Select element.Value)(0)
+                Dim dayNumber As Integer = (From element In el.Elements("day") Select element.Value)(0)
 
                 ' Only one DayOfWeekSlot is kept per weekday. Repeated BH rows for that day add
                 ' time slots to the existing slot.
-                If (From item In DayOfWeekSlotCollection Where item.Day = _item).Count = 0 Then
-                    addDayOfWeekSlot(CType(_item, DayOfWeek))
+                If (From item In DayOfWeekSlotCollection Where item.Day = dayNumber).Count = 0 Then
+                    addDayOfWeekSlot(CType(dayNumber, DayOfWeek))
                 End If
 
                 Using dow As DayOfWeekSlot = (From ts As DayOfWeekSlot In DayOfWeekSlotCollection
-                                              Where ts.Day = TranslateToWinValue(_item)
+                                              Where ts.Day = TranslateToWinValue(dayNumber)
                                               Select ts)(0)
                     dow.AddTimeSlot((From element In el.Elements("tstart") Select element.Value)(0),
                            (From element In el.Elements("tstop") Select element.Value)(0))
@@ -182,17 +182,17 @@ Public Class businesshour
                     [brancheid] = (From element In el.Elements("brancheid") Select element.Value)(0)
                 End If
 
-                Dim _item As String = (From element In el.Elements("data") Select element.Value)(0)
+                Dim daymonth As String = (From element In el.Elements("data") Select element.Value)(0)
                 ' Dates are written as "day-month", day first. For example, "25-12" gives day 25
                 ' and month 12.
-                Dim _data As String() = Split(_item, "-")
+                Dim _data As String() = Split(daymonth, "-")
 
                 ' Rows with the same date share one exception, and each further row adds another
                 ' time slot to it.
                 If (From item As DayAndMonthSlot In ExceptionSlotCollection
                     Where item.Day = _data(0) AndAlso item.Month = _data(1)
                     Select item).Count = 0 Then
-                    AddException(_item, Nothing, Nothing, (From element In el.Elements("descrizione_bh") Select element.Value)(0))
+                    AddException(daymonth, Nothing, Nothing, (From element In el.Elements("descrizione_bh") Select element.Value)(0))
                 End If
 
                 Dim tstart As String = (From element In el.Elements("tstart") Select element.Value)(0)
@@ -471,11 +471,11 @@ Public Class businesshour
                 ' The search starts at midnight of the following day, so the given day itself is
                 ' never returned.
                 _day = DateAdd(DateInterval.Day, 1, _day.Date)
-                Dim dd As DayOfWeekSlot = (From el As DayOfWeekSlot In Me.DayOfWeekSlotCollection
+                Dim slot As DayOfWeekSlot = (From el As DayOfWeekSlot In Me.DayOfWeekSlotCollection
                                      Where el.TimeSlotCollection.Count > 0 AndAlso el.Day = _day.DayOfWeek + 1
                                      Select el)(0)
                 ' A day without slots adds no time: its midnight is the candidate.
-                If dd IsNot Nothing Then _day = _day.Add(dd.Min)
+                If slot IsNot Nothing Then _day = _day.Add(slot.Min)
                 Dim candidate = TimeZoneInfo.ConvertTimeToUtc(DateTime.SpecifyKind(_day, DateTimeKind.Unspecified), zone)
                 If IsOpen(candidate, timezone) Then
                     Return candidate
