@@ -453,14 +453,14 @@ Public Class AdminViewsTests
                                    panel.add(New alarm With {.level = 1, .owner = "acd", .id = "1", .type = "login", .info = "refused"})
                                    panel.add(New alarm With {.level = 2, .owner = "trunks", .id = "1", .type = "stuck", .info = "reset again"})
                                End Sub)
-        WaitUntil(Function() raising.IsCompleted AndAlso panel.ListView1.Items.Count = 3, "the alarms were not listed")
-        Dim first = panel.ListView1.Items(0)
+        WaitUntil(Function() raising.IsCompleted AndAlso panel.alarmsList.Items.Count = 3, "the alarms were not listed")
+        Dim first = panel.alarmsList.Items(0)
         Assert.Equal(2, first.ImageIndex)
         Assert.Equal({"2", "trunks", "1", "stuck", "reset"}, first.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Skip(1).Select(Function(s) s.Text))
 
         panel.remove("trunks", "1")
-        WaitUntil(Function() panel.ListView1.Items.Count = 1, "the trunk's alarms stayed")
-        Assert.Equal("acd", panel.ListView1.Items(0).SubItems(2).Text)
+        WaitUntil(Function() panel.alarmsList.Items.Count = 1, "the trunk's alarms stayed")
+        Assert.Equal("acd", panel.alarmsList.Items(0).SubItems(2).Text)
         Assert.Equal("acd", panel.alarmDict.Single().owner)
         Assert.Empty(uiErrors)
     End Sub

@@ -25,34 +25,34 @@ Partial Class alarmsMgr
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(alarmsMgr))
-        Me.ListView1 = New System.Windows.Forms.ListView()
+        Me.alarmsList = New System.Windows.Forms.ListView()
         Me.ndate = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.Severity = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.Owner = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.id = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.tipo = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.info = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
-        Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.alarmsMenu = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.EliminaToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.EliminaTuttiToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ImageList1 = New System.Windows.Forms.ImageList(Me.components)
-        Me.ContextMenuStrip1.SuspendLayout()
+        Me.flagImages = New System.Windows.Forms.ImageList(Me.components)
+        Me.alarmsMenu.SuspendLayout()
         Me.SuspendLayout()
         '
-        'ListView1
+        'alarmsList
         '
-        Me.ListView1.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ndate, Me.Severity, Me.Owner, Me.id, Me.tipo, Me.info})
-        Me.ListView1.ContextMenuStrip = Me.ContextMenuStrip1
-        Me.ListView1.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.ListView1.Location = New System.Drawing.Point(0, 0)
-        Me.ListView1.MultiSelect = False
-        Me.ListView1.Name = "ListView1"
-        Me.ListView1.Size = New System.Drawing.Size(1309, 152)
-        Me.ListView1.SmallImageList = Me.ImageList1
-        Me.ListView1.StateImageList = Me.ImageList1
-        Me.ListView1.TabIndex = 0
-        Me.ListView1.UseCompatibleStateImageBehavior = False
-        Me.ListView1.View = System.Windows.Forms.View.Details
+        Me.alarmsList.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ndate, Me.Severity, Me.Owner, Me.id, Me.tipo, Me.info})
+        Me.alarmsList.ContextMenuStrip = Me.alarmsMenu
+        Me.alarmsList.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.alarmsList.Location = New System.Drawing.Point(0, 0)
+        Me.alarmsList.MultiSelect = False
+        Me.alarmsList.Name = "alarmsList"
+        Me.alarmsList.Size = New System.Drawing.Size(1309, 152)
+        Me.alarmsList.SmallImageList = Me.flagImages
+        Me.alarmsList.StateImageList = Me.flagImages
+        Me.alarmsList.TabIndex = 0
+        Me.alarmsList.UseCompatibleStateImageBehavior = False
+        Me.alarmsList.View = System.Windows.Forms.View.Details
         '
         'ndate
         '
@@ -84,11 +84,11 @@ Partial Class alarmsMgr
         Me.info.Text = "info"
         Me.info.Width = 337
         '
-        'ContextMenuStrip1
+        'alarmsMenu
         '
-        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.EliminaToolStripMenuItem, Me.EliminaTuttiToolStripMenuItem})
-        Me.ContextMenuStrip1.Name = "ContextMenuStrip1"
-        Me.ContextMenuStrip1.Size = New System.Drawing.Size(153, 70)
+        Me.alarmsMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.EliminaToolStripMenuItem, Me.EliminaTuttiToolStripMenuItem})
+        Me.alarmsMenu.Name = "alarmsMenu"
+        Me.alarmsMenu.Size = New System.Drawing.Size(153, 70)
         '
         'EliminaToolStripMenuItem
         '
@@ -102,29 +102,29 @@ Partial Class alarmsMgr
         Me.EliminaTuttiToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
         Me.EliminaTuttiToolStripMenuItem.Text = "Elimina tutti"
         '
-        'ImageList1
+        'flagImages
         '
-        Me.ImageList1.ImageStream = CType(resources.GetObject("ImageList1.ImageStream"), System.Windows.Forms.ImageListStreamer)
-        Me.ImageList1.TransparentColor = System.Drawing.Color.Transparent
-        Me.ImageList1.Images.SetKeyName(0, "Actions-flag-green-icon.png")
-        Me.ImageList1.Images.SetKeyName(1, "Actions-flag-yellow-icon.png")
-        Me.ImageList1.Images.SetKeyName(2, "Actions-flag-red-icon.png")
+        Me.flagImages.ImageStream = CType(resources.GetObject("flagImages.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        Me.flagImages.TransparentColor = System.Drawing.Color.Transparent
+        Me.flagImages.Images.SetKeyName(0, "Actions-flag-green-icon.png")
+        Me.flagImages.Images.SetKeyName(1, "Actions-flag-yellow-icon.png")
+        Me.flagImages.Images.SetKeyName(2, "Actions-flag-red-icon.png")
         '
         'alarmsMgr
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.Controls.Add(Me.ListView1)
+        Me.Controls.Add(Me.alarmsList)
         Me.Name = "alarmsMgr"
         Me.Size = New System.Drawing.Size(1309, 152)
-        Me.ContextMenuStrip1.ResumeLayout(False)
+        Me.alarmsMenu.ResumeLayout(False)
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents ListView1 As System.Windows.Forms.ListView
-    Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents alarmsList As System.Windows.Forms.ListView
+    Friend WithEvents alarmsMenu As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents EliminaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents flagImages As System.Windows.Forms.ImageList
     Friend WithEvents Severity As System.Windows.Forms.ColumnHeader
     Friend WithEvents Owner As System.Windows.Forms.ColumnHeader
     Friend WithEvents ndate As System.Windows.Forms.ColumnHeader

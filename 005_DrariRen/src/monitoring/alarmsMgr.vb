@@ -5,7 +5,7 @@ Imports DrariRen.objects
 
 Namespace monitoring
 ''' <summary>
-''' Keeps alarms in alarmDict and mirrors them in ListView1. alarmDict is changed under its own lock
+''' Keeps alarms in alarmDict and mirrors them in alarmsList. alarmDict is changed under its own lock
 ''' and list changes are marshalled to the UI thread, so that add and remove can be called from
 ''' background threads.
 ''' </summary>
@@ -21,7 +21,7 @@ Public Class alarmsMgr
             alarmDict.Add(alarm)
         End SyncLock
         ' The alarm level is the image index: 0 is the green flag, 1 yellow and 2 red in
-        ' ImageList1.
+        ' flagImages.
         Dim item As New ListViewItem(alarm.time.ToString, alarm.level)
         With item
             ' The owner@id tag is how list rows are matched back to alarms. The delete handler
@@ -59,46 +59,46 @@ Public Class alarmsMgr
     Private Sub CrossThreadAddItem(ByVal item As ListViewItem)
         Dim args(0) As Object
         args(0) = item
-        ListView1.BeginInvoke(PtrdelegateAddItem, args)
+        alarmsList.BeginInvoke(PtrdelegateAddItem, args)
     End Sub
 
     Private Sub AddItem(ByVal item As ListViewItem)
-        ListView1.Items.Add(item)
+        alarmsList.Items.Add(item)
     End Sub
 
     Private Sub CrossThreadRemoveByTag(ByVal tag As String)
         Dim args(0) As Object
         args(0) = tag
-        ListView1.BeginInvoke(PtrdelegateRemoveItem, args)
+        alarmsList.BeginInvoke(PtrdelegateRemoveItem, args)
     End Sub
 
     Private Sub RemoveByTag(ByVal tag As String)
         ' Exit Sub after the removal both limits it to one row and stops the For Each before the
         ' changed collection is enumerated again.
-        For Each item As ListViewItem In ListView1.Items
+        For Each item As ListViewItem In alarmsList.Items
             If item.Tag = tag Then
-                ListView1.Items.Remove(item)
+                alarmsList.Items.Remove(item)
                 Exit Sub
             End If
         Next
     End Sub
 
     Private Sub EliminaToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EliminaToolStripMenuItem.Click
-        If Not ListView1.SelectedItems Is Nothing AndAlso ListView1.SelectedItems.Count > 0 Then
+        If Not alarmsList.SelectedItems Is Nothing AndAlso alarmsList.SelectedItems.Count > 0 Then
             ' The owner and id are rebuilt from the tag. The row is removed even when no matching
             ' alarm is found.
             SyncLock alarmDict
-                Dim q As alarm = Aggregate el In alarmDict Where el.id = Mid(ListView1.SelectedItems.Item(0).Tag, InStr(ListView1.SelectedItems.Item(0).Tag, "@") + 1) And el.owner = Mid(ListView1.SelectedItems.Item(0).Tag, 1, InStr(ListView1.SelectedItems.Item(0).Tag, "@") - 1) Into FirstOrDefault
+                Dim q As alarm = Aggregate el In alarmDict Where el.id = Mid(alarmsList.SelectedItems.Item(0).Tag, InStr(alarmsList.SelectedItems.Item(0).Tag, "@") + 1) And el.owner = Mid(alarmsList.SelectedItems.Item(0).Tag, 1, InStr(alarmsList.SelectedItems.Item(0).Tag, "@") - 1) Into FirstOrDefault
                 If Not q Is Nothing Then
                     alarmDict.Remove(q)
                 End If
             End SyncLock
-            ListView1.Items.Remove(ListView1.SelectedItems.Item(0))
+            alarmsList.Items.Remove(alarmsList.SelectedItems.Item(0))
         End If
     End Sub
 
     Private Sub EliminaTuttiToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EliminaTuttiToolStripMenuItem.Click
-        ListView1.Items.Clear()
+        alarmsList.Items.Clear()
         SyncLock alarmDict
             alarmDict.Clear()
         End SyncLock
