@@ -148,7 +148,7 @@ Namespace Billing
             Me.BuildLog(logs.Level.notice, "Start to build html of " & filename, "invoicebuild")
             Try
                 Dim key As String
-                Dim keys As String
+                Dim localised As String
 
                 Dim html As New XElement(ns + "html")
                 Dim html_head As New XElement(ns + "head")
@@ -707,18 +707,18 @@ Namespace Billing
                     key = "_fattura_proforma"
                     ' When the resource lookup returns Nothing, the key itself is shown, e.g.
                     ' "_fattura_proforma".
-                    keys = resmanager.strings.get(key, info_supplier)
-                    templatesubject.Value = IIf(keys Is Nothing, key, keys)
+                    localised = resmanager.strings.get(key, info_supplier)
+                    templatesubject.Value = IIf(localised Is Nothing, key, localised)
                     key = "_numero_documento"
-                    keys = resmanager.strings.get(key, info_supplier)
-                    templateinvoicenr.Value = IIf(keys Is Nothing, key, keys) & " :" & Me.id
+                    localised = resmanager.strings.get(key, info_supplier)
+                    templateinvoicenr.Value = IIf(localised Is Nothing, key, localised) & " :" & Me.id
                 Else
                     key = "_numero_documento"
-                    keys = resmanager.strings.get(key, info_supplier)
-                    templateinvoicenr.Value = IIf(keys Is Nothing, key, keys) & " :" & Me.number
+                    localised = resmanager.strings.get(key, info_supplier)
+                    templateinvoicenr.Value = IIf(localised Is Nothing, key, localised) & " :" & Me.number
                     key = "_fattura"
-                    keys = resmanager.strings.get(key, info_supplier)
-                    templatesubject.Value = IIf(keys Is Nothing, key, keys)
+                    localised = resmanager.strings.get(key, info_supplier)
+                    templatesubject.Value = IIf(localised Is Nothing, key, localised)
                 End If
                 ' The returned subject is the localised heading text as placed in the h1.
                 res.subject = templatesubject.Value
@@ -859,12 +859,12 @@ Namespace Billing
                                 ' IBAN together with its localised heading.
                                 templateIBANorSwift.Value = Me.bank.swift
                                 key = "_swift"
-                                keys = resmanager.strings.get(key, info_supplier)
-                                templateIBANorSwifttitle.Value = IIf(keys Is Nothing, key, keys)
+                                localised = resmanager.strings.get(key, info_supplier)
+                                templateIBANorSwifttitle.Value = IIf(localised Is Nothing, key, localised)
                             Else
                                 key = "_iban"
-                                keys = resmanager.strings.get(key, info_supplier)
-                                templateIBANorSwifttitle.Value = IIf(keys Is Nothing, key, keys)
+                                localised = resmanager.strings.get(key, info_supplier)
+                                templateIBANorSwifttitle.Value = IIf(localised Is Nothing, key, localised)
                                 templateIBANorSwift.Value = Me.bank.iban
                             End If
                         Else

@@ -19,16 +19,16 @@ Public Class DayAndMonthSlot
     ''' non-numeric parts, throws.
     ''' </summary>
     Public Sub New(newDayMonth As String)
-        Dim timemonth() As String = Split(newDayMonth, "-")
-        Day = timemonth(0)
-        Month = timemonth(1)
+        Dim daymonth() As String = Split(newDayMonth, "-")
+        Day = daymonth(0)
+        Month = daymonth(1)
 
     End Sub
 
     Public Sub New(newDayMonth As String, xdescrizione As String)
-        Dim timemonth() As String = Split(newDayMonth, "-")
-        Day = timemonth(0)
-        Month = timemonth(1)
+        Dim daymonth() As String = Split(newDayMonth, "-")
+        Day = daymonth(0)
+        Month = daymonth(1)
         descrizione = xdescrizione
     End Sub
 
@@ -37,18 +37,18 @@ Public Class DayAndMonthSlot
     ''' open all day.
     ''' </summary>
     Public Sub New(newDayMonth As String, start As String, [stop] As String)
-        Dim timemonth() As String = Split(newDayMonth, "-")
-        Day = timemonth(0)
-        Month = timemonth(1)
+        Dim daymonth() As String = Split(newDayMonth, "-")
+        Day = daymonth(0)
+        Month = daymonth(1)
         If start IsNot Nothing AndAlso [stop] IsNot Nothing Then
             AddTimeSlot(start, [stop])
         End If
     End Sub
 
     Public Sub New(newDayMonth As String, start As String, [stop] As String, xdescrizione As String)
-        Dim timemonth() As String = Split(newDayMonth, "-")
-        Day = timemonth(0)
-        Month = timemonth(1)
+        Dim daymonth() As String = Split(newDayMonth, "-")
+        Day = daymonth(0)
+        Month = daymonth(1)
         descrizione = xdescrizione
 
         If start IsNot Nothing AndAlso [stop] IsNot Nothing Then
