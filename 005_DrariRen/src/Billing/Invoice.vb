@@ -148,7 +148,7 @@ Namespace Billing
             Me.BuildLog(logs.Level.notice, "Start to build html of " & filename, "invoicebuild")
             Try
                 Dim key As String
-                Dim keys As String
+                Dim localised As String
 
                 Dim html As New XElement(ns + "html")
                 Dim html_head As New XElement(ns + "head")
@@ -504,10 +504,10 @@ Namespace Billing
                 ' "details" and be unique in the document.
                 Dim templaterow = (From el In html.Descendants() Where (el.Name.LocalName) = "table" And el.Attribute("id") = "details" Select el)(0)
 
-                ' supTot sums quantity × price before discounts, TotSupTerms sums discountabs ×
+                ' supTot sums quantity × price before discounts, totDiscounts sums discountabs ×
                 ' quantity, and VAT sums per-row tax only while applyvat is set.
-                Dim supTot, TotSupTerms As Double
-                TotSupTerms = 0
+                Dim supTot, totDiscounts As Double
+                totDiscounts = 0
                 supTot = 0
                 Dim VAT = 0.0
                 With templaterow
@@ -600,25 +600,25 @@ Namespace Billing
                         ' Each cell is found by its placeholder id and renamed to "ID@rowid", so
                         ' ids stay unique across rows, e.g. row id 17 gives "PRODUCTCODE@17". The
                         ' placeholder text is then overwritten with the row data.
-                        Dim colproduct = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "PRODUCTCODE" Select b).First()
+                        Dim colproduct = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "PRODUCTCODE" Select b).First()
 
                         '   impostazione id della colonna
                         colproduct.SetAttributeValue("id", "PRODUCTCODE" & "@" & row.id)
                         '   popolamento della colonna 
                         colproduct.Value = row.path
-                        Dim col_desc = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "DESC" Select b).First()
+                        Dim col_desc = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "DESC" Select b).First()
 
                         '   impostazione id della colonna
                         col_desc.SetAttributeValue("id", "DESC" & "@" & row.id)
                         '   popolamento della colonna 
                         col_desc.Value = row.pathdesc
-                        Dim col_q = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "Q" Select b).First()
+                        Dim col_q = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "Q" Select b).First()
 
                         '   impostazione id della colonna
                         col_q.SetAttributeValue("id", "Q" & "@" & row.id)
                         '   popolamento della colonna 
                         col_q.Value = CStr(row.quantity)
-                        Dim col_up = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "UNITPRICE" Select b).First()
+                        Dim col_up = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "UNITPRICE" Select b).First()
 
                         col_up.SetAttributeValue("id", "UNITPRICE" & "@" & row.id)
                         ' "####.00" prints no thousands separator, always two decimals, and no
@@ -626,25 +626,25 @@ Namespace Billing
                         ' ".00". The decimal mark comes from info_supplier, so with "it-IT" 1234.5
                         ' gives "1234,50".
                         col_up.Value = row.price.ToString("####.00", info_supplier)
-                        Dim col_sub = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "SUBTOT" Select b).First()
+                        Dim col_sub = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "SUBTOT" Select b).First()
 
                         col_sub.SetAttributeValue("id", "SUBTOT" & "@" & row.id)
                         ' The subtotal is taken before discount: quantity 3 at 10.00 gives 30.00,
                         ' and the same amount feeds supTot.
                         col_sub.Value = (row.quantity * row.price).ToString("####.00", info_supplier)
                         supTot = supTot + row.quantity * row.price
-                        Dim col_discount = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "DISCOUNT" Select b).First()
+                        Dim col_discount = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "DISCOUNT" Select b).First()
 
                         col_discount.SetAttributeValue("id", "DISCOUNT" & "@" & row.id)
                         ' The discount column is discountabs per unit times quantity: 1.50 × 3
                         ' gives 4.50.
                         col_discount.Value = (row.discountabs * CType(row.quantity, Double)).ToString("####.00", info_supplier)
-                        TotSupTerms = TotSupTerms + row.discountabs * row.quantity
-                        Dim col_tot = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "TOTAL" Select b).First()
+                        totDiscounts = totDiscounts + row.discountabs * row.quantity
+                        Dim col_tot = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "TOTAL" Select b).First()
 
                         col_tot.SetAttributeValue("id", "TOTAL" & "@" & row.id)
                         col_tot.Value = (row.price * row.quantity - row.discountabs * row.quantity).ToString("####.00", info_supplier)
-                        Dim col_vat = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where CType(b, XElement).Attribute("id") = "VAT" Select b).First()
+                        Dim col_vat = (From a In row_invoice.Nodes Let b = CType(a, XElement) Where b.Attribute("id") = "VAT" Select b).First()
 
                         col_vat.SetAttributeValue("id", "VAT" & "@" & row.id)
                         If Me.applyvat Then
@@ -655,7 +655,7 @@ Namespace Billing
                         Else
                             ' Without VAT the column shows a zero rate and nothing is added to the
                             ' VAT sum. If no row adds tax, the VAT total then prints as ".00".
-                            col_vat.Value = CInt(0).ToString("####.00", info_supplier) & "  %"
+                            col_vat.Value = 0.ToString("####.00", info_supplier) & "  %"
                         End If
 
                         ' Appends to the details table after its header row, keeping the order of
@@ -707,18 +707,18 @@ Namespace Billing
                     key = "_fattura_proforma"
                     ' When the resource lookup returns Nothing, the key itself is shown, e.g.
                     ' "_fattura_proforma".
-                    keys = resmanager.strings.get(key, info_supplier)
-                    templatesubject.Value = IIf(keys Is Nothing, key, keys)
+                    localised = resmanager.strings.get(key, info_supplier)
+                    templatesubject.Value = IIf(localised Is Nothing, key, localised)
                     key = "_numero_documento"
-                    keys = resmanager.strings.get(key, info_supplier)
-                    templateinvoicenr.Value = IIf(keys Is Nothing, key, keys) & " :" & Me.id
+                    localised = resmanager.strings.get(key, info_supplier)
+                    templateinvoicenr.Value = IIf(localised Is Nothing, key, localised) & " :" & Me.id
                 Else
                     key = "_numero_documento"
-                    keys = resmanager.strings.get(key, info_supplier)
-                    templateinvoicenr.Value = IIf(keys Is Nothing, key, keys) & " :" & Me.number
+                    localised = resmanager.strings.get(key, info_supplier)
+                    templateinvoicenr.Value = IIf(localised Is Nothing, key, localised) & " :" & Me.number
                     key = "_fattura"
-                    keys = resmanager.strings.get(key, info_supplier)
-                    templatesubject.Value = IIf(keys Is Nothing, key, keys)
+                    localised = resmanager.strings.get(key, info_supplier)
+                    templatesubject.Value = IIf(localised Is Nothing, key, localised)
                 End If
                 ' The returned subject is the localised heading text as placed in the h1.
                 res.subject = templatesubject.Value
@@ -735,12 +735,12 @@ Namespace Billing
                     Dim templatetotpay = (From el In templateTotals.Descendants() Where (el.Name.LocalName) = "td" And el.Attribute("id") = "summaintotal" Select el)(0)
                     Dim templatediscount = (From el In templateTotals.Descendants() Where (el.Name.LocalName) = "td" And el.Attribute("id") = "totaldiscount" Select el)(0)
 
-                    templatediscount.Value = TotSupTerms.ToString("####.00", info_supplier)
+                    templatediscount.Value = totDiscounts.ToString("####.00", info_supplier)
                     templatetotnovat.Value = supTot.ToString("####.00", info_supplier)
                     templatetotvat.Value = VAT.ToString("####.00", info_supplier)
                     ' Total to pay is gross less discounts plus VAT. For one row of quantity 1,
                     ' price 100, discountabs 10 and 22% VAT: 100 − 10 + 19.80 = 109.80.
-                    templatetotpay.Value = ((supTot - TotSupTerms + VAT)).ToString("####.00", info_supplier)
+                    templatetotpay.Value = ((supTot - totDiscounts + VAT)).ToString("####.00", info_supplier)
 
                     ' The totals and bank tables are appended to the html element after body, not
                     ' inside it. The later html.Descendants searches still reach them.
@@ -859,12 +859,12 @@ Namespace Billing
                                 ' IBAN together with its localised heading.
                                 templateIBANorSwift.Value = Me.bank.swift
                                 key = "_swift"
-                                keys = resmanager.strings.get(key, info_supplier)
-                                templateIBANorSwifttitle.Value = IIf(keys Is Nothing, key, keys)
+                                localised = resmanager.strings.get(key, info_supplier)
+                                templateIBANorSwifttitle.Value = IIf(localised Is Nothing, key, localised)
                             Else
                                 key = "_iban"
-                                keys = resmanager.strings.get(key, info_supplier)
-                                templateIBANorSwifttitle.Value = IIf(keys Is Nothing, key, keys)
+                                localised = resmanager.strings.get(key, info_supplier)
+                                templateIBANorSwifttitle.Value = IIf(localised Is Nothing, key, localised)
                                 templateIBANorSwift.Value = Me.bank.iban
                             End If
                         Else
@@ -874,8 +874,8 @@ Namespace Billing
 
                         ''********************Add paypal button
                         Dim paypalstr = paypal.GetButton(Me.id,
-                                    supTot - TotSupTerms + VAT,
-                                    CStr(Me.rows(0).currency), info_supplier, Nothing, Nothing,
+                                    supTot - totDiscounts + VAT,
+                                    Me.rows(0).currency, info_supplier, Nothing, Nothing,
                                     supplier.paypalbusiness)
                         ' The button is built for every document but added only to pro-formas.
                         ' Reading rows(0) needs at least one row; with an empty list the build
@@ -887,7 +887,6 @@ Namespace Billing
                         html.Add(templatebank)
                     End With
 
-                    Dim paytdtest = (From el In html.Descendants("td") Where el.Value.StartsWith("[") AndAlso el.Value.EndsWith("]") Select el)
                     ' This runs after every table is in the tree, so header placeholders in the
                     ' details, totals and bank tables are all translated. Only td cells are
                     ' scanned, because the h1 subject is filled earlier. Any td whose text starts
@@ -904,16 +903,12 @@ Namespace Billing
                     Next
                 End With
 
-                Dim ris As New StringBuilder
-                ris.Append(html.ToString)
                 ' Append is False, so any existing file at filename is replaced; the same holds
                 ' for the local copy.
                 Dim sfilebuild As New StreamWriter(filename, False)
-                sfilebuild.Write(ris.ToString)
+                sfilebuild.Write(html.ToString)
                 sfilebuild.Flush()
                 sfilebuild.Close()
-                Dim pos As Integer = InStrRev(filename, "\")
-                Dim ris1 As New StringBuilder
                 Dim tmp As String
                 ' The local copy is edited as serialized text, so this match only works while id
                 ' is the first attribute written on the PayPal cell. The added hidden attribute
@@ -922,16 +917,15 @@ Namespace Billing
                 ' Points the logo host at localhost:8080 in the local copy only. The logo src must
                 ' keep the literal host invoices.example:8080 for this swap to apply.
                 tmp = Replace(tmp, "invoices.example:8080", "localhost:8080")
-                ris1.Append(tmp)
                 ' The local copy gets an underscore before the file name: "C:\inv\A12.html"
                 ' becomes "C:\inv\_A12.html". With no backslash InStrRev gives 0, so "A12.html"
                 ' becomes "_A12.html".
                 Dim sfile As New StreamWriter(filename.Insert(InStrRev(filename, "\"), "_"), False)
-                sfile.Write(ris1.ToString)
+                sfile.Write(tmp)
                 sfile.Flush()
                 sfile.Close()
                 ' Same amount as summaintotal and the PayPal button, stored as Decimal.
-                res.total = supTot - TotSupTerms + VAT
+                res.total = supTot - totDiscounts + VAT
                 Return res
             Catch ex As Exception
                 res.exception = ex
