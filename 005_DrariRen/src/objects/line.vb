@@ -1,11 +1,9 @@
 Imports System.Threading
 Imports DrariRen.logs
 Imports DrariRen.logs.handlers
-Imports DrariRen.amicode
 Imports System.Xml
 Imports DrariRen.Ami
 Imports System.Net.Sockets
-Imports DrariRen.Db
 Imports System.Xml.Serialization
 
 Namespace objects

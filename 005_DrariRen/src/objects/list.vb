@@ -1,5 +1,4 @@
 Option Strict On
-Imports DrariRen.amicode
 Imports System.Collections.ObjectModel
 Imports DrariRen.Ami
 Imports System.ComponentModel
