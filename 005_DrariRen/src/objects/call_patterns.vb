@@ -49,9 +49,7 @@ Public Class call_patterns
     ''' empty pattern blocks all numbers.
     ''' </summary>
     Public Function can(number As String) As Boolean
-        Dim TheNumber As String = number
-
-        Dim pCPs = From cp As call_pattern In Me.Collection Where TheNumber.StartsWith(cp.pattern) Select cp
+        Dim pCPs = From cp As call_pattern In Me.Collection Where number.StartsWith(cp.pattern) Select cp
 
         If pCPs.Count = 0 Then
             Return True

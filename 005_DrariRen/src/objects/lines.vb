@@ -498,8 +498,7 @@ Public MustInherit Class lines
         Dim dummy As String
         If Not Me.Collection(ChannelNr).channelid Is Nothing Then
 
-            Dim removed As Boolean = channelDictx.TryRemove(Me.Collection(ChannelNr).serverid + Me.Collection(ChannelNr).channelid, dummy)
-            removed = False
+            channelDictx.TryRemove(Me.Collection(ChannelNr).serverid + Me.Collection(ChannelNr).channelid, dummy)
         End If
         With Me.Collection(ChannelNr)
             .reset()

@@ -27,7 +27,6 @@ Partial Public Class frmCampaigns
         Me.DataGridView1.VirtualMode = True
 
         For Each c As Xml.XmlNode In columns
-            Dim visible As Boolean = (LCase(c.InnerText) = "true")
             If LCase(c.InnerText) = "true" Then
                 createColumn(c, Me.cIndex)
                 cIndex = cIndex + 1
@@ -215,8 +214,6 @@ Partial Public Class frmCampaigns
     End Sub
 
     Private Sub DataGridView1_CellValueNeeded(sender As Object, e As DataGridViewCellValueEventArgs) Handles DataGridView1.CellValueNeeded
-        Dim node As Xml.XmlElement = _columns(e.ColumnIndex)
-
         Select Case e.ColumnIndex
             Case 0
                 ' Cells 2 and 3 are read as Booleans. Column 0 shows the "ok" image only when both

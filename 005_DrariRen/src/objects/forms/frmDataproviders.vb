@@ -53,8 +53,6 @@ Public Class frmDataproviders
         For Each c As XmlNode In columns
             ' creo le colonne che voglio visualizzare
 
-            Dim get_true As Boolean = LCase(c.InnerText) = "true"
-
             If LCase(c.InnerText) = "true" Then
 
                 Me.createColumn(c, cIndex)

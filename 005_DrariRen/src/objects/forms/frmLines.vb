@@ -65,7 +65,6 @@ Public Class frmLines
 
         Dim clmnItem As ToolStripMenuItem
         For Each chnnel As XmlNode In columns
-            Dim visible As Boolean = LCase(chnnel.InnerText) = "true"
             If LCase(chnnel.InnerText) = "true" Then
                 createColumn(chnnel, cIndex)
                 cIndex += 1

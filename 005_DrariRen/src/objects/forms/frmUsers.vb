@@ -152,7 +152,6 @@ Public Class frmUsers
         Me.DataGridView1.AutoGenerateColumns = False
         Me.DataGridView1.VirtualMode = True
         For Each node As XmlNode In columns
-            Dim istrue As Boolean = (LCase(node.InnerText) = "true")
             If (LCase(node.InnerText) = "true") Then
                 createColumn(node, cIndex)
                 cIndex += 1
