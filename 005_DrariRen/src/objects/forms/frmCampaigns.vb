@@ -350,7 +350,7 @@ Partial Public Class frmCampaigns
     ''' This is wired to TextChanged. Every change of the combo text sets boost on all selected
     ''' rows.
     ''' </summary>
-    Private Sub ToolStripMenuItem2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.TextChanged
+    Private Sub ToolStripMenuItem2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.TextChanged
         For Each r As DataGridViewRow In DataGridView1.SelectedRows
             Me.list(r.Index).boost = CType(sender, ToolStripComboBox).Text
         Next
@@ -388,7 +388,7 @@ Partial Public Class frmCampaigns
 
     End Sub
 
-    Private Sub ToolStripMenuItem2_Click_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
+    Private Sub ToolStripMenuItem2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
 
     End Sub
 End Class

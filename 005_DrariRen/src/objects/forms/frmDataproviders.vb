@@ -206,7 +206,7 @@ Public Class frmDataproviders
 
     End Sub
 
-    Private Sub frmUsers_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmDataproviders_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Me.list = New AsyncBindableList(Me.DataGridView1)
         AddHandler Me.list.ListChanged, AddressOf ListChanged
