@@ -64,9 +64,9 @@ Public Class frmLines
         DataGridView1.VirtualMode = True
 
         Dim clmnItem As ToolStripMenuItem
-        For Each chnnel As XmlNode In columns
-            If LCase(chnnel.InnerText) = "true" Then
-                createColumn(chnnel, cIndex)
+        For Each node As XmlNode In columns
+            If LCase(node.InnerText) = "true" Then
+                createColumn(node, cIndex)
                 cIndex += 1
             End If
             clmnItem = New ToolStripMenuItem()
@@ -74,12 +74,12 @@ Public Class frmLines
                 .CheckOnClick = True
                 ' Only "true" (any case) creates a column above. Any other non-empty text is still
                 ' turned into Checked by the Boolean conversion of Visual Basic.
-                If LCase(chnnel.InnerText) <> "" Then .Checked = LCase(chnnel.InnerText)
-                If Not chnnel.Attributes("text") Is Nothing AndAlso chnnel.Attributes("text").Value <> "" Then .Text = chnnel.Attributes("text").Value Else .Text = chnnel.Name
+                If LCase(node.InnerText) <> "" Then .Checked = LCase(node.InnerText)
+                If Not node.Attributes("text") Is Nothing AndAlso node.Attributes("text").Value <> "" Then .Text = node.Attributes("text").Value Else .Text = node.Name
 
-                .Tag = chnnel
+                .Tag = node
                 ' The item is found by this name, as with DropDownItems("time").
-                .Name = chnnel.Name
+                .Name = node.Name
                 ' The handler is attached after Checked is set, so building the menu does not add
                 ' or remove columns.
                 AddHandler .CheckedChanged, AddressOf columnViewerChanged
@@ -101,7 +101,7 @@ Public Class frmLines
     Private Sub createColumn(node As XmlNode, cindex As Integer, Optional ByVal position As Integer = -1)
 
         Dim c As DataGridViewColumn = Nothing
-        Dim veloce As Boolean = False
+        Dim timerInserted As Boolean = False
         If node.Attributes("type").Value = "string" Then
             c = New DataGridViewTextBoxColumn()
             c.ValueType = GetType(String)
@@ -116,7 +116,7 @@ Public Class frmLines
                     TimerPosition = DataGridView1.ColumnCount
                 Else
                     TimerPosition = position
-                    veloce = True
+                    timerInserted = True
                 End If
 
             End If
@@ -125,9 +125,9 @@ Public Class frmLines
             c.ValueType = GetType(Image)
         End If
         ' A column inserted at or before the timer column pushes it one place right. When the
-        ' inserted column is the timer itself (veloce), TimerPosition already holds its new index
+        ' inserted column is the timer itself (timerInserted), TimerPosition already holds its new index
         ' and must not move.
-        If TimerPosition > -1 AndAlso position > -1 AndAlso position <= TimerPosition AndAlso Not veloce Then
+        If TimerPosition > -1 AndAlso position > -1 AndAlso position <= TimerPosition AndAlso Not timerInserted Then
             TimerPosition += 1
         End If
         ' The same holds for the state column.
@@ -158,9 +158,9 @@ Public Class frmLines
         Dim item As XmlNode = sender.tag
         If clmnItem.Checked Then
             Dim tcIndex As Integer = 0
-            For Each chnnel As XmlNode In _columns
-                If chnnel Is item Then Exit For
-                If DataGridView1.Columns.Cast(Of DataGridViewColumn)().Any(Function(col) col.Tag = chnnel.Name) Then tcIndex += 1
+            For Each node As XmlNode In _columns
+                If node Is item Then Exit For
+                If DataGridView1.Columns.Cast(Of DataGridViewColumn)().Any(Function(col) col.Tag = node.Name) Then tcIndex += 1
             Next
             ' tcIndex counts the nodes before this one that have a column in the grid, so the
             ' column goes back to its place in the XML order. It is capped at the column count so
@@ -169,10 +169,10 @@ Public Class frmLines
             createColumn(item, cIndex, tcIndex)
             cIndex += 1
         Else
-            For Each chnnel As DataGridViewColumn In DataGridView1.Columns
-                If chnnel.Tag = item.Name Then
-                    Dim tpos = chnnel.Index
-                    DataGridView1.Columns.Remove(chnnel)
+            For Each column As DataGridViewColumn In DataGridView1.Columns
+                If column.Tag = item.Name Then
+                    Dim tpos = column.Index
+                    DataGridView1.Columns.Remove(column)
                     ' Removing a column left of the timer moves the timer one place left. Removing
                     ' the timer itself marks it as not shown. The same holds for the state column.
                     If tpos < TimerPosition Then
@@ -200,9 +200,9 @@ Public Class frmLines
             ' and only raises the event.
             If stateremoved Then
 
-                For Each chnnel As DataGridViewColumn In DataGridView1.Columns
-                    If chnnel.Tag = "time" Then
-                        DataGridView1.Columns.Remove(chnnel)
+                For Each column As DataGridViewColumn In DataGridView1.Columns
+                    If column.Tag = "time" Then
+                        DataGridView1.Columns.Remove(column)
                         TimerPosition = -1
                         DirectCast(SelezionaColonneToolStripMenuItem.DropDownItems("time"), ToolStripMenuItem).Checked = False
                         Exit For
@@ -286,10 +286,10 @@ Public Class frmLines
         DataGridView1.DataSource = list
         ' Raised in Load rather than in New, so handlers attached after construction learn which
         ' bound columns start out visible.
-        For Each chnnel As XmlNode In _columns
-            Dim visible As Boolean = LCase(chnnel.InnerText) = "true"
-            If Not chnnel.Attributes("bind") Is Nothing AndAlso chnnel.Attributes("bind").Value <> "" Then
-                RaiseEvent OnColumnViewerChanged(chnnel.Attributes("bind").Value, visible)
+        For Each node As XmlNode In _columns
+            Dim visible As Boolean = LCase(node.InnerText) = "true"
+            If Not node.Attributes("bind") Is Nothing AndAlso node.Attributes("bind").Value <> "" Then
+                RaiseEvent OnColumnViewerChanged(node.Attributes("bind").Value, visible)
             End If
         Next
     End Sub

@@ -91,22 +91,22 @@ Public Class frmUsers
 
     Private Sub CustomerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CustomerToolStripMenuItem.Click
         Try
-            ' The menu is rebuilt from the current list on every click; clearing c lets each
-            ' customer appear once per rebuild.
+            ' The menu is rebuilt from the current list on every click; clearing customerIds lets
+            ' each customer appear once per rebuild.
             CustomerToolStripMenuItem.DropDownItems.Clear()
-            c.Clear()
+            customerIds.Clear()
             Dim f As ToolStripMenuItem = New ToolStripMenuItem("Tutti")
             ' A tag of -1 turns the filter off.
             f.Tag = -1
             AddHandler f.Click, AddressOf ApplyFilter
             CustomerToolStripMenuItem.DropDownItems.Add(f)
             For Each op As User In Me.list
-                If (Not (c.Contains(op.customer_id))) Then
+                If (Not (customerIds.Contains(op.customer_id))) Then
                     f = New ToolStripMenuItem(op.customer_name + "(" + op.customer_id + ")")
                     f.Tag = op.customer_id
                     AddHandler f.Click, AddressOf ApplyFilter
                     CustomerToolStripMenuItem.DropDownItems.Add(f)
-                    Me.c.Add(op.customer_id)
+                    Me.customerIds.Add(op.customer_id)
                 End If
             Next
         Catch ex As Exception
@@ -200,7 +200,7 @@ Public Class frmUsers
     ''' </summary>
     Private Sub createColumn(node As XmlNode, colIndex As Integer, Optional position As Integer = -1)
         Dim c As DataGridViewColumn = Nothing
-        Dim mustincrement As Boolean = False
+        Dim timerInserted As Boolean = False
         If node.Attributes("type").Value = "string" Then
             c = New DataGridViewTextBoxColumn
             c.ValueType = GetType(String)
@@ -213,7 +213,7 @@ Public Class frmUsers
                     Me.TimerPosition = Me.DataGridView1.ColumnCount
                 Else
                     Me.TimerPosition = position
-                    mustincrement = True
+                    timerInserted = True
                 End If
             End If
         ElseIf node.Attributes("type").Value = "image" Then
@@ -222,7 +222,7 @@ Public Class frmUsers
         End If
         ' An insert at or before the timer column shifts it right: timer at 4, insert at 2, timer
         ' becomes 5. This is skipped when the inserted column is the timer itself.
-        If (TimerPosition > -1 AndAlso position > -1 AndAlso position <= TimerPosition AndAlso Not mustincrement) Then
+        If (TimerPosition > -1 AndAlso position > -1 AndAlso position <= TimerPosition AndAlso Not timerInserted) Then
             TimerPosition += 1
         End If
         If Not node.Attributes("bind") Is Nothing AndAlso Not node.Attributes("bind").Value = "" Then
@@ -464,7 +464,7 @@ Public Class frmUsers
         End If
         currentorderCol = DataGridView1.Columns(e.ColumnIndex)
     End Sub
-    Private c As New List(Of String)
+    Private customerIds As New List(Of String)
     Private tmplist As AsyncBindableList(Of User)
     ''' <summary>
     ''' -1 means no filter; it is stored as the String "-1".
