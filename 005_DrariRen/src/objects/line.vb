@@ -210,7 +210,7 @@ Partial Public MustInherit Class line
             .isrecall = 0
             .barcallendnotified = 0
             .raiseevents = True
-            .JoinedChannelType = 0
+            .JoinedChannelType = ACD.ChannelType.NONE
             ' Agent lines keep customer_id across reset, and every other channel type loses it.
             If Me.type <> ACD.ChannelType.AGENT Then
                 Me.customer_id = Nothing
@@ -518,7 +518,7 @@ Partial Public MustInherit Class line
         End Set
     End Property
 
-    Public Property JoinedChannelType As ACD.ChannelType = 0
+    Public Property JoinedChannelType As ACD.ChannelType = ACD.ChannelType.NONE
 
     Private _type As ACD.ChannelType
     Public Property type As ACD.ChannelType

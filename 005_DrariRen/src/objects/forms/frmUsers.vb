@@ -180,17 +180,17 @@ Public Class frmUsers
         Next
         ' Keys are status values, matched against the stato of the row's user.
         imagecollection.Add(0, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_logged_in))
-        imagecollection.Add(1, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_ready))
-        imagecollection.Add(3, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_not_ready))
+        imagecollection.Add(UserBase.Status.ready_auto, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_ready))
+        imagecollection.Add(UserBase.Status.nonpronto, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_not_ready))
         imagecollection.Add(7, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_out_for_work))
         imagecollection.Add(6, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_brief))
         imagecollection.Add(15, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_conference))
         imagecollection.Add(11, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_consultation))
-        imagecollection.Add(8, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_dialing))
-        imagecollection.Add(13, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_logged_out))
-        imagecollection.Add(4, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_pause))
-        imagecollection.Add(10, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_talking))
-        imagecollection.Add(5, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_wac))
+        imagecollection.Add(UserBase.Status.Dialing, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_dialing))
+        imagecollection.Add(UserBase.Status.LOGGED_OUT, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_logged_out))
+        imagecollection.Add(UserBase.Status.notready_pause, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_pause))
+        imagecollection.Add(UserBase.Status.TALKING, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_talking))
+        imagecollection.Add(UserBase.Status.wrapup_manual, DrariRen.resmanager.images.ImageFromByte(DrariRen.resources.images._16_om_wac))
     End Sub
     Public Property list As AsyncBindableList(Of User)
 
