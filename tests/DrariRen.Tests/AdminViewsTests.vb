@@ -391,13 +391,13 @@ Public Class AdminViewsTests
         Assert.Empty(spring.CallList)
 
         Choose(grid, 1, 2)
-        view.ToolStripMenuItem2.Text = "20"
+        view.BoostToolStripComboBox.Text = "20"
         Assert.Equal({Nothing, "20", "20"}, {spring.boost, summer.boost, autumn.boost})
-        view.ToolStripComboBox1.Text = "50"
+        view.PercCallsToolStripComboBox.Text = "50"
         view.ImpostaPercCallsToolStripMenuItem.PerformClick()
         Assert.Equal("50", summer.PercCalls)
         Assert.False(autumn.PercCallAuto)
-        view.ToolStripComboBox1.Text = "Auto"
+        view.PercCallsToolStripComboBox.Text = "Auto"
         view.ImpostaPercCallsToolStripMenuItem.PerformClick()
         Assert.True(summer.PercCallAuto AndAlso autumn.PercCallAuto)
         Assert.Equal({2, 3}, recalculated.OrderBy(Function(id) id))

@@ -39,11 +39,11 @@ Partial Class frmCampaigns
         Me.RilasciaContattiToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.VisualizzaFollowersToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ImpostaBoosterToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem2 = New System.Windows.Forms.ToolStripComboBox()
+        Me.BoostToolStripComboBox = New System.Windows.Forms.ToolStripComboBox()
         Me.NuovoListLoaderThreadToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
         Me.ImpostaPercCallsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripComboBox1 = New System.Windows.Forms.ToolStripComboBox()
+        Me.PercCallsToolStripComboBox = New System.Windows.Forms.ToolStripComboBox()
         Me.MenuStrip1.SuspendLayout()
         CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.ContextMenuStrip1.SuspendLayout()
@@ -145,17 +145,17 @@ Partial Class frmCampaigns
         '
         'ImpostaBoosterToolStripMenuItem
         '
-        Me.ImpostaBoosterToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem2})
+        Me.ImpostaBoosterToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.BoostToolStripComboBox})
         Me.ImpostaBoosterToolStripMenuItem.Name = "ImpostaBoosterToolStripMenuItem"
         Me.ImpostaBoosterToolStripMenuItem.Size = New System.Drawing.Size(210, 22)
         Me.ImpostaBoosterToolStripMenuItem.Text = "Imposta Booster"
         '
-        'ToolStripMenuItem2
+        'BoostToolStripComboBox
         '
-        Me.ToolStripMenuItem2.Items.AddRange(New System.Object() {"1", "5", "10", "15", "20", "25", "30", "35", "40", "45", "50", "55", "50", "55", "60", "65", "70", "75", "80", "85", "90", "95", "100", "110", "120", "130", "140", "150"})
-        Me.ToolStripMenuItem2.Name = "ToolStripMenuItem2"
-        Me.ToolStripMenuItem2.Size = New System.Drawing.Size(152, 23)
-        Me.ToolStripMenuItem2.Text = "1"
+        Me.BoostToolStripComboBox.Items.AddRange(New System.Object() {"1", "5", "10", "15", "20", "25", "30", "35", "40", "45", "50", "55", "50", "55", "60", "65", "70", "75", "80", "85", "90", "95", "100", "110", "120", "130", "140", "150"})
+        Me.BoostToolStripComboBox.Name = "BoostToolStripComboBox"
+        Me.BoostToolStripComboBox.Size = New System.Drawing.Size(152, 23)
+        Me.BoostToolStripComboBox.Text = "1"
         '
         'NuovoListLoaderThreadToolStripMenuItem
         '
@@ -165,17 +165,17 @@ Partial Class frmCampaigns
         '
         'ImpostaPercCallsToolStripMenuItem
         '
-        Me.ImpostaPercCallsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripComboBox1})
+        Me.ImpostaPercCallsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.PercCallsToolStripComboBox})
         Me.ImpostaPercCallsToolStripMenuItem.Name = "ImpostaPercCallsToolStripMenuItem"
         Me.ImpostaPercCallsToolStripMenuItem.Size = New System.Drawing.Size(210, 22)
         Me.ImpostaPercCallsToolStripMenuItem.Text = "Imposta PercCalls"
         '
-        'ToolStripComboBox1
+        'PercCallsToolStripComboBox
         '
-        Me.ToolStripComboBox1.Items.AddRange(New System.Object() {"100", "90", "80", "70", "60", "50", "40", "30", "20", "10", "Auto"})
-        Me.ToolStripComboBox1.Name = "ToolStripComboBox1"
-        Me.ToolStripComboBox1.Size = New System.Drawing.Size(121, 23)
-        Me.ToolStripComboBox1.Text = "Auto"
+        Me.PercCallsToolStripComboBox.Items.AddRange(New System.Object() {"100", "90", "80", "70", "60", "50", "40", "30", "20", "10", "Auto"})
+        Me.PercCallsToolStripComboBox.Name = "PercCallsToolStripComboBox"
+        Me.PercCallsToolStripComboBox.Size = New System.Drawing.Size(121, 23)
+        Me.PercCallsToolStripComboBox.Text = "Auto"
         '
         'frmCampaigns
         '
@@ -210,10 +210,10 @@ Partial Class frmCampaigns
     Friend WithEvents RilasciaContattiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents VisualizzaFollowersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ImpostaBoosterToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents BoostToolStripComboBox As System.Windows.Forms.ToolStripComboBox
     Friend WithEvents NuovoListLoaderThreadToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ImpostaPercCallsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripComboBox1 As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents PercCallsToolStripComboBox As System.Windows.Forms.ToolStripComboBox
 
 End Class
 End Namespace

@@ -350,7 +350,7 @@ Partial Public Class frmCampaigns
     ''' This is wired to TextChanged. Every change of the combo text sets boost on all selected
     ''' rows.
     ''' </summary>
-    Private Sub ToolStripMenuItem2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.TextChanged
+    Private Sub BoostToolStripComboBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BoostToolStripComboBox.TextChanged
         For Each r As DataGridViewRow In DataGridView1.SelectedRows
             Me.list(r.Index).boost = CType(sender, ToolStripComboBox).Text
         Next
@@ -374,11 +374,11 @@ Partial Public Class frmCampaigns
         For Each r As DataGridViewRow In DataGridView1.SelectedRows
             ' "Auto" switches to automatic mode and asks for the stats to be recalculated. Any
             ' other entry is a fixed percentage taken from the combo text.
-            If ToolStripComboBox1.Text = "Auto" Then
+            If PercCallsToolStripComboBox.Text = "Auto" Then
                 Me.list(r.Index).PercCallAuto = True
                 RaiseEvent ForceCalculateStat(Me.list(r.Index).id)
             Else
-                Me.list(r.Index).PercCalls = ToolStripComboBox1.Text
+                Me.list(r.Index).PercCalls = PercCallsToolStripComboBox.Text
                 Me.list(r.Index).PercCallAuto = False
             End If
         Next
@@ -388,7 +388,7 @@ Partial Public Class frmCampaigns
 
     End Sub
 
-    Private Sub ToolStripMenuItem2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
+    Private Sub BoostToolStripComboBox_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BoostToolStripComboBox.Click
 
     End Sub
 End Class
