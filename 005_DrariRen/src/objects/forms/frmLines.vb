@@ -249,8 +249,8 @@ Public Class frmLines
     Private Sub ListChanged(sender As Object, e As System.ComponentModel.ListChangedEventArgs)
         If e.ListChangedType = ListChangedType.ItemChanged AndAlso e.PropertyDescriptor.DisplayName = "state" Then
             ' Column 0 is taken to be the status image column.
-            Dim idcell As DataGridViewCell = DataGridView1.Rows(e.NewIndex).Cells(0)
-            idcell.Value = getImage(list(e.NewIndex).state)
+            Dim statusCell As DataGridViewCell = DataGridView1.Rows(e.NewIndex).Cells(0)
+            statusCell.Value = getImage(list(e.NewIndex).state)
             ' A state change restarts the per-line count when the time column is shown. The write
             ' goes through CellValuePushed into timeCollection.
             If TimerPosition > -1 Then DataGridView1.Rows(e.NewIndex).Cells(TimerPosition).Value = 0
@@ -409,14 +409,14 @@ Public Class frmLines
 
     Private Sub CercaToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CercaToolStripMenuItem.Click
         If mode = ACD.ChannelType.Station Then
-            Dim message As String = InputBox("Station ?")
+            Dim stationId As String = InputBox("Station ?")
 
-            If Not message Is Nothing Then
+            If Not stationId Is Nothing Then
                 For Each row As DataGridViewRow In DataGridView1.Rows()
 
                     Dim line As line = list(row.Index)
                     ' Stops at the first exact match and selects only that row.
-                    If line.id = message Then
+                    If line.id = stationId Then
                         DataGridView1.Rows(row.Index).Selected = True
                         Exit Sub
                     End If
