@@ -27,7 +27,6 @@ Partial Public Class frmCampaigns
         Me.DataGridView1.VirtualMode = True
 
         For Each c As Xml.XmlNode In columns
-            Dim visible As Boolean = (LCase(c.InnerText) = "true")
             If LCase(c.InnerText) = "true" Then
                 createColumn(c, Me.cIndex)
                 cIndex = cIndex + 1
@@ -215,8 +214,6 @@ Partial Public Class frmCampaigns
     End Sub
 
     Private Sub DataGridView1_CellValueNeeded(sender As Object, e As DataGridViewCellValueEventArgs) Handles DataGridView1.CellValueNeeded
-        Dim node As Xml.XmlElement = _columns(e.ColumnIndex)
-
         Select Case e.ColumnIndex
             Case 0
                 ' Cells 2 and 3 are read as Booleans. Column 0 shows the "ok" image only when both
@@ -353,7 +350,7 @@ Partial Public Class frmCampaigns
     ''' This is wired to TextChanged. Every change of the combo text sets boost on all selected
     ''' rows.
     ''' </summary>
-    Private Sub ToolStripMenuItem2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.TextChanged
+    Private Sub BoostToolStripComboBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BoostToolStripComboBox.TextChanged
         For Each r As DataGridViewRow In DataGridView1.SelectedRows
             Me.list(r.Index).boost = CType(sender, ToolStripComboBox).Text
         Next
@@ -377,11 +374,11 @@ Partial Public Class frmCampaigns
         For Each r As DataGridViewRow In DataGridView1.SelectedRows
             ' "Auto" switches to automatic mode and asks for the stats to be recalculated. Any
             ' other entry is a fixed percentage taken from the combo text.
-            If ToolStripComboBox1.Text = "Auto" Then
+            If PercCallsToolStripComboBox.Text = "Auto" Then
                 Me.list(r.Index).PercCallAuto = True
                 RaiseEvent ForceCalculateStat(Me.list(r.Index).id)
             Else
-                Me.list(r.Index).PercCalls = ToolStripComboBox1.Text
+                Me.list(r.Index).PercCalls = PercCallsToolStripComboBox.Text
                 Me.list(r.Index).PercCallAuto = False
             End If
         Next
@@ -391,7 +388,7 @@ Partial Public Class frmCampaigns
 
     End Sub
 
-    Private Sub ToolStripMenuItem2_Click_1(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem2.Click
+    Private Sub BoostToolStripComboBox_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BoostToolStripComboBox.Click
 
     End Sub
 End Class

@@ -53,8 +53,6 @@ Public Class frmDataproviders
         For Each c As XmlNode In columns
             ' creo le colonne che voglio visualizzare
 
-            Dim get_true As Boolean = LCase(c.InnerText) = "true"
-
             If LCase(c.InnerText) = "true" Then
 
                 Me.createColumn(c, cIndex)
@@ -208,7 +206,7 @@ Public Class frmDataproviders
 
     End Sub
 
-    Private Sub frmUsers_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmDataproviders_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Me.list = New AsyncBindableList(Me.DataGridView1)
         AddHandler Me.list.ListChanged, AddressOf ListChanged
