@@ -2,7 +2,6 @@ Imports System.Xml.XPath
 Imports System.Text
 Imports System.Reflection
 Imports DrariRen.mix
-Imports DrariRen.mix.extensions
 
 ''' <summary>
 ''' Login dialog. It returns DialogResult OK only after the server accepts the credentials.

@@ -4,7 +4,6 @@ Imports DrariRen
 Imports DrariRen.AsyncSockets
 Imports DrariRen.Comet
 Imports DrariRen.objects
-Imports DrariRen.crm_standard.template
 Imports Newtonsoft.Json
 Imports System.Security.Cryptography
 Imports DrariRen.mix

@@ -1,7 +1,6 @@
 Imports System.ServiceModel
 Imports DrariRen
 Imports VaxVoipDll.Main
-Imports mSocket
 Imports System.Security.Cryptography
 Imports System.Xml.Linq
 Imports System.Net.NetworkInformation

@@ -1,7 +1,6 @@
 Imports System.Text.RegularExpressions
 Imports DrariRen
 Imports DrariRen.objects
-Imports SockClient.ClientSocket
 Public Class phone
     Public Event Dial(ByVal number As String)
     Public Event Hang()

@@ -2,7 +2,6 @@ Imports System.Threading.Tasks
 Imports DrariRen.Base
 Imports DrariRen.objects.line
 Imports System.Xml.Linq
-Imports DrariRen.Base.SystemLib.XML
 Imports DrariRen.objects
 Imports System.Security.Cryptography
 
