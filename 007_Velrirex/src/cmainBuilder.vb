@@ -830,7 +830,7 @@ Public Class cmainBuilder
     ''' Swallowing typed characters keeps these combos to their list values, while picking from the
     ''' list still works.
     ''' </summary>
-    Private Sub ComboBox1_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles CmbObjection.KeyPress, cmbH.KeyPress, cmbM.KeyPress
+    Private Sub combos_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles CmbObjection.KeyPress, cmbH.KeyPress, cmbM.KeyPress
         e.Handled = True
     End Sub
 End Class

@@ -33,7 +33,7 @@ Public Class frmLastCalls
             If c.contactid = "N/A" Then
                 ' Vars.Phone is used right below, so it must be set by now.
                 If Vars.Phone Is Nothing Then
-                    Vars.mainform.ToolStripButton2_Click(sender, e)
+                    Vars.mainform.btPhone_Click(sender, e)
                 End If
                 Vars.Phone.Phone1.TextBox1.Text = c.telnum
                 Vars.Phone.Phone1.bthang.Enabled = True
@@ -50,7 +50,7 @@ Public Class frmLastCalls
         End If
     End Sub
 
-    Private Sub frmRecalls_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
+    Private Sub frmLastCalls_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
         ' Stores the outer size, not ClientSize.
         My.Settings.lastcallH = Me.Height
         My.Settings.lastcallW = Me.Width

@@ -252,7 +252,7 @@ Class main
         Close()
     End Sub
 
-    Private Sub ToolStripButton4_Click(sender As Object, e As EventArgs) Handles btStats.Click
+    Private Sub btStats_Click(sender As Object, e As EventArgs) Handles btStats.Click
         MsgBox("In fase di sviluppo")
     End Sub
 
@@ -265,7 +265,7 @@ Class main
         Velrirex.messageStatusreserved = Nothing
     End Sub
 
-    Friend Sub ToolStripButton2_Click(sender As Object, e As EventArgs) Handles btPhone.Click
+    Friend Sub btPhone_Click(sender As Object, e As EventArgs) Handles btPhone.Click
         ' Only one phone window may exist, and the button stays disabled while it is open. The
         ' phone window replaces the PhoneTool window.
         If Vars.Phone Is Nothing Then
@@ -314,7 +314,7 @@ Class main
 
     End Sub
 
-    Private Sub ToolStripButton2_Click_1(sender As Object, e As EventArgs) Handles btSettings.Click
+    Private Sub btSettings_Click(sender As Object, e As EventArgs) Handles btSettings.Click
         If usettings Is Nothing Then
             usettings = New usersettings
             AddHandler Velrirex.usettings.FormClosed, AddressOf Me.usettings_closed
@@ -363,7 +363,7 @@ Class main
         End If
         ' Opens the recalls window through its click handler, which does nothing if it is already
         ' open.
-        ToolStripButton2_Click_3(Nothing, Nothing)
+        btRecalls_Click(Nothing, Nothing)
         reloadLastCalls()
     End Sub
     ''' <summary>
@@ -800,7 +800,7 @@ Class main
         End Select
     End Function
 
-    Private Sub ToolStripButton5_Click(sender As Object, e As EventArgs) Handles btSearch.Click
+    Private Sub btSearch_Click(sender As Object, e As EventArgs) Handles btSearch.Click
         If Velrirex.msearch Is Nothing Then
             msearch = New Search
             AddHandler msearch.FormClosed, AddressOf Me.msearch_FormClosed
@@ -910,7 +910,7 @@ Class main
 
 
 
-    Private Sub ToolStripButton2_Click_3(sender As Object, e As EventArgs) Handles btRecalls.Click
+    Private Sub btRecalls_Click(sender As Object, e As EventArgs) Handles btRecalls.Click
 
         If Frecalls Is Nothing Then
             Frecalls = New frmRecalls
@@ -936,7 +936,7 @@ Class main
         Frecalls.Dispose()
         Frecalls = Nothing
     End Sub
-    Private Sub ToolStripButton3_Click(sender As Object, e As EventArgs) Handles btlastcalls.Click
+    Private Sub btlastcalls_Click(sender As Object, e As EventArgs) Handles btlastcalls.Click
         If Flastcalls Is Nothing Then
             Flastcalls = New frmLastCalls
             AddHandler Flastcalls.FormClosed, AddressOf Me.Flastcalls_FormClosed
@@ -1055,7 +1055,7 @@ Class main
         Reset()
     End Sub
 
-    Private Sub ToolStripButton2_Click_2(sender As Object, e As EventArgs) Handles btInfo.Click
+    Private Sub btInfo_Click(sender As Object, e As EventArgs) Handles btInfo.Click
         If ab Is Nothing Then
             ab = New info()
             AddHandler ab.FormClosed, AddressOf Me.ab_closed

@@ -87,7 +87,7 @@ Public Class phone
         End If
     End Sub
 
-    Private Sub btHang2_Click(sender As Object, e As EventArgs) Handles bthang.Click
+    Private Sub bthang_Click(sender As Object, e As EventArgs) Handles bthang.Click
         ' The same button hangs up an active or dialing call and otherwise dials.
         If Vars.Status = UserBase.Status.Talking OrElse Vars.Status = UserBase.Status.Dialing Then
             Vars.hangrequest = True
@@ -102,7 +102,7 @@ Public Class phone
         End If
     End Sub
 
-    Private Sub PhoneTool_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub phone_Load(sender As Object, e As EventArgs) Handles Me.Load
         privUpdateStatus()
     End Sub
 
