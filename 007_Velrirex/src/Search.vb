@@ -32,7 +32,7 @@ Public Class Search
         If RadioButton1.Checked Then
             Try
                 Dim Response = bar.GetContactCID(sessionid, ComboBox1.SelectedItem.key, TextBox1.Text)
-                ' Only success and -320032 get a reaction here. Any other code leaves the dialog
+                ' Only success and CONTACT_NOT_FOUND get a reaction here. Any other code leaves the dialog
                 ' open without a message.
                 Dim Errorcode As mix.constants.Errors = CInt(Response.Elements(errorname).Value)
                 If Errorcode = mix.constants.Errors.success Then
@@ -48,7 +48,7 @@ Public Class Search
 
                     Me.Close()
 
-                ElseIf Errorcode = -320032 Then
+                ElseIf Errorcode = mix.constants.Errors.CONTACT_NOT_FOUND Then
                     MsgBox("Contatto non trovato")
                 End If
 
@@ -74,7 +74,7 @@ Public Class Search
                 mSocket.CrossLoadContact(attachmentincoming, True)
 
                 Me.Close()
-            ElseIf Errorcode = -320032 Then
+            ElseIf Errorcode = mix.constants.Errors.CONTACT_NOT_FOUND Then
                 MsgBox("Contatto non trovato")
             End If
         End If

@@ -559,7 +559,7 @@ Public Class cmainBuilder
 
         ' The first checked box in this order decides the outcome. With none checked, the starting
         ' value 10 is sent.
-        Dim esito As DrariRen.objects.contact_base.esiti = 10
+        Dim esito As DrariRen.objects.contact_base.esiti = DrariRen.objects.contact_base.esiti.KO_Non_gestita
         If (Me.esito_10.Checked) Then
             esito = DrariRen.objects.contact_base.esiti.KO_Non_gestita ' = "10"
 
@@ -612,7 +612,7 @@ Public Class cmainBuilder
             End If
         End If
         ' wasrecall is sent only when the new outcome is not another personal recall.
-        If wasrecall AndAlso CInt(esito) <> -15 Then
+        If wasrecall AndAlso esito <> DrariRen.objects.contact_base.esiti.NeedRecallPersonal Then
             mainstruct.Add(New XElement("wasrecall", True))
         End If
 

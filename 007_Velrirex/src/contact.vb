@@ -7,7 +7,7 @@ Public Class contact
 
     Private Sub PrivUpdateStatus()
 
-        If Vars.Status = 10 OrElse Vars.Status = 8 Then
+        If Vars.Status = DrariRen.objects.UserBase.Status.TALKING OrElse Vars.Status = DrariRen.objects.UserBase.Status.Dialing Then
             CmainBuilder1.Button1.Enabled = False
         Else
             CmainBuilder1.Button1.Enabled = True
@@ -31,7 +31,7 @@ Public Class contact
     Private Sub contact_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' While Status is 10 the form cannot be closed, and no unsaved prompt or unlock happens.
-        If Vars.Status = 10 Then
+        If Vars.Status = DrariRen.objects.UserBase.Status.TALKING Then
             e.Cancel = True
             Exit Sub
         End If

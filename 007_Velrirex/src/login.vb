@@ -57,7 +57,7 @@ Public Class Login
                     userid = res.Descendants(xUid).Value
                     nome = res.Descendants(xName).Value
                     cognome = res.Descendants(xSurname).Value
-                    loglevel = CType(4, DrariRen.logs.Level)
+                    loglevel = DrariRen.logs.Level.Notice
                     Cuid = res.Descendants(xCuid).Value
                     ' Example: Cuid "7" and user "agent" give "7_agent".
                     username = Cuid & "_" & UsernameTextBox.Text

@@ -381,7 +381,7 @@ callresult:
                         Dim attachData As AttachLogin = DirectCast(JsonConvert.DeserializeObject(messageBase.data.attach.ToString, GetType(AttachLogin)), AttachLogin)
                         ' A login with no campaign still counts as logged in. The phone is
                         ' initialised first and the warning is shown afterwards.
-                        If attachData.esito = 0 OrElse attachData.esito = constants.Errors.WARN_NO_CAMPAIGN Then
+                        If attachData.esito = constants.Errors.success OrElse attachData.esito = constants.Errors.WARN_NO_CAMPAIGN Then
 
                             Vars.fsetup.PictureBox3.Image = My.Resources.Accept_icon
                             Dim ipel As String = Vars.ext_ip

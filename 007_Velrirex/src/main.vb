@@ -31,7 +31,7 @@ Class main
     Private Sub main_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If MsgBox("Vuoi veramente uscire dal sistema ?", CType(MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.Critical, MsgBoxStyle), "Conferma Uscita") = MsgBoxResult.Yes Then
             isclosing = True
-            If Status = 10 Then
+            If Status = objects.UserBase.Status.TALKING Then
                 Hang()
             End If
             mSocket.logout()
@@ -124,7 +124,7 @@ Class main
                         fsetup.PictureBox4.Image = My.Resources.Accept_icon
                     End If
                     ' A successful login always starts the agent in not-ready (3).
-                    setnotready(3)
+                    setnotready(Comet.Mode.notready_email)
                 Else
                     If Autenticated Then
                         If fsetup IsNot Nothing Then
@@ -189,7 +189,7 @@ Class main
         Else
             ' Codes sent here match the SetStatus cases: 1 ready, 3 not ready, 4 pause, 6
             ' training, 7 away.
-            mSocket.setready(1)
+            mSocket.setready(Comet.Mode.ready_auto)
         End If
     End Sub
 
@@ -198,7 +198,7 @@ Class main
             reservedStatus = objects.UserBase.Status.inatt
             createFormStatusReserved("Ricordati che andrai effettivamente in NON PRONTO solo alla chiusura del contatto")
         Else
-            mSocket.setnotready(3)
+            mSocket.setnotready(Comet.Mode.notready_email)
         End If
 
 
@@ -208,7 +208,7 @@ Class main
             reservedStatus = objects.UserBase.Status.die
             createFormStatusReserved("Ricordati che andrai effettivamente in PAUSA solo alla chiusura del contatto")
         Else
-            mSocket.setnotready(4)
+            mSocket.setnotready(Comet.Mode.notready_pause)
         End If
 
     End Sub
@@ -217,7 +217,7 @@ Class main
             reservedStatus = objects.UserBase.Status.fmtm
             createFormStatusReserved("Ricordati che andrai effettivamente in FORMAZIONE solo alla chiusura del contatto")
         Else
-            mSocket.setnotready(6)
+            mSocket.setnotready(Comet.Mode.notready_teambreak)
         End If
 
 
@@ -228,7 +228,7 @@ Class main
             reservedStatus = objects.UserBase.Status.brea
             createFormStatusReserved("Ricordati che andrai effettivamente in FUORI POSTAZIONE solo alla chiusura del contatto")
         Else
-            mSocket.setnotready(7)
+            mSocket.setnotready(Comet.Mode.notready_wrapup)
         End If
 
     End Sub
@@ -306,7 +306,7 @@ Class main
             If Status <> objects.UserBase.Status.inatt Then
                 Dim newstatus As objects.UserBase.Status
                 newstatus = objects.UserBase.Status.inatt
-                setnotready(3)
+                setnotready(Comet.Mode.notready_email)
                 CrossSetStatus(newstatus)
                 reloadLastCalls()
             End If
@@ -615,7 +615,7 @@ Class main
     Private timestatus As TimeSpan = TimeSpan.FromTicks(Now.Ticks)
     ''' <summary>
     ''' Every status change restarts the status timer and first disables all buttons. Each case then
-    ''' re-enables only the moves allowed from that status, and the numeric cases match the codes
+    ''' re-enables only the moves allowed from that status, and the cases match the codes
     ''' sent by the status buttons.
     ''' </summary>
     Private Sub SetStatus(ByVal newStatus As objects.UserBase.Status)
@@ -627,9 +627,9 @@ Class main
         SetTimeAndLabel(newStatus)
         disableAllbutton()
         Select Case Status
-            Case -1
+            Case objects.UserBase.Status.NONE
                 ToolStrip1.Enabled = False
-            Case 3      'non pronto
+            Case objects.UserBase.Status.notready_email 'non pronto
                 ToolStripLabel1.BackgroundImage = My.Resources.green600
                 btLogout.Enabled = True
                 btReady.Enabled = True
@@ -638,21 +638,21 @@ Class main
                 btOutOW.Enabled = True
                 btPhone.Enabled = True
                 btSearch.Enabled = True
-            Case 6      'formazione
+            Case objects.UserBase.Status.notready_teambreak 'formazione
                 ToolStripLabel1.BackgroundImage = My.Resources.green600
                 BtNotReady.Enabled = True
                 btReady.Enabled = True
                 btPause.Enabled = True
                 btOutOW.Enabled = True
-            Case 4      'pausa
+            Case objects.UserBase.Status.notready_pause 'pausa
                 ToolStripLabel1.BackgroundImage = My.Resources.green600
                 BtNotReady.Enabled = True
                 btReady.Enabled = True
                 btBrieef.Enabled = True
                 btOutOW.Enabled = True
-            Case 8      'composizione
+            Case objects.UserBase.Status.Dialing 'composizione
                 ToolStripLabel1.BackgroundImage = My.Resources.jellow600
-            Case 10     'in chiamata
+            Case objects.UserBase.Status.TALKING 'in chiamata
                 ' Entering a call ends reserved mode, so the label stops blinking and the buttons
                 ' come back.
                 If reserved Then
@@ -660,23 +660,23 @@ Class main
                 End If
                 ToolStripLabel1.BackgroundImage = My.Resources.jellow600
                 btPhone.Enabled = True
-            Case 1      'pronto automatico
+            Case objects.UserBase.Status.ready_auto 'pronto automatico
                 ToolStripLabel1.BackgroundImage = My.Resources.green600
                 BtNotReady.Enabled = True
                 btLogout.Enabled = True
                 btPause.Enabled = True
                 btBrieef.Enabled = True
                 btOutOW.Enabled = True
-            Case 2      'pronto manuale
+            Case objects.UserBase.Status.ready_manual 'pronto manuale
                 ToolStripLabel1.BackgroundImage = My.Resources.green600
                 btPhone.Enabled = True
-            Case 7      'fuori postazione
+            Case objects.UserBase.Status.notready_wrapup 'fuori postazione
                 ToolStripLabel1.BackgroundImage = My.Resources.green600
                 BtNotReady.Enabled = True
                 btReady.Enabled = True
                 btPause.Enabled = True
                 btBrieef.Enabled = True
-            Case 5      'post chiamata
+            Case objects.UserBase.Status.wrapup_manual 'post chiamata
                 ToolStripLabel1.BackgroundImage = My.Resources.green600
                 btLogout.Enabled = True
                 btReady.Enabled = True
@@ -776,25 +776,25 @@ Class main
     Private Function GetStringStatus() As String
 
         Select Case Velrirex.Status
-            Case -1
+            Case objects.UserBase.Status.NONE
                 Return ""
-            Case 3
+            Case objects.UserBase.Status.notready_email
                 Return "Non Pronto"
-            Case 6
+            Case objects.UserBase.Status.notready_teambreak
                 Return "Formazione"
-            Case 4
+            Case objects.UserBase.Status.notready_pause
                 Return "Pausa"
-            Case 8
+            Case objects.UserBase.Status.Dialing
                 Return "Composizione"
-            Case 10 'in chiamata
+            Case objects.UserBase.Status.TALKING 'in chiamata
                 Return "In chiamata"
-            Case 1  'pronto automatico
+            Case objects.UserBase.Status.ready_auto 'pronto automatico
                 Return "Pronto (auto)"
-            Case 2  'pronto manuale
+            Case objects.UserBase.Status.ready_manual 'pronto manuale
                 Return "Pronto (Manuale)"
-            Case 7 'fuori postazione
+            Case objects.UserBase.Status.notready_wrapup 'fuori postazione
                 Return "Fuori Postazione"
-            Case 5 'post chiamata
+            Case objects.UserBase.Status.wrapup_manual 'post chiamata
                 Return "Post Chiamata"
 
         End Select

@@ -75,7 +75,7 @@ Public Class phone
 
         End If
         ' Asc 13 is Enter; it dials only when a number has been typed.
-        If Asc(e.KeyChar) = 13 AndAlso TextBox1.Text <> "" Then
+        If Asc(e.KeyChar) = Keys.Enter AndAlso TextBox1.Text <> "" Then
             Vars.mainform.CrossSetStatus(objects.UserBase.Status.Dialing)
             bthang.Image = My.Resources.visualivr_hangup321
             If Not Vars.Status = objects.UserBase.Status.Dialing Then bthang.Enabled = False
