@@ -48,8 +48,6 @@ Public Class cmainBuilder
 
             Me.BeginInvoke(ptrDlgDial)
         Catch ex As Exception
-            Dim e As String
-            e = ""
         End Try
     End Sub
 
@@ -688,7 +686,7 @@ Public Class cmainBuilder
                     .name = Vars.availablecampaigns(campaign_id)
                     ' The recall label is the text of each visible template field, each followed
                     ' by a space.
-                    For Each field As DrariRen.objects.datatemplates.field_base In DirectCast(Vars.templates(Me.current_template_id), List).fields.Where(Function(el) el.visibility = True)
+                    For Each field As DrariRen.objects.datatemplates.field_base In Vars.templates(Me.current_template_id).fields.Where(Function(el) el.visibility = True)
                         .identification = .identification & MainTable.Controls("cb_" & Me.current_template_id).Controls(0).Controls(field.field_name).Text & " "
                     Next
                     .number = Vars.current_call.telnum

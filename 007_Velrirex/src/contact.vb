@@ -23,7 +23,6 @@ Public Class contact
             ' waiting, so this can be called from other threads.
             Me.BeginInvoke(PtrdelegateCrossupdateStatus, Nothing)
         Catch ex As Exception
-            Dim k As String = ""
         End Try
 
     End Sub
@@ -42,7 +41,7 @@ Public Class contact
             Else
                 Dim client As New BarSvc.barClient
                 client.Open()
-                Dim res = client.UnlockContact(Vars.sessionid, CmainBuilder1.campaign_id, CmainBuilder1.ContactID, CmainBuilder1.wasrecall)
+                client.UnlockContact(Vars.sessionid, CmainBuilder1.campaign_id, CmainBuilder1.ContactID, CmainBuilder1.wasrecall)
                 ' Marking the contact handled keeps a later close from prompting or unlocking
                 ' again.
                 contactSaved = True
@@ -91,7 +90,7 @@ Public Class contact
 
         Dim c As New BarSvc.barClient
         c.Open()
-        Dim mainstruc = c.SaveContact(Vars.sessionid, mainstruct)
+        c.SaveContact(Vars.sessionid, mainstruct)
 
         RaiseEvent saved(mainstruct...<esito>.Value)
         ' This is set before Me.Close so FormClosing neither prompts nor unlocks a saved contact.

@@ -423,10 +423,6 @@ callresult:
 
                         Vars.mainform.CrossShowMessage(DirectCast(JsonConvert.DeserializeObject(messageBase.data.attach.ToString, GetType(AttachMessage)), AttachMessage))
 
-                    Case Comet.Event.notready.ToString()
-
-                        Dim Status As String = ""
-
                 End Select
             End If
 
@@ -710,7 +706,6 @@ callresult:
                 ' refresh.
                 Vars.mainform.reloadRecalls()
             Catch ex As Exception
-                Dim tets As String = ""
             End Try
 
 

@@ -83,7 +83,7 @@ Class main
         configXmL = XElement.Parse(textd)
         ' The logger is wired before the Try so the Catch below can already write to flog.
         log_thread.delegateLoggerForm = AddressOf flog.write
-        CType(flog, Control).Show()
+        flog.Show()
         Try
             Me.Width = 1280
             Me.Height = 1024
@@ -172,7 +172,6 @@ Class main
                 ToolStripLabel1.BackgroundImage = My.Resources.red600
                 ToolStrip1.Enabled = False
             Case VaxVoipDll.Main.EVENTS.LOG
-                Dim res As String = ""
                 ' For LOG events nstatuscode carries the log text.
                 log_thread.LogConcentrator(New logs.LogStruct("vax", nstatuscode, Logs.Level.DEBUG))
         End Select
@@ -304,10 +303,8 @@ Class main
 
         Else
             If Status <> objects.UserBase.Status.inatt Then
-                Dim newstatus As objects.UserBase.Status
-                newstatus = objects.UserBase.Status.inatt
                 setnotready(Comet.Mode.notready_email)
-                CrossSetStatus(newstatus)
+                CrossSetStatus(objects.UserBase.Status.inatt)
                 reloadLastCalls()
             End If
         End If
@@ -376,8 +373,6 @@ Class main
             arg(0) = dologin
             Me.BeginInvoke(ptrReset, arg)
         Catch ex As Exception
-            Dim message As String
-            message = ""
         End Try
 
     End Sub
@@ -461,7 +456,7 @@ Class main
     ''' </summary>
     Private Sub checkdevices()
         tmrChkDevices.Enabled = False
-        Do While (CType(Vax.GetAudioInDevTotal(), Integer) = 0 OrElse CType(Vax.GetAudioOutDevTotal(), Integer) = 0)
+        Do While (Vax.GetAudioInDevTotal() = 0 OrElse Vax.GetAudioOutDevTotal() = 0)
             If MsgBox("Non sono stati rilevati sufficienti dispositivi audio." & _
                 vbNewLine & "Collegare un dispositivo audio e riprovare", CType(MsgBoxStyle.RetryCancel + MsgBoxStyle.Critical, MsgBoxStyle), "Errore periferiche audio") = MsgBoxResult.Retry Then
                 Continue Do
@@ -619,7 +614,6 @@ Class main
     ''' sent by the status buttons.
     ''' </summary>
     Private Sub SetStatus(ByVal newStatus As objects.UserBase.Status)
-        Dim startingstate As Integer = timersec
 
         timestatus = TimeSpan.FromTicks(Now.Ticks)
 
@@ -860,8 +854,6 @@ Class main
             newthread.IsBackground = False
             newthread.Start()
         Catch ex As Exception
-            Dim message As String
-            message = ""
         End Try
 
     End Sub
@@ -903,7 +895,6 @@ Class main
             End If
 
         Catch ex As Exception
-            Dim m As Integer = 0
         End Try
 
     End Sub
@@ -1002,8 +993,6 @@ Class main
                 client.Close()
                 client = Nothing
             Catch ex As Exception
-                Dim m As String
-                m = ""
             End Try
         End If
 
@@ -1082,7 +1071,6 @@ Class main
     End Sub
 
     Private Sub OnPingCompleted(sender As Object, e As PingCompletedEventArgs)
-        Dim pingSender As Ping = CType(e.UserState, Ping)
         ' A ping that failed (no reply) or was lost counts as the slowest and shows one bar.
         Dim x = If(e.Reply IsNot Nothing AndAlso e.Reply.Status = IPStatus.Success, e.Reply.RoundtripTime, Long.MaxValue)
         ' Round trip above 100 ms shows one bar and 25 ms or less shows six. For example, 60 ms

@@ -134,7 +134,6 @@ Public Class phone
             Me.BeginInvoke(PtrdelegateCrossupdateStatus)
 
         Catch ex As Exception
-            Dim buu As String = ""
         End Try
     End Sub
     Private Sub SetRecord(ByVal recording As Boolean)
