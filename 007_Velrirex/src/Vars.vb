@@ -23,7 +23,7 @@ Friend Module Vars
     Friend Phone As thephone
     Friend msearch As Search
     Friend usettings As usersettings
-    Friend ab As info
+    Friend finfo As info
     Friend Frecalls As frmRecalls
     Friend Flastcalls As frmLastCalls
     Friend messageStatusreserved As message
@@ -92,7 +92,7 @@ Friend Module Vars
     ''' <summary>
     ''' Applies the program's settings: the log level of every source is the one the login gives.
     ''' </summary>
-    Friend Sub appysettings()
+    Friend Sub applysettings()
         log_thread.GetLogLevel = AddressOf GetLogLevel
     End Sub
 End Module

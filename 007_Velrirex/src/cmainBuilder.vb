@@ -196,18 +196,18 @@ Public Class cmainBuilder
             _callresult = value
         End Set
     End Property
-    Private OldEdito As DrariRen.objects.contact_base.esiti = 0
+    Private OldEsito As DrariRen.objects.contact_base.esiti = 0
     Private maxattempts As Integer
     Private attempts As Integer
     ''' <summary>
     ''' Clears the screen, builds the template panel and fills it from the &lt;contact&gt; children
     ''' of xcontact. Children are handled in document order.
     ''' </summary>
-    Public Sub LoadContact(xcontact As XElement, selectednumber As String, template_id As String, _callresult As DrariRen.objects.line.CallResults, _xxismanual As Boolean)
+    Public Sub LoadContact(xcontact As XElement, selectednumber As String, template_id As String, _callresult As DrariRen.objects.line.CallResults, manual As Boolean)
         ' reset must run first. It clears the fields and numbers of the previous template and sets
         ' current_template_id to 0, which the next lines overwrite.
         Me.reset()
-        Me.IsManual = _xxismanual
+        Me.IsManual = manual
         Me.Button1.Enabled = IsManual
         Me.current_template_id = template_id
         Me.callresult = _callresult
@@ -283,11 +283,11 @@ Public Class cmainBuilder
                             End If
                         End If
                         If xx.Value = "" Then
-                            Me.OldEdito = 0
+                            Me.OldEsito = 0
                         Else
-                            ' Salva_Click compares OldEdito with the new outcome to decide whether
+                            ' Salva_Click compares OldEsito with the new outcome to decide whether
                             ' the attempts count goes up.
-                            Me.OldEdito = xx.Value
+                            Me.OldEsito = xx.Value
 
                         End If
                     End If
@@ -382,7 +382,7 @@ Public Class cmainBuilder
         MainContactId = Nothing
         IsPersonalRecall = False
         current_list_id = 0
-        OldEdito = 0
+        OldEsito = 0
         For Each t In TableLayoutPanel3.Controls
             If TypeOf (t) Is CheckBox Then
                 Dim ch As CheckBox = DirectCast(t, CheckBox)
@@ -625,7 +625,7 @@ Public Class cmainBuilder
         ' unless the chosen outcome set it, and then any attempts of 0 or more takes the second
         ' branch; Non gestita and the recalls, which leave maxattempts at 0 to be called again,
         ' keep the contact enabled there. callresult <> Nothing means the call result is not 0.
-        If esito = OldEdito AndAlso callresult <> Nothing AndAlso Me.attempts + 1 < maxattempts Then
+        If esito = OldEsito AndAlso callresult <> Nothing AndAlso Me.attempts + 1 < maxattempts Then
             mainstruct.Add(New XElement("attempts", Me.attempts + 1))
             mainstruct.Add(New XElement("enabled", "1"))
         ElseIf Me.attempts + 1 >= maxattempts Then
@@ -671,14 +671,14 @@ Public Class cmainBuilder
         ' is added. uts counts seconds since 1970-01-01 from schedule.Value with no time-zone
         ' conversion. cmbH and cmbM are not part of it.
         If esito = DrariRen.objects.contact_base.esiti.NeedRecallPersonal Then
-            Dim ptrnum As Boolean = False
+            Dim found As Boolean = False
             For Each rc In Vars.recallist
                 If rc.contact_id = Me.ContactID Then
                     rc.uts = (schedule.Value - New DateTime(1970, 1, 1, 0, 0, 0)).TotalSeconds
-                    ptrnum = True
+                    found = True
                 End If
             Next
-            If ptrnum = False Then
+            If found = False Then
                 Dim rc As New DrariRen.objects.recall
                 With rc
                     .campaign_id = campaign_id

@@ -384,14 +384,14 @@ callresult:
                         If attachData.esito = constants.Errors.success OrElse attachData.esito = constants.Errors.WARN_NO_CAMPAIGN Then
 
                             Vars.fsetup.PictureBox3.Image = My.Resources.Accept_icon
-                            Dim ipel As String = Vars.ext_ip
+                            Dim address As String = Vars.ext_ip
                             ' The port is appended only when set: "host" with "5060" becomes
                             ' "host:5060".
                             If Vars.ext_port IsNot Nothing AndAlso Vars.ext_port <> "" Then
-                                ipel = ipel & ":" & Vars.ext_port
+                                address = address & ":" & Vars.ext_port
                             End If
 
-                            Dim initOk As Boolean = Vars.Vax.Init(Vars.station, Vars.station, Vars.sessionid, Vars.username, ipel, ipel, True, 1)
+                            Vars.Vax.Init(Vars.station, Vars.station, Vars.sessionid, Vars.username, address, address, True, 1)
                             ' registrazione presso il proxy per coprire le fasce orarie
                             Vars.Vax.RegisterToProxy(1800)
                             If attachData.esito = constants.Errors.WARN_NO_CAMPAIGN Then
@@ -634,11 +634,11 @@ callresult:
     ''' <remarks></remarks>
 
     Public Sub CrossLoadContact(contact As AttachIncoming, ByVal ismanual As Boolean)
-        Dim SD() As Object = {contact, ismanual}
+        Dim args() As Object = {contact, ismanual}
         ' BeginInvoke returns at once and the form is loaded later on the UI thread. Callers
         ' cannot assume the contact is shown when this returns. The array must match the
         ' delegate's parameter order.
-        Vars.mainform.BeginInvoke(PtrdelegateCrossLoadContact, SD)
+        Vars.mainform.BeginInvoke(PtrdelegateCrossLoadContact, args)
     End Sub
 
     Private Sub DlgCrossLoadContact(contact As AttachIncoming, ByVal ismanual As Boolean)

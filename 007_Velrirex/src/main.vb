@@ -46,7 +46,7 @@ Class main
 
     End Sub
     Private PtrDelegateDisableFsetup As New delegateSimple(AddressOf DDisableFsetup)
-    Private ptrReset As New delegateBool(AddressOf delegateReset)
+    Private ptrReset As New delegateBool(AddressOf DoReset)
     Private Sub main_Load(sender As Object, e As EventArgs) Handles Me.Load
         AddHandler ping.PingCompleted, AddressOf OnPingCompleted
         Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
@@ -90,7 +90,7 @@ Class main
             checkdevices()
             AddHandler Vax.OnPhoneEvent, AddressOf OnPhoneEvent
             mainform = Me
-            appysettings()
+            applysettings()
             ' A new session id identifies this login to the web service.
             sessionid = functions.randoms.GetGuid("-")
         Catch ex As Exception
@@ -100,8 +100,8 @@ Class main
 
     Private Sub main_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         If Not Autenticated Then
-            Dim flog As New Login
-            If flog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            Dim loginForm As New Login
+            If loginForm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 ' The callback is assigned before the asynchronous load starts so its completion
                 ' is not missed. Cancelling the login ends the process.
                 conce.pload_contacts_objects_call_back = AddressOf pload_contacts_objects_call_back
@@ -376,7 +376,7 @@ Class main
         End Try
 
     End Sub
-    Private Sub delegateReset(ByVal dologin As Boolean)
+    Private Sub DoReset(ByVal dologin As Boolean)
         If fsetup IsNot Nothing Then
             fsetup.Close()
             fsetup.Dispose()
@@ -389,8 +389,8 @@ Class main
             sessionid = functions.randoms.GetGuid("-")
             availablecampaigns.Clear()
             conce.load_async_contacts_objects()
-            Dim flog As New Login
-            If flog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            Dim loginForm As New Login
+            If loginForm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 conce.pload_contacts_objects_call_back = AddressOf pload_contacts_objects_call_back
                 conce.load_async_contacts_objects()
                 fsetup = New frmsetup()
@@ -1045,18 +1045,18 @@ Class main
     End Sub
 
     Private Sub btInfo_Click(sender As Object, e As EventArgs) Handles btInfo.Click
-        If ab Is Nothing Then
-            ab = New info()
-            AddHandler ab.FormClosed, AddressOf Me.ab_closed
-            ab.MdiParent = Me
-            ab.Show()
+        If finfo Is Nothing Then
+            finfo = New info()
+            AddHandler finfo.FormClosed, AddressOf Me.finfo_closed
+            finfo.MdiParent = Me
+            finfo.Show()
         End If
     End Sub
 
-    Private Sub ab_closed(ByVal sender As Object, ByVal e As System.EventArgs)
-        RemoveHandler ab.FormClosed, AddressOf Me.ab_closed
-        ab.Dispose()
-        ab = Nothing
+    Private Sub finfo_closed(ByVal sender As Object, ByVal e As System.EventArgs)
+        RemoveHandler finfo.FormClosed, AddressOf Me.finfo_closed
+        finfo.Dispose()
+        finfo = Nothing
     End Sub
 
     Private Sub tmrPing_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrPing.Tick

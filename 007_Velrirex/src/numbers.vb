@@ -4,19 +4,19 @@ Public Class numbers
     ''' </summary>
     Public Property NumberAdded As New List(Of String)
     Private Sub btAdd_Click(sender As Object, e As EventArgs) Handles btAdd.Click
-        Dim i As String = InputBox("Inserisci il nuovo numero")
+        Dim number As String = InputBox("Inserisci il nuovo numero")
         ' A cancelled or empty prompt adds nothing.
-        If i IsNot Nothing AndAlso i <> String.Empty Then
+        If number IsNot Nothing AndAlso number <> String.Empty Then
             Dim NewNumber As New Label
-            If Not i.StartsWith("0039") Then
-                NewNumber.Text = "0039" & i
+            If Not number.StartsWith("0039") Then
+                NewNumber.Text = "0039" & number
             Else
-                NewNumber.Text = i
+                NewNumber.Text = number
             End If
             NewNumber.Tag = "New"
             cmbNumbers.Items.Add(NewNumber)
             cmbNumbers.SelectedItem = NewNumber
-            NumberAdded.Add(i)
+            NumberAdded.Add(number)
         End If
     End Sub
 

@@ -107,7 +107,7 @@ Partial Public Class DesktopTests
                                  about.Close()
                              End Sub)
         Assert.Null(Vars.usettings)
-        Assert.Null(Vars.ab)
+        Assert.Null(Vars.finfo)
     End Sub
 
     <Fact>
