@@ -46,7 +46,7 @@ Partial Class cmainBuilder
         Me.cmbH = New System.Windows.Forms.ComboBox()
         Me.cmbM = New System.Windows.Forms.ComboBox()
         Me.esito_60 = New System.Windows.Forms.CheckBox()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.btSave = New System.Windows.Forms.Button()
         Me.Notes1 = New Velrirex.notes()
         Me.MainTable.SuspendLayout()
         Me.PanelEsito.SuspendLayout()
@@ -110,7 +110,7 @@ Partial Class cmainBuilder
         Me.TableLayoutPanel3.Controls.Add(Me.tableKO, 0, 3)
         Me.TableLayoutPanel3.Controls.Add(Me.TableLayoutPanel5, 0, 4)
         Me.TableLayoutPanel3.Controls.Add(Me.esito_60, 0, 7)
-        Me.TableLayoutPanel3.Controls.Add(Me.Button1, 0, 13)
+        Me.TableLayoutPanel3.Controls.Add(Me.btSave, 0, 13)
         Me.TableLayoutPanel3.Dock = System.Windows.Forms.DockStyle.Top
         Me.TableLayoutPanel3.Location = New System.Drawing.Point(0, 0)
         Me.TableLayoutPanel3.Name = "TableLayoutPanel3"
@@ -388,16 +388,16 @@ Partial Class cmainBuilder
         Me.esito_60.Text = "Numero Errato"
         Me.esito_60.UseVisualStyleBackColor = True
         '
-        'Button1
+        'btSave
         '
-        Me.Button1.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.Button1.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Button1.Location = New System.Drawing.Point(4, 423)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(298, 30)
-        Me.Button1.TabIndex = 14
-        Me.Button1.Text = "Salva Contatto"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btSave.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.btSave.Font = New System.Drawing.Font("Microsoft Sans Serif", 14.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.btSave.Location = New System.Drawing.Point(4, 423)
+        Me.btSave.Name = "btSave"
+        Me.btSave.Size = New System.Drawing.Size(298, 30)
+        Me.btSave.TabIndex = 14
+        Me.btSave.Text = "Salva Contatto"
+        Me.btSave.UseVisualStyleBackColor = True
         '
         'Notes1
         '
@@ -457,7 +457,7 @@ Partial Class cmainBuilder
     Friend WithEvents CmbObjection As System.Windows.Forms.ComboBox
     Friend WithEvents esito_20 As System.Windows.Forms.CheckBox
     Friend WithEvents esito_blacklist As System.Windows.Forms.CheckBox
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents btSave As System.Windows.Forms.Button
     Friend WithEvents Notes1 As Velrirex.notes
 
 End Class

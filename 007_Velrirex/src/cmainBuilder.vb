@@ -208,7 +208,7 @@ Public Class cmainBuilder
         ' current_template_id to 0, which the next lines overwrite.
         Me.reset()
         Me.IsManual = manual
-        Me.Button1.Enabled = IsManual
+        Me.btSave.Enabled = IsManual
         Me.current_template_id = template_id
         Me.callresult = _callresult
         If Not Vars.templates.ContainsKey(template_id) Then
@@ -471,7 +471,7 @@ Public Class cmainBuilder
     ''' Builds the struct element from the screen and raises SaveContact. The hour and minute combos
     ''' are required even when they are hidden.
     ''' </summary>
-    Private Sub Salva_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
+    Private Sub Salva_Click(sender As System.Object, e As System.EventArgs) Handles btSave.Click
         If Me.cmbH.Text Is Nothing OrElse (Me.cmbH.Text = "") Then
             MsgBox("Impostare ora per la rischedulazione")
             cmbH.Focus()
@@ -714,7 +714,7 @@ Public Class cmainBuilder
         End Get
         Set(value As Boolean)
             ' esito_40, 45, 50, 60, 61 and 62 are visible only in manual mode. LoadContact also
-            ' enables Button1 only in manual mode.
+            ' enables btSave only in manual mode.
             esito_50.Visible = value
             esito_40.Visible = value
             esito_60.Visible = value

@@ -8,9 +8,9 @@ Public Class contact
     Private Sub PrivUpdateStatus()
 
         If Vars.Status = DrariRen.objects.UserBase.Status.TALKING OrElse Vars.Status = DrariRen.objects.UserBase.Status.Dialing Then
-            CmainBuilder1.Button1.Enabled = False
+            CmainBuilder1.btSave.Enabled = False
         Else
-            CmainBuilder1.Button1.Enabled = True
+            CmainBuilder1.btSave.Enabled = True
         End If
 
 

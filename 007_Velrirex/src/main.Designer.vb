@@ -50,8 +50,8 @@ Partial Class main
         Me.Splitter1 = New System.Windows.Forms.Splitter()
         Me.tmrPing = New System.Windows.Forms.Timer(Me.components)
         Me.btSpkBoost = New System.Windows.Forms.Button()
-        Me.Button2 = New System.Windows.Forms.Button()
-        Me.Button3 = New System.Windows.Forms.Button()
+        Me.btMicMute = New System.Windows.Forms.Button()
+        Me.btSpkMute = New System.Windows.Forms.Button()
         Me.btMicBoost = New System.Windows.Forms.Button()
         Me.btLogout = New System.Windows.Forms.ToolStripButton()
         Me.btReady = New System.Windows.Forms.ToolStripButton()
@@ -59,12 +59,12 @@ Partial Class main
         Me.btPause = New System.Windows.Forms.ToolStripButton()
         Me.btBrieef = New System.Windows.Forms.ToolStripButton()
         Me.btOutOW = New System.Windows.Forms.ToolStripButton()
-        Me.ToolStripButton1 = New System.Windows.Forms.ToolStripButton()
+        Me.btSignal = New System.Windows.Forms.ToolStripButton()
         Me.btSearch = New System.Windows.Forms.ToolStripButton()
         Me.btRecalls = New System.Windows.Forms.ToolStripButton()
         Me.btlastcalls = New System.Windows.Forms.ToolStripButton()
         Me.btPhone = New System.Windows.Forms.ToolStripButton()
-        Me.ToolStripLabel1 = New System.Windows.Forms.ToolStripLabel()
+        Me.lblStatus = New System.Windows.Forms.ToolStripLabel()
         Me.btStats = New System.Windows.Forms.ToolStripButton()
         Me.btSettings = New System.Windows.Forms.ToolStripButton()
         Me.btInfo = New System.Windows.Forms.ToolStripButton()
@@ -80,7 +80,7 @@ Partial Class main
         Me.ToolStrip1.AutoSize = False
         Me.ToolStrip1.Enabled = False
         Me.ToolStrip1.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
-        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.btLogout, Me.ToolStripSeparator3, Me.btReady, Me.BtNotReady, Me.btPause, Me.btBrieef, Me.btOutOW, Me.ToolStripButton1, Me.ToolStripSeparator1, Me.btSearch, Me.btRecalls, Me.btlastcalls, Me.ToolStripSeparator5, Me.btPhone, Me.ToolStripLabel1, Me.ToolStripSeparator2, Me.btStats, Me.btSettings, Me.ToolStripSeparator4, Me.btInfo})
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.btLogout, Me.ToolStripSeparator3, Me.btReady, Me.BtNotReady, Me.btPause, Me.btBrieef, Me.btOutOW, Me.btSignal, Me.ToolStripSeparator1, Me.btSearch, Me.btRecalls, Me.btlastcalls, Me.ToolStripSeparator5, Me.btPhone, Me.lblStatus, Me.ToolStripSeparator2, Me.btStats, Me.btSettings, Me.ToolStripSeparator4, Me.btInfo})
         Me.ToolStrip1.Location = New System.Drawing.Point(0, 0)
         Me.ToolStrip1.Name = "ToolStrip1"
         Me.ToolStrip1.Size = New System.Drawing.Size(1264, 49)
@@ -176,8 +176,8 @@ Partial Class main
         Me.TableLayoutPanel1.Controls.Add(Me.cmbMics, 3, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.micvolume, 4, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.LvlMic, 5, 0)
-        Me.TableLayoutPanel1.Controls.Add(Me.Button2, 1, 0)
-        Me.TableLayoutPanel1.Controls.Add(Me.Button3, 8, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.btMicMute, 1, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.btSpkMute, 8, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.btMicBoost, 2, 0)
         Me.TableLayoutPanel1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TableLayoutPanel1.Location = New System.Drawing.Point(0, 0)
@@ -331,29 +331,29 @@ Partial Class main
         Me.btSpkBoost.TabIndex = 19
         Me.btSpkBoost.UseVisualStyleBackColor = True
         '
-        'Button2
+        'btMicMute
         '
-        Me.Button2.FlatAppearance.BorderSize = 0
-        Me.Button2.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.Button2.ImageIndex = 0
-        Me.Button2.ImageList = Me.ImageList2
-        Me.Button2.Location = New System.Drawing.Point(78, 3)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(19, 19)
-        Me.Button2.TabIndex = 9
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.btMicMute.FlatAppearance.BorderSize = 0
+        Me.btMicMute.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.btMicMute.ImageIndex = 0
+        Me.btMicMute.ImageList = Me.ImageList2
+        Me.btMicMute.Location = New System.Drawing.Point(78, 3)
+        Me.btMicMute.Name = "btMicMute"
+        Me.btMicMute.Size = New System.Drawing.Size(19, 19)
+        Me.btMicMute.TabIndex = 9
+        Me.btMicMute.UseVisualStyleBackColor = True
         '
-        'Button3
+        'btSpkMute
         '
-        Me.Button3.FlatAppearance.BorderSize = 0
-        Me.Button3.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.Button3.ImageKey = "speaker16.png"
-        Me.Button3.ImageList = Me.ImageList2
-        Me.Button3.Location = New System.Drawing.Point(663, 3)
-        Me.Button3.Name = "Button3"
-        Me.Button3.Size = New System.Drawing.Size(19, 19)
-        Me.Button3.TabIndex = 10
-        Me.Button3.UseVisualStyleBackColor = True
+        Me.btSpkMute.FlatAppearance.BorderSize = 0
+        Me.btSpkMute.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.btSpkMute.ImageKey = "speaker16.png"
+        Me.btSpkMute.ImageList = Me.ImageList2
+        Me.btSpkMute.Location = New System.Drawing.Point(663, 3)
+        Me.btSpkMute.Name = "btSpkMute"
+        Me.btSpkMute.Size = New System.Drawing.Size(19, 19)
+        Me.btSpkMute.TabIndex = 10
+        Me.btSpkMute.UseVisualStyleBackColor = True
         '
         'btMicBoost
         '
@@ -438,17 +438,17 @@ Partial Class main
         Me.btOutOW.Text = "ToolStripButton2"
         Me.btOutOW.ToolTipText = "Fuori postazione"
         '
-        'ToolStripButton1
+        'btSignal
         '
-        Me.ToolStripButton1.Alignment = System.Windows.Forms.ToolStripItemAlignment.Right
-        Me.ToolStripButton1.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.ToolStripButton1.Image = My.Resources.Resources.signal6
-        Me.ToolStripButton1.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
-        Me.ToolStripButton1.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.ToolStripButton1.Name = "ToolStripButton1"
-        Me.ToolStripButton1.Size = New System.Drawing.Size(36, 46)
-        Me.ToolStripButton1.Text = "ToolStripButton1"
-        Me.ToolStripButton1.ToolTipText = "Qualita ADSL"
+        Me.btSignal.Alignment = System.Windows.Forms.ToolStripItemAlignment.Right
+        Me.btSignal.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
+        Me.btSignal.Image = My.Resources.Resources.signal6
+        Me.btSignal.ImageScaling = System.Windows.Forms.ToolStripItemImageScaling.None
+        Me.btSignal.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.btSignal.Name = "btSignal"
+        Me.btSignal.Size = New System.Drawing.Size(36, 46)
+        Me.btSignal.Text = "ToolStripButton1"
+        Me.btSignal.ToolTipText = "Qualita ADSL"
         '
         'btSearch
         '
@@ -493,18 +493,18 @@ Partial Class main
         Me.btPhone.Text = "ToolStripButton2"
         Me.btPhone.ToolTipText = "Telefono"
         '
-        'ToolStripLabel1
+        'lblStatus
         '
-        Me.ToolStripLabel1.ActiveLinkColor = System.Drawing.Color.Transparent
-        Me.ToolStripLabel1.Alignment = System.Windows.Forms.ToolStripItemAlignment.Right
-        Me.ToolStripLabel1.AutoSize = False
-        Me.ToolStripLabel1.BackColor = System.Drawing.Color.Transparent
-        Me.ToolStripLabel1.BackgroundImage = My.Resources.Resources.green600
-        Me.ToolStripLabel1.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
-        Me.ToolStripLabel1.Font = New System.Drawing.Font("Segoe UI", 18.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ToolStripLabel1.Name = "ToolStripLabel1"
-        Me.ToolStripLabel1.Size = New System.Drawing.Size(500, 46)
-        Me.ToolStripLabel1.Text = "Not Ready"
+        Me.lblStatus.ActiveLinkColor = System.Drawing.Color.Transparent
+        Me.lblStatus.Alignment = System.Windows.Forms.ToolStripItemAlignment.Right
+        Me.lblStatus.AutoSize = False
+        Me.lblStatus.BackColor = System.Drawing.Color.Transparent
+        Me.lblStatus.BackgroundImage = My.Resources.Resources.green600
+        Me.lblStatus.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
+        Me.lblStatus.Font = New System.Drawing.Font("Segoe UI", 18.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblStatus.Name = "lblStatus"
+        Me.lblStatus.Size = New System.Drawing.Size(500, 46)
+        Me.lblStatus.Text = "Not Ready"
         '
         'btStats
         '
@@ -571,7 +571,7 @@ Partial Class main
     Friend WithEvents btPause As System.Windows.Forms.ToolStripButton
     Friend WithEvents btBrieef As System.Windows.Forms.ToolStripButton
     Friend WithEvents btOutOW As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ToolStripButton1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btSignal As System.Windows.Forms.ToolStripButton
     Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents btPhone As System.Windows.Forms.ToolStripButton
     Friend WithEvents btStats As System.Windows.Forms.ToolStripButton
@@ -587,11 +587,11 @@ Partial Class main
     Friend WithEvents cmbMics As System.Windows.Forms.ComboBox
     Friend WithEvents LvlMic As System.Windows.Forms.ProgressBar
     Friend WithEvents TmrLevels As System.Windows.Forms.Timer
-    Friend WithEvents Button2 As System.Windows.Forms.Button
-    Friend WithEvents Button3 As System.Windows.Forms.Button
+    Friend WithEvents btMicMute As System.Windows.Forms.Button
+    Friend WithEvents btSpkMute As System.Windows.Forms.Button
     Friend WithEvents ImageList2 As System.Windows.Forms.ImageList
     Friend WithEvents tmrChkDevices As System.Windows.Forms.Timer
-    Friend WithEvents ToolStripLabel1 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents lblStatus As System.Windows.Forms.ToolStripLabel
     Friend WithEvents tmrStatus As System.Windows.Forms.Timer
     Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator

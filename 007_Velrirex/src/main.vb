@@ -144,7 +144,7 @@ Class main
                 DisableFsetup()
                 ToolStrip1.Enabled = True
                 SetStatus(objects.UserBase.Status.inatt)
-                ToolStripLabel1.BackgroundImage = My.Resources.green600
+                lblStatus.BackgroundImage = My.Resources.green600
                 ' Image 5 is the red boost icon and 4 the plain one in ImageList2. The saved boost
                 ' and volume settings are reapplied to Vax once the phone is registered.
                 If My.Settings.boostMic Then
@@ -169,7 +169,7 @@ Class main
             Case VaxVoipDll.Main.EVENTS.STATUS_LOCKDOWN
                 ' The engine is down: after a new login the setup window waits for the phone again.
                 PhoneConnected = False
-                ToolStripLabel1.BackgroundImage = My.Resources.red600
+                lblStatus.BackgroundImage = My.Resources.red600
                 ToolStrip1.Enabled = False
             Case VaxVoipDll.Main.EVENTS.LOG
                 ' For LOG events nstatuscode carries the log text.
@@ -412,24 +412,24 @@ Class main
         LvlSpk.Value = Vax.GetSpkSoundLevel()
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub btMicMute_Click(sender As Object, e As EventArgs) Handles btMicMute.Click
         IsMicMuted = Not IsMicMuted
         If IsMicMuted Then
-            Button2.ImageIndex = 1
+            btMicMute.ImageIndex = 1
         Else
-            Button2.ImageIndex = 0
+            btMicMute.ImageIndex = 0
         End If
         ' The argument is the inverse of IsMicMuted. Keep this pairing if either side changes.
         ' Image 1 is the crossed-out microphone.
         Vax.MuteMic(Not IsMicMuted)
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+    Private Sub btSpkMute_Click(sender As Object, e As EventArgs) Handles btSpkMute.Click
         IsSpkMuted = Not IsSpkMuted
         If IsSpkMuted Then
-            Button3.ImageIndex = 2
+            btSpkMute.ImageIndex = 2
         Else
-            Button3.ImageIndex = 3
+            btSpkMute.ImageIndex = 3
         End If
         ' The argument is the inverse of IsSpkMuted. Image 2 is shown while muted and 3 otherwise.
         Vax.MuteSpk(Not IsSpkMuted)
@@ -624,7 +624,7 @@ Class main
             Case objects.UserBase.Status.NONE
                 ToolStrip1.Enabled = False
             Case objects.UserBase.Status.notready_email 'non pronto
-                ToolStripLabel1.BackgroundImage = My.Resources.green600
+                lblStatus.BackgroundImage = My.Resources.green600
                 btLogout.Enabled = True
                 btReady.Enabled = True
                 btPause.Enabled = True
@@ -633,45 +633,45 @@ Class main
                 btPhone.Enabled = True
                 btSearch.Enabled = True
             Case objects.UserBase.Status.notready_teambreak 'formazione
-                ToolStripLabel1.BackgroundImage = My.Resources.green600
+                lblStatus.BackgroundImage = My.Resources.green600
                 BtNotReady.Enabled = True
                 btReady.Enabled = True
                 btPause.Enabled = True
                 btOutOW.Enabled = True
             Case objects.UserBase.Status.notready_pause 'pausa
-                ToolStripLabel1.BackgroundImage = My.Resources.green600
+                lblStatus.BackgroundImage = My.Resources.green600
                 BtNotReady.Enabled = True
                 btReady.Enabled = True
                 btBrieef.Enabled = True
                 btOutOW.Enabled = True
             Case objects.UserBase.Status.Dialing 'composizione
-                ToolStripLabel1.BackgroundImage = My.Resources.jellow600
+                lblStatus.BackgroundImage = My.Resources.jellow600
             Case objects.UserBase.Status.TALKING 'in chiamata
                 ' Entering a call ends reserved mode, so the label stops blinking and the buttons
                 ' come back.
                 If reserved Then
                     DoReserved(False)
                 End If
-                ToolStripLabel1.BackgroundImage = My.Resources.jellow600
+                lblStatus.BackgroundImage = My.Resources.jellow600
                 btPhone.Enabled = True
             Case objects.UserBase.Status.ready_auto 'pronto automatico
-                ToolStripLabel1.BackgroundImage = My.Resources.green600
+                lblStatus.BackgroundImage = My.Resources.green600
                 BtNotReady.Enabled = True
                 btLogout.Enabled = True
                 btPause.Enabled = True
                 btBrieef.Enabled = True
                 btOutOW.Enabled = True
             Case objects.UserBase.Status.ready_manual 'pronto manuale
-                ToolStripLabel1.BackgroundImage = My.Resources.green600
+                lblStatus.BackgroundImage = My.Resources.green600
                 btPhone.Enabled = True
             Case objects.UserBase.Status.notready_wrapup 'fuori postazione
-                ToolStripLabel1.BackgroundImage = My.Resources.green600
+                lblStatus.BackgroundImage = My.Resources.green600
                 BtNotReady.Enabled = True
                 btReady.Enabled = True
                 btPause.Enabled = True
                 btBrieef.Enabled = True
             Case objects.UserBase.Status.wrapup_manual 'post chiamata
-                ToolStripLabel1.BackgroundImage = My.Resources.green600
+                lblStatus.BackgroundImage = My.Resources.green600
                 btLogout.Enabled = True
                 btReady.Enabled = True
                 btPause.Enabled = True
@@ -740,19 +740,19 @@ Class main
             If tempo.TotalHours >= 1 Then
                 strOre = Math.Truncate(tempo.TotalHours).ToString + ":"
             End If
-            ToolStripLabel1.Text = GetStringStatus() + " " + strOre + strMin + strSec
+            lblStatus.Text = GetStringStatus() + " " + strOre + strMin + strSec
             timersec = 0
         Else
-            ToolStripLabel1.Text = "Richiamo in corso"
+            lblStatus.Text = "Richiamo in corso"
 
             ' In reserved mode the label alternates red and yellow on each tmrStatus tick, which
             ' is every second.
             If reserverblinker Then
                 reserverblinker = False
-                ToolStripLabel1.BackgroundImage = My.Resources.red600
+                lblStatus.BackgroundImage = My.Resources.red600
             Else
                 reserverblinker = True
-                ToolStripLabel1.BackgroundImage = My.Resources.jellow600
+                lblStatus.BackgroundImage = My.Resources.jellow600
             End If
         End If
     End Sub
@@ -1076,17 +1076,17 @@ Class main
         ' Round trip above 100 ms shows one bar and 25 ms or less shows six. For example, 60 ms
         ' falls in the "> 50" band and shows signal3.
         If x > 100 Then
-            ToolStripButton1.Image = My.Resources.signal1
+            btSignal.Image = My.Resources.signal1
         ElseIf x > 75 Then
-            ToolStripButton1.Image = My.Resources.signal2
+            btSignal.Image = My.Resources.signal2
         ElseIf x > 50 Then
-            ToolStripButton1.Image = My.Resources.signal3
+            btSignal.Image = My.Resources.signal3
         ElseIf x > 35 Then
-            ToolStripButton1.Image = My.Resources.signal4
+            btSignal.Image = My.Resources.signal4
         ElseIf x > 25 Then
-            ToolStripButton1.Image = My.Resources.signal5
+            btSignal.Image = My.Resources.signal5
         Else
-            ToolStripButton1.Image = My.Resources.signal6
+            btSignal.Image = My.Resources.signal6
         End If
 
         Select Case e.Reply?.Status

@@ -42,8 +42,8 @@ Partial Class phone
         Me.btrec = New System.Windows.Forms.Button()
         Me.btpause = New System.Windows.Forms.Button()
         Me.bthang = New System.Windows.Forms.Button()
-        Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
-        Me.Timer2 = New System.Windows.Forms.Timer(Me.components)
+        Me.tmrRecBlink = New System.Windows.Forms.Timer(Me.components)
+        Me.tmrParkBlink = New System.Windows.Forms.Timer(Me.components)
         Me.TableLayoutPanel1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -311,13 +311,13 @@ Partial Class phone
         Me.bthang.Tag = "*"
         Me.bthang.UseVisualStyleBackColor = True
         '
-        'Timer1
+        'tmrRecBlink
         '
-        Me.Timer1.Interval = 500
+        Me.tmrRecBlink.Interval = 500
         '
-        'Timer2
+        'tmrParkBlink
         '
-        Me.Timer2.Interval = 500
+        Me.tmrParkBlink.Interval = 500
         '
         'phone
         '
@@ -348,7 +348,7 @@ Partial Class phone
     Friend WithEvents btrec As System.Windows.Forms.Button
     Friend WithEvents btpause As System.Windows.Forms.Button
     Friend WithEvents bthang As System.Windows.Forms.Button
-    Friend WithEvents Timer1 As System.Windows.Forms.Timer
-    Friend WithEvents Timer2 As Timer
+    Friend WithEvents tmrRecBlink As System.Windows.Forms.Timer
+    Friend WithEvents tmrParkBlink As Timer
     Friend WithEvents ImageList2 As ImageList
 End Class

@@ -142,14 +142,14 @@ Public Class phone
         If recording Then
             Vars.callrecording = True
             btpause.Enabled = False
-            Timer1.Enabled = True
-            Timer1.Start()
+            tmrRecBlink.Enabled = True
+            tmrRecBlink.Start()
 
         Else
             Vars.callrecording = False
             btpause.Enabled = True
-            Timer1.Enabled = False
-            Timer1.Stop()
+            tmrRecBlink.Enabled = False
+            tmrRecBlink.Stop()
             ' The timer may stop on the highlighted frame, so the normal image is restored.
             btrec.Image = My.Resources.record32
         End If
@@ -168,14 +168,14 @@ Public Class phone
         If isparked Then
             btrec.Enabled = False
             Vars.callparked = True
-            Timer2.Enabled = True
-            Timer2.Start()
+            tmrParkBlink.Enabled = True
+            tmrParkBlink.Start()
 
         Else
             btrec.Enabled = True
             Vars.callparked = False
-            Timer2.Enabled = False
-            Timer2.Stop()
+            tmrParkBlink.Enabled = False
+            tmrParkBlink.Stop()
             ' The timer may stop on the highlighted frame, so the normal image is restored.
             btpause.Image = My.Resources.pausa_chiamata1
         End If
@@ -211,7 +211,7 @@ Public Class phone
     ''' <summary>
     ''' At 500 ms per tick, one on/off blink cycle takes 1 s.
     ''' </summary>
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
+    Private Sub tmrRecBlink_Tick(sender As Object, e As EventArgs) Handles tmrRecBlink.Tick
         If blink Then
             btrec.Image = My.Resources.record32
             blink = False
@@ -221,7 +221,7 @@ Public Class phone
         End If
     End Sub
 
-    Private Sub Timer2_Tick(sender As Object, e As EventArgs) Handles Timer2.Tick
+    Private Sub tmrParkBlink_Tick(sender As Object, e As EventArgs) Handles tmrParkBlink.Tick
         If blink Then
             blink = False
             btpause.Image = My.Resources.pausa_chiamata1

@@ -21,7 +21,7 @@ Partial Public Class DesktopTests
     Private Shared Function StatusIs(status As UserBase.Status, label As String) As Boolean
         Return Desktop.Until(Function()
                                  Dim shown = False
-                                 Desktop.UI(Vars.mainform, Sub() shown = Vars.Status = status AndAlso Vars.mainform.ToolStripLabel1.Text.StartsWith(label))
+                                 Desktop.UI(Vars.mainform, Sub() shown = Vars.Status = status AndAlso Vars.mainform.lblStatus.Text.StartsWith(label))
                                  Return shown
                              End Function)
     End Function
@@ -33,19 +33,19 @@ Partial Public Class DesktopTests
                                  app.main.cmbMics.SelectedIndex = app.main.cmbMics.Items.Count - 1
                                  app.main.micvolume.Value = 200
                                  app.main.micvolume.GetType.GetMethod("OnScroll", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(app.main.micvolume, {EventArgs.Empty})
-                                 app.main.Button2.PerformClick()
+                                 app.main.btMicMute.PerformClick()
                                  app.main.btSpkBoost.PerformClick()
                              End Sub)
         Assert.Equal(app.main.cmbMics.Items.Count - 1, VaxVoipDll.Var.Phone.GetActiveAudioInDevice())
         Assert.Equal(200, Vars.Vax.GetMicVolume())
         Assert.Equal(200, Global.Velrirex.My.Settings.MicVolume)
         Assert.True(Vars.IsMicMuted)
-        Assert.Equal(1, app.main.Button2.ImageIndex)
+        Assert.Equal(1, app.main.btMicMute.ImageIndex)
         Assert.True(Global.Velrirex.My.Settings.boostSpk)
         Assert.Equal(5, app.main.btSpkBoost.ImageIndex)
         ' The level meters follow the engine.
         Assert.True(Desktop.Until(Function() app.main.LvlMic.Value = Vars.Vax.GetMicSoundLevel()))
-        Desktop.UI(app.main, Sub() app.main.Button2.PerformClick())
+        Desktop.UI(app.main, Sub() app.main.btMicMute.PerformClick())
         Assert.False(Vars.IsMicMuted)
         ' The audio devices item shows its pickers in the tool strip it is put in.
         Dim item As audiodevices = Nothing
@@ -59,9 +59,9 @@ Partial Public Class DesktopTests
 
     <Fact>
     Public Sub A7_TheConnectionQualityComesFromThePingToTheConfiguredHost()
-        Dim before = app.main.ToolStripButton1.Image
+        Dim before = app.main.btSignal.Image
         Dim ttl = Vars.options.Ttl
-        Assert.True(Desktop.Until(Function() app.main.ToolStripButton1.Image IsNot before AndAlso Vars.options.Ttl > ttl))
+        Assert.True(Desktop.Until(Function() app.main.btSignal.Image IsNot before AndAlso Vars.options.Ttl > ttl))
         Assert.Empty(app.main.pingLost)
         ' A ping that fails without a reply counts as lost.
         Dim failed = Activator.CreateInstance(GetType(Net.NetworkInformation.PingCompletedEventArgs), Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing,
@@ -85,7 +85,7 @@ Partial Public Class DesktopTests
         Assert.True(app.main.btSearch.Enabled)
         Assert.Equal({4, 6, 7, 3}, CallCentre.Host.Frames("202").Where(Function(f) f.data.event = "notready").Reverse.Take(4).Reverse.Select(Function(f) CInt(f.data.attach("mode"))))
         ' The label times the status.
-        Assert.True(Desktop.Until(Function() app.main.ToolStripLabel1.Text Like "Non Pronto 00:0[1-9]"))
+        Assert.True(Desktop.Until(Function() app.main.lblStatus.Text Like "Non Pronto 00:0[1-9]"))
         ' The server's check is answered with a keepalive it can read, ending at its separator.
         Dim alive = Desktop.Sent("202").Where(Function(e) e = "keepalive").Count
         Dim written As New Concurrent.ConcurrentQueue(Of String)
@@ -98,7 +98,7 @@ Partial Public Class DesktopTests
 
         ' A reservation locks the buttons and blinks the label until it ends.
         CallCentre.Host.Command("reserve 202")
-        Assert.True(Desktop.Until(Function() Vars.reserved AndAlso app.main.ToolStripLabel1.Text = "Richiamo in corso"))
+        Assert.True(Desktop.Until(Function() Vars.reserved AndAlso app.main.lblStatus.Text = "Richiamo in corso"))
         Assert.False(app.main.btReady.Enabled)
         CallCentre.Host.Command("unreserve 202")
         Assert.True(Desktop.Until(Function() Not Vars.reserved AndAlso app.main.btReady.Enabled))
@@ -188,7 +188,7 @@ Partial Public Class DesktopTests
         Assert.InRange(builder.schedule.Value, Now.AddDays(1).AddMinutes(-2), Now.AddDays(1))
 
         Dim before = Desktop.Sent("202").Count
-        Desktop.Act(builder, Sub() builder.Button1.PerformClick())
+        Desktop.Act(builder, Sub() builder.btSave.PerformClick())
         Assert.True(Desktop.Until(Function() Vars.frmContact Is Nothing OrElse Vars.frmContact.CmainBuilder1.ContactID <> "1001"))
         Dim saved = Desktop.Stored("1001")
         Assert.Equal("-15", saved.<esito>.Value)
@@ -223,16 +223,16 @@ Partial Public Class DesktopTests
         Assert.True(Opened("1002"))
         Dim builder = Vars.frmContact.CmainBuilder1
         ' An outcome is saved after the call: this one is busy.
-        Assert.False(builder.Button1.Enabled)
+        Assert.False(builder.btSave.Enabled)
         Desktop.Act(Vars.pht, Sub() Vars.pht.btDial.PerformClick())
         Assert.Equal("Utente Occupato", Desktop.Answer("Risultato", "Cancel"))
-        Assert.True(Desktop.Until(Function() builder.Button1.Enabled))
+        Assert.True(Desktop.Until(Function() builder.btSave.Enabled))
         Desktop.UI(builder, Sub()
                                 builder.esito_80.Checked = True
                                 builder.CmbObjection.SelectedIndex = 2
                             End Sub)
         Assert.False(builder.schedule.Visible)
-        Desktop.Act(builder, Sub() builder.Button1.PerformClick())
+        Desktop.Act(builder, Sub() builder.btSave.PerformClick())
         Assert.True(Desktop.Until(Function() Desktop.Stored("1002").<esito>.Value = "80"))
         Assert.Equal("2", Desktop.Stored("1002").<obiezione>.Value)
         Assert.Equal("0", Desktop.Stored("1002").@enabled)
