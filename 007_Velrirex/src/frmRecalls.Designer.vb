@@ -22,28 +22,28 @@ Partial Class frmRecalls
     'Non modificarla nell'editor del codice.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.DataGridView2 = New System.Windows.Forms.DataGridView()
+        Me.dgvRecalls = New System.Windows.Forms.DataGridView()
         Me.SuspendLayout()
         '
-        'DataGridView2
+        'dgvRecalls
         '
-        Me.DataGridView2.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.DataGridView2.AllowUserToAddRows = False
-        Me.DataGridView2.AllowUserToDeleteRows = False
-        Me.DataGridView2.ReadOnly = True
-        Me.DataGridView2.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
-        Me.DataGridView2.Name = "DataGridView2"
+        Me.dgvRecalls.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.dgvRecalls.AllowUserToAddRows = False
+        Me.dgvRecalls.AllowUserToDeleteRows = False
+        Me.dgvRecalls.ReadOnly = True
+        Me.dgvRecalls.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        Me.dgvRecalls.Name = "dgvRecalls"
         '
         'frmRecalls
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(420, 300)
-        Me.Controls.Add(Me.DataGridView2)
+        Me.Controls.Add(Me.dgvRecalls)
         Me.Name = "frmRecalls"
         Me.Text = "Richiami"
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents DataGridView2 As System.Windows.Forms.DataGridView
+    Friend WithEvents dgvRecalls As System.Windows.Forms.DataGridView
 End Class

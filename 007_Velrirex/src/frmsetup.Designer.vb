@@ -22,25 +22,25 @@ Partial Class frmsetup
     'Non modificarla nell'editor del codice.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.PictureBox1 = New System.Windows.Forms.PictureBox()
+        Me.picConnection = New System.Windows.Forms.PictureBox()
         Me.Label1 = New System.Windows.Forms.Label()
-        Me.PictureBox2 = New System.Windows.Forms.PictureBox()
+        Me.picSession = New System.Windows.Forms.PictureBox()
         Me.Label2 = New System.Windows.Forms.Label()
-        Me.PictureBox3 = New System.Windows.Forms.PictureBox()
+        Me.picStationLogin = New System.Windows.Forms.PictureBox()
         Me.Label3 = New System.Windows.Forms.Label()
-        Me.PictureBox4 = New System.Windows.Forms.PictureBox()
+        Me.picPhone = New System.Windows.Forms.PictureBox()
         Me.Label4 = New System.Windows.Forms.Label()
-        Me.PictureBox5 = New System.Windows.Forms.PictureBox()
+        Me.picPhoneRegistration = New System.Windows.Forms.PictureBox()
         Me.Label5 = New System.Windows.Forms.Label()
-        Me.PictureBox6 = New System.Windows.Forms.PictureBox()
+        Me.picTemplates = New System.Windows.Forms.PictureBox()
         Me.Label6 = New System.Windows.Forms.Label()
         Me.SuspendLayout()
         '
-        'PictureBox1
+        'picConnection
         '
-        Me.PictureBox1.Location = New System.Drawing.Point(12, 12)
-        Me.PictureBox1.Size = New System.Drawing.Size(16, 16)
-        Me.PictureBox1.Name = "PictureBox1"
+        Me.picConnection.Location = New System.Drawing.Point(12, 12)
+        Me.picConnection.Size = New System.Drawing.Size(16, 16)
+        Me.picConnection.Name = "picConnection"
         '
         'Label1
         '
@@ -49,11 +49,11 @@ Partial Class frmsetup
         Me.Label1.Name = "Label1"
         Me.Label1.Text = "Connessione al server"
         '
-        'PictureBox2
+        'picSession
         '
-        Me.PictureBox2.Location = New System.Drawing.Point(12, 40)
-        Me.PictureBox2.Size = New System.Drawing.Size(16, 16)
-        Me.PictureBox2.Name = "PictureBox2"
+        Me.picSession.Location = New System.Drawing.Point(12, 40)
+        Me.picSession.Size = New System.Drawing.Size(16, 16)
+        Me.picSession.Name = "picSession"
         '
         'Label2
         '
@@ -62,11 +62,11 @@ Partial Class frmsetup
         Me.Label2.Name = "Label2"
         Me.Label2.Text = "Sessione"
         '
-        'PictureBox3
+        'picStationLogin
         '
-        Me.PictureBox3.Location = New System.Drawing.Point(12, 68)
-        Me.PictureBox3.Size = New System.Drawing.Size(16, 16)
-        Me.PictureBox3.Name = "PictureBox3"
+        Me.picStationLogin.Location = New System.Drawing.Point(12, 68)
+        Me.picStationLogin.Size = New System.Drawing.Size(16, 16)
+        Me.picStationLogin.Name = "picStationLogin"
         '
         'Label3
         '
@@ -75,11 +75,11 @@ Partial Class frmsetup
         Me.Label3.Name = "Label3"
         Me.Label3.Text = "Login postazione"
         '
-        'PictureBox4
+        'picPhone
         '
-        Me.PictureBox4.Location = New System.Drawing.Point(12, 96)
-        Me.PictureBox4.Size = New System.Drawing.Size(16, 16)
-        Me.PictureBox4.Name = "PictureBox4"
+        Me.picPhone.Location = New System.Drawing.Point(12, 96)
+        Me.picPhone.Size = New System.Drawing.Size(16, 16)
+        Me.picPhone.Name = "picPhone"
         '
         'Label4
         '
@@ -88,11 +88,11 @@ Partial Class frmsetup
         Me.Label4.Name = "Label4"
         Me.Label4.Text = "Telefono"
         '
-        'PictureBox5
+        'picPhoneRegistration
         '
-        Me.PictureBox5.Location = New System.Drawing.Point(12, 124)
-        Me.PictureBox5.Size = New System.Drawing.Size(16, 16)
-        Me.PictureBox5.Name = "PictureBox5"
+        Me.picPhoneRegistration.Location = New System.Drawing.Point(12, 124)
+        Me.picPhoneRegistration.Size = New System.Drawing.Size(16, 16)
+        Me.picPhoneRegistration.Name = "picPhoneRegistration"
         '
         'Label5
         '
@@ -101,11 +101,11 @@ Partial Class frmsetup
         Me.Label5.Name = "Label5"
         Me.Label5.Text = "Registrazione telefono"
         '
-        'PictureBox6
+        'picTemplates
         '
-        Me.PictureBox6.Location = New System.Drawing.Point(12, 152)
-        Me.PictureBox6.Size = New System.Drawing.Size(16, 16)
-        Me.PictureBox6.Name = "PictureBox6"
+        Me.picTemplates.Location = New System.Drawing.Point(12, 152)
+        Me.picTemplates.Size = New System.Drawing.Size(16, 16)
+        Me.picTemplates.Name = "picTemplates"
         '
         'Label6
         '
@@ -120,17 +120,17 @@ Partial Class frmsetup
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(240, 180)
         Me.Controls.Add(Me.Label6)
-        Me.Controls.Add(Me.PictureBox6)
+        Me.Controls.Add(Me.picTemplates)
         Me.Controls.Add(Me.Label5)
-        Me.Controls.Add(Me.PictureBox5)
+        Me.Controls.Add(Me.picPhoneRegistration)
         Me.Controls.Add(Me.Label4)
-        Me.Controls.Add(Me.PictureBox4)
+        Me.Controls.Add(Me.picPhone)
         Me.Controls.Add(Me.Label3)
-        Me.Controls.Add(Me.PictureBox3)
+        Me.Controls.Add(Me.picStationLogin)
         Me.Controls.Add(Me.Label2)
-        Me.Controls.Add(Me.PictureBox2)
+        Me.Controls.Add(Me.picSession)
         Me.Controls.Add(Me.Label1)
-        Me.Controls.Add(Me.PictureBox1)
+        Me.Controls.Add(Me.picConnection)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Name = "frmsetup"
@@ -138,16 +138,16 @@ Partial Class frmsetup
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents picConnection As System.Windows.Forms.PictureBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
+    Friend WithEvents picSession As System.Windows.Forms.PictureBox
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents PictureBox3 As System.Windows.Forms.PictureBox
+    Friend WithEvents picStationLogin As System.Windows.Forms.PictureBox
     Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents PictureBox4 As System.Windows.Forms.PictureBox
+    Friend WithEvents picPhone As System.Windows.Forms.PictureBox
     Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents PictureBox5 As System.Windows.Forms.PictureBox
+    Friend WithEvents picPhoneRegistration As System.Windows.Forms.PictureBox
     Friend WithEvents Label5 As System.Windows.Forms.Label
-    Friend WithEvents PictureBox6 As System.Windows.Forms.PictureBox
+    Friend WithEvents picTemplates As System.Windows.Forms.PictureBox
     Friend WithEvents Label6 As System.Windows.Forms.Label
 End Class

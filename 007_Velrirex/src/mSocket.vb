@@ -366,7 +366,7 @@ callresult:
                         ' Handshake order: connection accepted sends Run, a successful Run reply
                         ' sends Login, and a successful Login reply initialises the phone.
                         If attachData.esito = 0 Then
-                            Vars.fsetup.PictureBox2.Image = My.Resources.Accept_icon
+                            Vars.fsetup.picSession.Image = My.Resources.Accept_icon
                             Dim dataLogin As AttachLogin
                             dataLogin.sessionid = Vars.sessionid
                             dataLogin.campaignid = CStr(Vars.campaign_id)
@@ -383,7 +383,7 @@ callresult:
                         ' initialised first and the warning is shown afterwards.
                         If attachData.esito = constants.Errors.success OrElse attachData.esito = constants.Errors.WARN_NO_CAMPAIGN Then
 
-                            Vars.fsetup.PictureBox3.Image = My.Resources.Accept_icon
+                            Vars.fsetup.picStationLogin.Image = My.Resources.Accept_icon
                             Dim address As String = Vars.ext_ip
                             ' The port is appended only when set: "host" with "5060" becomes
                             ' "host:5060".
@@ -567,7 +567,7 @@ callresult:
 
     Private Sub EvConnectionAccepted(ByVal handler As System.Net.Sockets.Socket)
 
-        Vars.fsetup.PictureBox1.Image = My.Resources.Accept_icon
+        Vars.fsetup.picConnection.Image = My.Resources.Accept_icon
 
         Dim dataauth As New AttachAuth
         Dim strHostName As String = Dns.GetHostName()

@@ -121,14 +121,14 @@ Class main
             Case VaxVoipDll.Main.EVENTS.LOGIN
                 If success Then
                     If fsetup IsNot Nothing Then
-                        fsetup.PictureBox4.Image = My.Resources.Accept_icon
+                        fsetup.picPhone.Image = My.Resources.Accept_icon
                     End If
                     ' A successful login always starts the agent in not-ready (3).
                     setnotready(Comet.Mode.notready_email)
                 Else
                     If Autenticated Then
                         If fsetup IsNot Nothing Then
-                            fsetup.PictureBox4.Image = My.Resources.Delete16
+                            fsetup.picPhone.Image = My.Resources.Delete16
                         End If
                     End If
                 End If
@@ -137,7 +137,7 @@ Class main
             Case VaxVoipDll.Main.EVENTS.REG_SUCCESS
                 PhoneConnected = True
                 If fsetup IsNot Nothing Then
-                    fsetup.PictureBox5.Image = My.Resources.Accept_icon
+                    fsetup.picPhoneRegistration.Image = My.Resources.Accept_icon
                 End If
                 ' The setup window closes only after both the phone registration and the contact
                 ' templates have arrived, whichever finishes last.
@@ -335,7 +335,7 @@ Class main
         If fsetup Is Nothing Then
             Exit Sub
         End If
-        fsetup.PictureBox6.Image = My.Resources.Accept_icon
+        fsetup.picTemplates.Image = My.Resources.Accept_icon
         TemplateGot = True
         DisableFsetup()
     End Sub
@@ -810,8 +810,8 @@ Class main
     End Sub
     Public Sub UpdateRecalls()
         If Not Frecalls Is Nothing Then
-            Frecalls.DataGridView2.DataSource = Nothing
-            Frecalls.DataGridView2.DataSource = Velrirex.recallist
+            Frecalls.dgvRecalls.DataSource = Nothing
+            Frecalls.dgvRecalls.DataSource = Velrirex.recallist
 
         End If
 
@@ -843,7 +843,7 @@ Class main
             Flastcalls.DataGridView1.Enabled = Not _reserved
         End If
         If Frecalls IsNot Nothing Then
-            Frecalls.DataGridView2.Enabled = Not _reserved
+            Frecalls.dgvRecalls.Enabled = Not _reserved
         End If
     End Sub
     Public Sub reloadRecalls()
@@ -887,11 +887,11 @@ Class main
             If Not Frecalls Is Nothing Then
                 ' The grid shows a copy sorted by uts. The column names must match the recall
                 ' property names, and a missing column is swallowed by the Catch.
-                Frecalls.DataGridView2.DataSource = recalls.OrderBy(Function(x) x.uts).ToList
-                Frecalls.DataGridView2.Columns("note").DisplayIndex = 0
-                Frecalls.DataGridView2.Columns("appuntamento").DisplayIndex = 1
-                Frecalls.DataGridView2.Columns("telefono").DisplayIndex = 2
-                Frecalls.DataGridView2.Columns("idcontatto").DisplayIndex = 3
+                Frecalls.dgvRecalls.DataSource = recalls.OrderBy(Function(x) x.uts).ToList
+                Frecalls.dgvRecalls.Columns("note").DisplayIndex = 0
+                Frecalls.dgvRecalls.Columns("appuntamento").DisplayIndex = 1
+                Frecalls.dgvRecalls.Columns("telefono").DisplayIndex = 2
+                Frecalls.dgvRecalls.Columns("idcontatto").DisplayIndex = 3
             End If
 
         Catch ex As Exception

@@ -199,7 +199,7 @@ Partial Public Class DesktopTests
         Assert.Contains("3339998887", saved.<numbers>.<number>.Select(Function(n) n.Value))
         Assert.Equal({"Preferisce essere chiamata alle 9"}, saved.Elements("notes").Select(Function(n) n.<note>.Value))
         ' The recalls list is reloaded with it. Closing the contact takes the reserved pause, and it stands.
-        Assert.True(Desktop.Until(Function() Vars.Frecalls.DataGridView2.Rows.Cast(Of DataGridViewRow).Any(Function(r) CStr(r.Cells("idcontatto").Value) = "1001")))
+        Assert.True(Desktop.Until(Function() Vars.Frecalls.dgvRecalls.Rows.Cast(Of DataGridViewRow).Any(Function(r) CStr(r.Cells("idcontatto").Value) = "1001")))
         Assert.True(StatusIs(UserBase.Status.notready_pause, "Pausa"))
         Assert.DoesNotContain("ready", Desktop.Sent("202").Skip(before))
         Assert.Equal(4, CInt(CallCentre.Host.Frames("202").Skip(before).First(Function(f) f.data.event = "notready" AndAlso CInt(f.data.attach("mode")) <> 5).data.attach("mode")))

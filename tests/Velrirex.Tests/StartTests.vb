@@ -48,7 +48,7 @@ Partial Public Class DesktopTests
         ' The desktop still registers the refused engine, and the wrapper says why that fails.
         Assert.Equal("The SIP engine is not initialized.", Desktop.Answer("VaxVoipDll"))
         Dim setup = Vars.fsetup
-        Assert.All({setup.PictureBox1, setup.PictureBox2, setup.PictureBox3}, Sub(p) Assert.NotNull(p.Image))
+        Assert.All({setup.picConnection, setup.picSession, setup.picStationLogin}, Sub(p) Assert.NotNull(p.Image))
         Assert.Equal({"Run", "Login"}, CallCentre.Host.Frames("202").Select(Function(f) f.data.event).Take(2))
         Assert.False(Vars.Vax.Initialized)
         occupant.Close()
@@ -66,7 +66,7 @@ Partial Public Class DesktopTests
                                  VaxVoipDll.Var.Phone.VaxInitObject("202", "202", Vars.sessionid, Vars.username, "127.0.0.1", "", True, 1)
                                  Vars.Vax.RegisterToProxy(1800)
                              End Sub)
-        Assert.NotNull(Vars.fsetup.PictureBox4.Image)
+        Assert.NotNull(Vars.fsetup.picPhone.Image)
         Assert.False(Vars.PhoneConnected)
         Assert.False(app.main.ToolStrip1.Enabled)
         Desktop.UI(app.main, Sub() Vars.Vax.Uninitialize())
