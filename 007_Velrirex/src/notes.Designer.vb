@@ -25,8 +25,8 @@ Partial Class notes
         Me.DataGridView1 = New System.Windows.Forms.DataGridView()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
         Me.TableLayoutPanel2 = New System.Windows.Forms.TableLayoutPanel()
-        Me.Button2 = New System.Windows.Forms.Button()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.btDeleteNote = New System.Windows.Forms.Button()
+        Me.btAddNote = New System.Windows.Forms.Button()
         Me.Data = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.mc = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.mn = New System.Windows.Forms.DataGridViewTextBoxColumn()
@@ -71,8 +71,8 @@ Partial Class notes
         '
         Me.TableLayoutPanel2.ColumnCount = 1
         Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
-        Me.TableLayoutPanel2.Controls.Add(Me.Button2, 0, 2)
-        Me.TableLayoutPanel2.Controls.Add(Me.Button1, 0, 1)
+        Me.TableLayoutPanel2.Controls.Add(Me.btDeleteNote, 0, 2)
+        Me.TableLayoutPanel2.Controls.Add(Me.btAddNote, 0, 1)
         Me.TableLayoutPanel2.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TableLayoutPanel2.Location = New System.Drawing.Point(704, 3)
         Me.TableLayoutPanel2.Name = "TableLayoutPanel2"
@@ -84,24 +84,24 @@ Partial Class notes
         Me.TableLayoutPanel2.Size = New System.Drawing.Size(29, 262)
         Me.TableLayoutPanel2.TabIndex = 1
         '
-        'Button2
+        'btDeleteNote
         '
-        Me.Button2.Enabled = False
-        Me.Button2.Image = My.Resources.Resources.Delete16
-        Me.Button2.Location = New System.Drawing.Point(3, 63)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(23, 24)
-        Me.Button2.TabIndex = 1
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.btDeleteNote.Enabled = False
+        Me.btDeleteNote.Image = My.Resources.Resources.Delete16
+        Me.btDeleteNote.Location = New System.Drawing.Point(3, 63)
+        Me.btDeleteNote.Name = "btDeleteNote"
+        Me.btDeleteNote.Size = New System.Drawing.Size(23, 24)
+        Me.btDeleteNote.TabIndex = 1
+        Me.btDeleteNote.UseVisualStyleBackColor = True
         '
-        'Button1
+        'btAddNote
         '
-        Me.Button1.Image = My.Resources.Resources.add
-        Me.Button1.Location = New System.Drawing.Point(3, 26)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(23, 24)
-        Me.Button1.TabIndex = 0
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btAddNote.Image = My.Resources.Resources.add
+        Me.btAddNote.Location = New System.Drawing.Point(3, 26)
+        Me.btAddNote.Name = "btAddNote"
+        Me.btAddNote.Size = New System.Drawing.Size(23, 24)
+        Me.btAddNote.TabIndex = 0
+        Me.btAddNote.UseVisualStyleBackColor = True
         '
         'Data
         '
@@ -147,8 +147,8 @@ Partial Class notes
     Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents Button1 As System.Windows.Forms.Button
-    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents btAddNote As System.Windows.Forms.Button
+    Friend WithEvents btDeleteNote As System.Windows.Forms.Button
     Friend WithEvents Data As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents mc As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents mn As System.Windows.Forms.DataGridViewTextBoxColumn

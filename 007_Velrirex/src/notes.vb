@@ -46,7 +46,7 @@ Public Class notes
         DataGridView1.AutoGenerateColumns = False
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub btAddNote_Click(sender As Object, e As EventArgs) Handles btAddNote.Click
         Dim nota = InputBox("Inserisci nuova nota", " Nuova Nota")
         If Not nota Is Nothing AndAlso nota <> "" Then
             Dim newItem As New DrariRen.objects.opernotes
@@ -84,13 +84,13 @@ Public Class notes
     End Sub
     Private loading As Boolean = False
     Private Sub DataGridView1_SelectionChanged(sender As Object, e As EventArgs) Handles DataGridView1.SelectionChanged
-        Button2.Enabled = DataGridView1.SelectedRows.Count > 0
+        btDeleteNote.Enabled = DataGridView1.SelectedRows.Count > 0
     End Sub
 
     ''' <summary>
     ''' Deletion is soft: the note stays in unotes, flagged deleted, and its row is hidden.
     ''' </summary>
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub btDeleteNote_Click(sender As Object, e As EventArgs) Handles btDeleteNote.Click
         If DataGridView1.SelectedRows.Count > 0 Then
             Dim r As DataGridViewRow = DataGridView1.SelectedRows(0)
             Dim n As opernotes = r.DataBoundItem

@@ -154,13 +154,13 @@ Partial Public Class DesktopTests
     Public Sub B4_AnOutcomeWithNotesNumbersAndAPersonalRecallIsSavedAndTheReservedStatusFollows()
         Dim builder = Vars.frmContact.CmainBuilder1
         ' Notes: one added and deleted again, the old one edited.
-        Desktop.Act(builder, Sub() builder.Notes1.Button1.PerformClick())
+        Desktop.Act(builder, Sub() builder.Notes1.btAddNote.PerformClick())
         Desktop.Type("Inserisci nuova nota", "Richiamare domani")
         Assert.True(Desktop.Until(Function() builder.Notes1.unotes.Count = 2))
         Desktop.UI(builder, Sub()
                                 Dim grid = builder.Notes1.DataGridView1
                                 grid.Rows(1).Selected = True
-                                builder.Notes1.Button2.PerformClick()
+                                builder.Notes1.btDeleteNote.PerformClick()
                                 grid.Rows(0).Cells("note").Value = "Preferisce essere chiamata alle 9"
                             End Sub)
         Assert.True(builder.Notes1.unotes(1).deleted)
