@@ -10,9 +10,9 @@ Public Class Login
     Private Sub OK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OK.Click
 
         Using client As New StartSvc.StartClient
-            Dim xneX As XNamespace = ""
+            Dim ns As XNamespace = ""
             Dim res As XElement
-            Dim xErr As XName = xneX.GetName("Code")
+            Dim xErr As XName = ns.GetName("Code")
             Me.Cursor = Cursors.WaitCursor
             client.Open()
             ' The server issues the public key per session, so it must be imported before either
@@ -34,26 +34,26 @@ Public Class Login
             Select Case CType(res.Descendants(xErr).Value, Int32)
                 ' An agent who is already logged in is let through as on a normal login.
                 Case constants.Errors.noError, constants.Errors.AlreadyLoggedIn
-                    Dim xProxy As XName = xneX.GetName("proxyip")
-                    Dim xProxyP As XName = xneX.GetName("proxyport")
-                    Dim Xext_ip As XName = xneX.GetName("ext_ip")
-                    Dim Xext_port As XName = xneX.GetName("ext_port")
-                    Dim xerrLog As XName = xneX.GetName("loglevel")
-                    Dim xUid As XName = xneX.GetName("uid")
-                    Dim xName As XName = xneX.GetName("name")
-                    Dim xSurname As XName = xneX.GetName("surname")
-                    Dim xCuid As XName = xneX.GetName("Cuid")
-                    Dim xCampaigns As XName = xneX.GetName("campaigns")
-                    Dim xCampaigname As XName = xneX.GetName("campaign_name")
-                    Dim xAvailableCampaigs As XName = xneX.GetName("availablecampaigns")
-                    Dim xCampaign_id As XName = xneX.GetName("campaign_id")
+                    Dim xProxy As XName = ns.GetName("proxyip")
+                    Dim xProxyP As XName = ns.GetName("proxyport")
+                    Dim Xext_ip As XName = ns.GetName("ext_ip")
+                    Dim Xext_port As XName = ns.GetName("ext_port")
+                    Dim xLogLevel As XName = ns.GetName("loglevel")
+                    Dim xUid As XName = ns.GetName("uid")
+                    Dim xName As XName = ns.GetName("name")
+                    Dim xSurname As XName = ns.GetName("surname")
+                    Dim xCuid As XName = ns.GetName("Cuid")
+                    Dim xCampaigns As XName = ns.GetName("campaigns")
+                    Dim xCampaigname As XName = ns.GetName("campaign_name")
+                    Dim xAvailableCampaigs As XName = ns.GetName("availablecampaigns")
+                    Dim xCampaign_id As XName = ns.GetName("campaign_id")
 
                     proxyip = res.Descendants(xProxy).Value
                     proxyport = res.Descendants(xProxyP).Value
                     ext_ip = res.Descendants(Xext_ip).Value
                     ext_port = res.Descendants(Xext_port).Value
 
-                    loglevel = CType(res.Descendants(xerrLog).Value, Int32)
+                    loglevel = CType(res.Descendants(xLogLevel).Value, Int32)
                     userid = res.Descendants(xUid).Value
                     nome = res.Descendants(xName).Value
                     cognome = res.Descendants(xSurname).Value
