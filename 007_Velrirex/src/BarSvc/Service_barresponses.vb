@@ -1,3 +1,0 @@
-Namespace BarSvc
-
-End Namespace
