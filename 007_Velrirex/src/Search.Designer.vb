@@ -24,11 +24,11 @@ Partial Class Search
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Search))
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
-        Me.RadioButton1 = New System.Windows.Forms.RadioButton()
-        Me.RadioButton2 = New System.Windows.Forms.RadioButton()
+        Me.rbContactId = New System.Windows.Forms.RadioButton()
+        Me.rbPhone = New System.Windows.Forms.RadioButton()
         Me.TextBox1 = New System.Windows.Forms.TextBox()
         Me.Button1 = New System.Windows.Forms.Button()
-        Me.ComboBox1 = New System.Windows.Forms.ComboBox()
+        Me.cmbCampaigns = New System.Windows.Forms.ComboBox()
         Me.TableLayoutPanel1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -37,11 +37,11 @@ Partial Class Search
         Me.TableLayoutPanel1.ColumnCount = 2
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
-        Me.TableLayoutPanel1.Controls.Add(Me.RadioButton1, 0, 0)
-        Me.TableLayoutPanel1.Controls.Add(Me.RadioButton2, 1, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.rbContactId, 0, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.rbPhone, 1, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.Button1, 1, 3)
         Me.TableLayoutPanel1.Controls.Add(Me.TextBox1, 0, 2)
-        Me.TableLayoutPanel1.Controls.Add(Me.ComboBox1, 0, 1)
+        Me.TableLayoutPanel1.Controls.Add(Me.cmbCampaigns, 0, 1)
         Me.TableLayoutPanel1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TableLayoutPanel1.Location = New System.Drawing.Point(0, 0)
         Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
@@ -53,29 +53,29 @@ Partial Class Search
         Me.TableLayoutPanel1.Size = New System.Drawing.Size(213, 132)
         Me.TableLayoutPanel1.TabIndex = 0
         '
-        'RadioButton1
+        'rbContactId
         '
-        Me.RadioButton1.Anchor = System.Windows.Forms.AnchorStyles.Left
-        Me.RadioButton1.AutoSize = True
-        Me.RadioButton1.Checked = True
-        Me.RadioButton1.Location = New System.Drawing.Point(3, 3)
-        Me.RadioButton1.Name = "RadioButton1"
-        Me.RadioButton1.Size = New System.Drawing.Size(76, 17)
-        Me.RadioButton1.TabIndex = 0
-        Me.RadioButton1.TabStop = True
-        Me.RadioButton1.Text = "Contact ID"
-        Me.RadioButton1.UseVisualStyleBackColor = True
+        Me.rbContactId.Anchor = System.Windows.Forms.AnchorStyles.Left
+        Me.rbContactId.AutoSize = True
+        Me.rbContactId.Checked = True
+        Me.rbContactId.Location = New System.Drawing.Point(3, 3)
+        Me.rbContactId.Name = "rbContactId"
+        Me.rbContactId.Size = New System.Drawing.Size(76, 17)
+        Me.rbContactId.TabIndex = 0
+        Me.rbContactId.TabStop = True
+        Me.rbContactId.Text = "Contact ID"
+        Me.rbContactId.UseVisualStyleBackColor = True
         '
-        'RadioButton2
+        'rbPhone
         '
-        Me.RadioButton2.Anchor = System.Windows.Forms.AnchorStyles.Left
-        Me.RadioButton2.AutoSize = True
-        Me.RadioButton2.Location = New System.Drawing.Point(109, 3)
-        Me.RadioButton2.Name = "RadioButton2"
-        Me.RadioButton2.Size = New System.Drawing.Size(67, 17)
-        Me.RadioButton2.TabIndex = 1
-        Me.RadioButton2.Text = "Telefono"
-        Me.RadioButton2.UseVisualStyleBackColor = True
+        Me.rbPhone.Anchor = System.Windows.Forms.AnchorStyles.Left
+        Me.rbPhone.AutoSize = True
+        Me.rbPhone.Location = New System.Drawing.Point(109, 3)
+        Me.rbPhone.Name = "rbPhone"
+        Me.rbPhone.Size = New System.Drawing.Size(67, 17)
+        Me.rbPhone.TabIndex = 1
+        Me.rbPhone.Text = "Telefono"
+        Me.rbPhone.UseVisualStyleBackColor = True
         '
         'TextBox1
         '
@@ -98,16 +98,16 @@ Partial Class Search
         Me.Button1.TabIndex = 3
         Me.Button1.UseVisualStyleBackColor = True
         '
-        'ComboBox1
+        'cmbCampaigns
         '
-        Me.TableLayoutPanel1.SetColumnSpan(Me.ComboBox1, 2)
-        Me.ComboBox1.DisplayMember = "Value"
-        Me.ComboBox1.FormattingEnabled = True
-        Me.ComboBox1.Location = New System.Drawing.Point(3, 26)
-        Me.ComboBox1.Name = "ComboBox1"
-        Me.ComboBox1.Size = New System.Drawing.Size(207, 21)
-        Me.ComboBox1.TabIndex = 4
-        Me.ComboBox1.Visible = False
+        Me.TableLayoutPanel1.SetColumnSpan(Me.cmbCampaigns, 2)
+        Me.cmbCampaigns.DisplayMember = "Value"
+        Me.cmbCampaigns.FormattingEnabled = True
+        Me.cmbCampaigns.Location = New System.Drawing.Point(3, 26)
+        Me.cmbCampaigns.Name = "cmbCampaigns"
+        Me.cmbCampaigns.Size = New System.Drawing.Size(207, 21)
+        Me.cmbCampaigns.TabIndex = 4
+        Me.cmbCampaigns.Visible = False
         '
         'Search
         '
@@ -127,9 +127,9 @@ Partial Class Search
 
     End Sub
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
-    Friend WithEvents RadioButton2 As System.Windows.Forms.RadioButton
+    Friend WithEvents rbContactId As System.Windows.Forms.RadioButton
+    Friend WithEvents rbPhone As System.Windows.Forms.RadioButton
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
     Friend WithEvents Button1 As System.Windows.Forms.Button
-    Friend WithEvents ComboBox1 As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbCampaigns As System.Windows.Forms.ComboBox
 End Class

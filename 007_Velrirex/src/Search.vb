@@ -8,9 +8,9 @@ Public Class Search
     ''' </summary>
     Private Sub Search_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         For Each item In availablecampaigns
-            ComboBox1.Items.Add(item)
+            cmbCampaigns.Items.Add(item)
             If item.Key = campaign_id Then
-                ComboBox1.SelectedItem = item
+                cmbCampaigns.SelectedItem = item
             End If
         Next
     End Sub
@@ -27,18 +27,18 @@ Public Class Search
 
         Dim bar As New BarSvc.barClient
         bar.Open()
-        ' Contact ID mode still reads the campaign key from ComboBox1, even though the box is
+        ' Contact ID mode still reads the campaign key from cmbCampaigns, even though the box is
         ' hidden in this mode. The preselection in Search_Load supplies that key.
-        If RadioButton1.Checked Then
+        If rbContactId.Checked Then
             Try
-                Dim Response = bar.GetContactCID(sessionid, ComboBox1.SelectedItem.key, TextBox1.Text)
+                Dim Response = bar.GetContactCID(sessionid, cmbCampaigns.SelectedItem.key, TextBox1.Text)
                 ' Only success and CONTACT_NOT_FOUND get a reaction here. Any other code leaves the dialog
                 ' open without a message.
                 Dim Errorcode As mix.constants.Errors = CInt(Response.Elements(errorname).Value)
                 If Errorcode = mix.constants.Errors.success Then
                     Dim attachmentincoming As New Comet.AttachIncoming
                     attachmentincoming.contactid = TextBox1.Text
-                    attachmentincoming.campaignid = ComboBox1.SelectedItem.key
+                    attachmentincoming.campaignid = cmbCampaigns.SelectedItem.key
                     attachmentincoming.templateid = Response.Elements(tId).Value
 
                     oldStatusIsAuto = False
@@ -55,17 +55,17 @@ Public Class Search
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Critical, "Errore")
             End Try
-        ElseIf ComboBox1.SelectedItem Is Nothing Then
+        ElseIf cmbCampaigns.SelectedItem Is Nothing Then
             MsgBox("Selezionare una campagna")
         Else
-            Dim Response = bar.getcontactbyphone(sessionid, ComboBox1.SelectedItem.Key, TextBox1.Text, Cuid)
+            Dim Response = bar.getcontactbyphone(sessionid, cmbCampaigns.SelectedItem.Key, TextBox1.Text, Cuid)
             Dim Errorcode As mix.constants.Errors = CInt(Response.Elements(errorname).Value)
             If Errorcode = mix.constants.Errors.success Then
                 Dim attachmentincoming As New Comet.AttachIncoming
                 ' Value on a Descendants sequence takes the first match at any depth. It gives
                 ' Nothing when the reply lacks that element.
                 attachmentincoming.contactid = Response.Descendants(cId).Value
-                attachmentincoming.campaignid = ComboBox1.SelectedItem.Key
+                attachmentincoming.campaignid = cmbCampaigns.SelectedItem.Key
                 attachmentincoming.templateid = Response.Descendants(tId).Value
 
                 oldStatusIsAuto = False
@@ -92,10 +92,10 @@ Public Class Search
     End Sub
 
     ''' <summary>
-    ''' CheckedChanged also fires when RadioButton2 is unchecked. This one handler therefore covers
+    ''' CheckedChanged also fires when rbPhone is unchecked. This one handler therefore covers
     ''' both modes.
     ''' </summary>
-    Private Sub RadioButton2_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton2.CheckedChanged
-        ComboBox1.Visible = RadioButton2.Checked
+    Private Sub rbPhone_CheckedChanged(sender As Object, e As EventArgs) Handles rbPhone.CheckedChanged
+        cmbCampaigns.Visible = rbPhone.Checked
     End Sub
 End Class

@@ -351,13 +351,13 @@ Partial Public Class DesktopTests
         search = Desktop.Find(Of Search)()
         ' With no campaign chosen the phone search asks for one; then it opens the contact in the campaign chosen.
         Desktop.UI(search, Sub()
-                               search.RadioButton2.Checked = True
-                               search.ComboBox1.SelectedIndex = -1
+                               search.rbPhone.Checked = True
+                               search.cmbCampaigns.SelectedIndex = -1
                                search.TextBox1.Text = "0612342001"
                            End Sub)
         Desktop.Act(search, Sub() search.Button1.PerformClick())
         Assert.Equal("Selezionare una campagna", Desktop.Answer("Velrirex"))
-        Desktop.UI(search, Sub() search.ComboBox1.SelectedIndex = 1)
+        Desktop.UI(search, Sub() search.cmbCampaigns.SelectedIndex = 1)
         Desktop.Act(search, Sub() search.Button1.PerformClick())
         Assert.True(Opened("2001"))
         Assert.Equal(2, CInt(Vars.current_call.campaign_id))
