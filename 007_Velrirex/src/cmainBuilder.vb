@@ -48,8 +48,6 @@ Public Class cmainBuilder
 
             Me.BeginInvoke(ptrDlgDial)
         Catch ex As Exception
-            Dim e As String
-            e = ""
         End Try
     End Sub
 
@@ -198,19 +196,19 @@ Public Class cmainBuilder
             _callresult = value
         End Set
     End Property
-    Private OldEdito As DrariRen.objects.contact_base.esiti = 0
+    Private OldEsito As DrariRen.objects.contact_base.esiti = 0
     Private maxattempts As Integer
     Private attempts As Integer
     ''' <summary>
     ''' Clears the screen, builds the template panel and fills it from the &lt;contact&gt; children
     ''' of xcontact. Children are handled in document order.
     ''' </summary>
-    Public Sub LoadContact(xcontact As XElement, selectednumber As String, template_id As String, _callresult As DrariRen.objects.line.CallResults, _xxismanual As Boolean)
+    Public Sub LoadContact(xcontact As XElement, selectednumber As String, template_id As String, _callresult As DrariRen.objects.line.CallResults, manual As Boolean)
         ' reset must run first. It clears the fields and numbers of the previous template and sets
         ' current_template_id to 0, which the next lines overwrite.
         Me.reset()
-        Me.IsManual = _xxismanual
-        Me.Button1.Enabled = IsManual
+        Me.IsManual = manual
+        Me.btSave.Enabled = IsManual
         Me.current_template_id = template_id
         Me.callresult = _callresult
         If Not Vars.templates.ContainsKey(template_id) Then
@@ -285,11 +283,11 @@ Public Class cmainBuilder
                             End If
                         End If
                         If xx.Value = "" Then
-                            Me.OldEdito = 0
+                            Me.OldEsito = 0
                         Else
-                            ' Salva_Click compares OldEdito with the new outcome to decide whether
+                            ' Salva_Click compares OldEsito with the new outcome to decide whether
                             ' the attempts count goes up.
-                            Me.OldEdito = xx.Value
+                            Me.OldEsito = xx.Value
 
                         End If
                     End If
@@ -384,7 +382,7 @@ Public Class cmainBuilder
         MainContactId = Nothing
         IsPersonalRecall = False
         current_list_id = 0
-        OldEdito = 0
+        OldEsito = 0
         For Each t In TableLayoutPanel3.Controls
             If TypeOf (t) Is CheckBox Then
                 Dim ch As CheckBox = DirectCast(t, CheckBox)
@@ -473,7 +471,7 @@ Public Class cmainBuilder
     ''' Builds the struct element from the screen and raises SaveContact. The hour and minute combos
     ''' are required even when they are hidden.
     ''' </summary>
-    Private Sub Salva_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
+    Private Sub Salva_Click(sender As System.Object, e As System.EventArgs) Handles btSave.Click
         If Me.cmbH.Text Is Nothing OrElse (Me.cmbH.Text = "") Then
             MsgBox("Impostare ora per la rischedulazione")
             cmbH.Focus()
@@ -559,7 +557,7 @@ Public Class cmainBuilder
 
         ' The first checked box in this order decides the outcome. With none checked, the starting
         ' value 10 is sent.
-        Dim esito As DrariRen.objects.contact_base.esiti = 10
+        Dim esito As DrariRen.objects.contact_base.esiti = DrariRen.objects.contact_base.esiti.KO_Non_gestita
         If (Me.esito_10.Checked) Then
             esito = DrariRen.objects.contact_base.esiti.KO_Non_gestita ' = "10"
 
@@ -612,7 +610,7 @@ Public Class cmainBuilder
             End If
         End If
         ' wasrecall is sent only when the new outcome is not another personal recall.
-        If wasrecall AndAlso CInt(esito) <> -15 Then
+        If wasrecall AndAlso esito <> DrariRen.objects.contact_base.esiti.NeedRecallPersonal Then
             mainstruct.Add(New XElement("wasrecall", True))
         End If
 
@@ -627,7 +625,7 @@ Public Class cmainBuilder
         ' unless the chosen outcome set it, and then any attempts of 0 or more takes the second
         ' branch; Non gestita and the recalls, which leave maxattempts at 0 to be called again,
         ' keep the contact enabled there. callresult <> Nothing means the call result is not 0.
-        If esito = OldEdito AndAlso callresult <> Nothing AndAlso Me.attempts + 1 < maxattempts Then
+        If esito = OldEsito AndAlso callresult <> Nothing AndAlso Me.attempts + 1 < maxattempts Then
             mainstruct.Add(New XElement("attempts", Me.attempts + 1))
             mainstruct.Add(New XElement("enabled", "1"))
         ElseIf Me.attempts + 1 >= maxattempts Then
@@ -673,14 +671,14 @@ Public Class cmainBuilder
         ' is added. uts counts seconds since 1970-01-01 from schedule.Value with no time-zone
         ' conversion. cmbH and cmbM are not part of it.
         If esito = DrariRen.objects.contact_base.esiti.NeedRecallPersonal Then
-            Dim ptrnum As Boolean = False
+            Dim found As Boolean = False
             For Each rc In Vars.recallist
                 If rc.contact_id = Me.ContactID Then
                     rc.uts = (schedule.Value - New DateTime(1970, 1, 1, 0, 0, 0)).TotalSeconds
-                    ptrnum = True
+                    found = True
                 End If
             Next
-            If ptrnum = False Then
+            If found = False Then
                 Dim rc As New DrariRen.objects.recall
                 With rc
                     .campaign_id = campaign_id
@@ -688,7 +686,7 @@ Public Class cmainBuilder
                     .name = Vars.availablecampaigns(campaign_id)
                     ' The recall label is the text of each visible template field, each followed
                     ' by a space.
-                    For Each field As DrariRen.objects.datatemplates.field_base In DirectCast(Vars.templates(Me.current_template_id), List).fields.Where(Function(el) el.visibility = True)
+                    For Each field As DrariRen.objects.datatemplates.field_base In Vars.templates(Me.current_template_id).fields.Where(Function(el) el.visibility = True)
                         .identification = .identification & MainTable.Controls("cb_" & Me.current_template_id).Controls(0).Controls(field.field_name).Text & " "
                     Next
                     .number = Vars.current_call.telnum
@@ -716,7 +714,7 @@ Public Class cmainBuilder
         End Get
         Set(value As Boolean)
             ' esito_40, 45, 50, 60, 61 and 62 are visible only in manual mode. LoadContact also
-            ' enables Button1 only in manual mode.
+            ' enables btSave only in manual mode.
             esito_50.Visible = value
             esito_40.Visible = value
             esito_60.Visible = value
@@ -830,7 +828,7 @@ Public Class cmainBuilder
     ''' Swallowing typed characters keeps these combos to their list values, while picking from the
     ''' list still works.
     ''' </summary>
-    Private Sub ComboBox1_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles CmbObjection.KeyPress, cmbH.KeyPress, cmbM.KeyPress
+    Private Sub combos_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles CmbObjection.KeyPress, cmbH.KeyPress, cmbM.KeyPress
         e.Handled = True
     End Sub
 End Class

@@ -7,10 +7,10 @@ Public Class contact
 
     Private Sub PrivUpdateStatus()
 
-        If Vars.Status = 10 OrElse Vars.Status = 8 Then
-            CmainBuilder1.Button1.Enabled = False
+        If Vars.Status = DrariRen.objects.UserBase.Status.TALKING OrElse Vars.Status = DrariRen.objects.UserBase.Status.Dialing Then
+            CmainBuilder1.btSave.Enabled = False
         Else
-            CmainBuilder1.Button1.Enabled = True
+            CmainBuilder1.btSave.Enabled = True
         End If
 
 
@@ -23,7 +23,6 @@ Public Class contact
             ' waiting, so this can be called from other threads.
             Me.BeginInvoke(PtrdelegateCrossupdateStatus, Nothing)
         Catch ex As Exception
-            Dim k As String = ""
         End Try
 
     End Sub
@@ -31,7 +30,7 @@ Public Class contact
     Private Sub contact_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' While Status is 10 the form cannot be closed, and no unsaved prompt or unlock happens.
-        If Vars.Status = 10 Then
+        If Vars.Status = DrariRen.objects.UserBase.Status.TALKING Then
             e.Cancel = True
             Exit Sub
         End If
@@ -42,7 +41,7 @@ Public Class contact
             Else
                 Dim client As New BarSvc.barClient
                 client.Open()
-                Dim res = client.UnlockContact(Vars.sessionid, CmainBuilder1.campaign_id, CmainBuilder1.ContactID, CmainBuilder1.wasrecall)
+                client.UnlockContact(Vars.sessionid, CmainBuilder1.campaign_id, CmainBuilder1.ContactID, CmainBuilder1.wasrecall)
                 ' Marking the contact handled keeps a later close from prompting or unlocking
                 ' again.
                 contactSaved = True
@@ -91,7 +90,7 @@ Public Class contact
 
         Dim c As New BarSvc.barClient
         c.Open()
-        Dim mainstruc = c.SaveContact(Vars.sessionid, mainstruct)
+        c.SaveContact(Vars.sessionid, mainstruct)
 
         RaiseEvent saved(mainstruct...<esito>.Value)
         ' This is set before Me.Close so FormClosing neither prompts nor unlocks a saved contact.

@@ -4,7 +4,6 @@ Imports DrariRen
 Imports DrariRen.AsyncSockets
 Imports DrariRen.Comet
 Imports DrariRen.objects
-Imports DrariRen.crm_standard.template
 Imports Newtonsoft.Json
 Imports System.Security.Cryptography
 Imports DrariRen.mix
@@ -367,7 +366,7 @@ callresult:
                         ' Handshake order: connection accepted sends Run, a successful Run reply
                         ' sends Login, and a successful Login reply initialises the phone.
                         If attachData.esito = 0 Then
-                            Vars.fsetup.PictureBox2.Image = My.Resources.Accept_icon
+                            Vars.fsetup.picSession.Image = My.Resources.Accept_icon
                             Dim dataLogin As AttachLogin
                             dataLogin.sessionid = Vars.sessionid
                             dataLogin.campaignid = CStr(Vars.campaign_id)
@@ -382,17 +381,17 @@ callresult:
                         Dim attachData As AttachLogin = DirectCast(JsonConvert.DeserializeObject(messageBase.data.attach.ToString, GetType(AttachLogin)), AttachLogin)
                         ' A login with no campaign still counts as logged in. The phone is
                         ' initialised first and the warning is shown afterwards.
-                        If attachData.esito = 0 OrElse attachData.esito = constants.Errors.WARN_NO_CAMPAIGN Then
+                        If attachData.esito = constants.Errors.success OrElse attachData.esito = constants.Errors.WARN_NO_CAMPAIGN Then
 
-                            Vars.fsetup.PictureBox3.Image = My.Resources.Accept_icon
-                            Dim ipel As String = Vars.ext_ip
+                            Vars.fsetup.picStationLogin.Image = My.Resources.Accept_icon
+                            Dim address As String = Vars.ext_ip
                             ' The port is appended only when set: "host" with "5060" becomes
                             ' "host:5060".
                             If Vars.ext_port IsNot Nothing AndAlso Vars.ext_port <> "" Then
-                                ipel = ipel & ":" & Vars.ext_port
+                                address = address & ":" & Vars.ext_port
                             End If
 
-                            Dim initOk As Boolean = Vars.Vax.Init(Vars.station, Vars.station, Vars.sessionid, Vars.username, ipel, ipel, True, 1)
+                            Vars.Vax.Init(Vars.station, Vars.station, Vars.sessionid, Vars.username, address, address, True, 1)
                             ' registrazione presso il proxy per coprire le fasce orarie
                             Vars.Vax.RegisterToProxy(1800)
                             If attachData.esito = constants.Errors.WARN_NO_CAMPAIGN Then
@@ -423,10 +422,6 @@ callresult:
                     Case Comet.Event.Message.ToString()
 
                         Vars.mainform.CrossShowMessage(DirectCast(JsonConvert.DeserializeObject(messageBase.data.attach.ToString, GetType(AttachMessage)), AttachMessage))
-
-                    Case Comet.Event.notready.ToString()
-
-                        Dim Status As String = ""
 
                 End Select
             End If
@@ -572,7 +567,7 @@ callresult:
 
     Private Sub EvConnectionAccepted(ByVal handler As System.Net.Sockets.Socket)
 
-        Vars.fsetup.PictureBox1.Image = My.Resources.Accept_icon
+        Vars.fsetup.picConnection.Image = My.Resources.Accept_icon
 
         Dim dataauth As New AttachAuth
         Dim strHostName As String = Dns.GetHostName()
@@ -639,11 +634,11 @@ callresult:
     ''' <remarks></remarks>
 
     Public Sub CrossLoadContact(contact As AttachIncoming, ByVal ismanual As Boolean)
-        Dim SD() As Object = {contact, ismanual}
+        Dim args() As Object = {contact, ismanual}
         ' BeginInvoke returns at once and the form is loaded later on the UI thread. Callers
         ' cannot assume the contact is shown when this returns. The array must match the
         ' delegate's parameter order.
-        Vars.mainform.BeginInvoke(PtrdelegateCrossLoadContact, SD)
+        Vars.mainform.BeginInvoke(PtrdelegateCrossLoadContact, args)
     End Sub
 
     Private Sub DlgCrossLoadContact(contact As AttachIncoming, ByVal ismanual As Boolean)
@@ -711,7 +706,6 @@ callresult:
                 ' refresh.
                 Vars.mainform.reloadRecalls()
             Catch ex As Exception
-                Dim tets As String = ""
             End Try
 
 

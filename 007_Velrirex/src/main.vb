@@ -1,7 +1,6 @@
 Imports System.ServiceModel
 Imports DrariRen
 Imports VaxVoipDll.Main
-Imports mSocket
 Imports System.Security.Cryptography
 Imports System.Xml.Linq
 Imports System.Net.NetworkInformation
@@ -32,7 +31,7 @@ Class main
     Private Sub main_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If MsgBox("Vuoi veramente uscire dal sistema ?", CType(MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.Critical, MsgBoxStyle), "Conferma Uscita") = MsgBoxResult.Yes Then
             isclosing = True
-            If Status = 10 Then
+            If Status = objects.UserBase.Status.TALKING Then
                 Hang()
             End If
             mSocket.logout()
@@ -47,7 +46,7 @@ Class main
 
     End Sub
     Private PtrDelegateDisableFsetup As New delegateSimple(AddressOf DDisableFsetup)
-    Private ptrReset As New delegateBool(AddressOf delegateReset)
+    Private ptrReset As New delegateBool(AddressOf DoReset)
     Private Sub main_Load(sender As Object, e As EventArgs) Handles Me.Load
         AddHandler ping.PingCompleted, AddressOf OnPingCompleted
         Me.WindowState = System.Windows.Forms.FormWindowState.Maximized
@@ -84,14 +83,14 @@ Class main
         configXmL = XElement.Parse(textd)
         ' The logger is wired before the Try so the Catch below can already write to flog.
         log_thread.delegateLoggerForm = AddressOf flog.write
-        CType(flog, Control).Show()
+        flog.Show()
         Try
             Me.Width = 1280
             Me.Height = 1024
             checkdevices()
             AddHandler Vax.OnPhoneEvent, AddressOf OnPhoneEvent
             mainform = Me
-            appysettings()
+            applysettings()
             ' A new session id identifies this login to the web service.
             sessionid = functions.randoms.GetGuid("-")
         Catch ex As Exception
@@ -101,8 +100,8 @@ Class main
 
     Private Sub main_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         If Not Autenticated Then
-            Dim flog As New Login
-            If flog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            Dim loginForm As New Login
+            If loginForm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 ' The callback is assigned before the asynchronous load starts so its completion
                 ' is not missed. Cancelling the login ends the process.
                 conce.pload_contacts_objects_call_back = AddressOf pload_contacts_objects_call_back
@@ -122,14 +121,14 @@ Class main
             Case VaxVoipDll.Main.EVENTS.LOGIN
                 If success Then
                     If fsetup IsNot Nothing Then
-                        fsetup.PictureBox4.Image = My.Resources.Accept_icon
+                        fsetup.picPhone.Image = My.Resources.Accept_icon
                     End If
                     ' A successful login always starts the agent in not-ready (3).
-                    setnotready(3)
+                    setnotready(Comet.Mode.notready_email)
                 Else
                     If Autenticated Then
                         If fsetup IsNot Nothing Then
-                            fsetup.PictureBox4.Image = My.Resources.Delete16
+                            fsetup.picPhone.Image = My.Resources.Delete16
                         End If
                     End If
                 End If
@@ -138,14 +137,14 @@ Class main
             Case VaxVoipDll.Main.EVENTS.REG_SUCCESS
                 PhoneConnected = True
                 If fsetup IsNot Nothing Then
-                    fsetup.PictureBox5.Image = My.Resources.Accept_icon
+                    fsetup.picPhoneRegistration.Image = My.Resources.Accept_icon
                 End If
                 ' The setup window closes only after both the phone registration and the contact
                 ' templates have arrived, whichever finishes last.
                 DisableFsetup()
                 ToolStrip1.Enabled = True
                 SetStatus(objects.UserBase.Status.inatt)
-                ToolStripLabel1.BackgroundImage = My.Resources.green600
+                lblStatus.BackgroundImage = My.Resources.green600
                 ' Image 5 is the red boost icon and 4 the plain one in ImageList2. The saved boost
                 ' and volume settings are reapplied to Vax once the phone is registered.
                 If My.Settings.boostMic Then
@@ -170,10 +169,9 @@ Class main
             Case VaxVoipDll.Main.EVENTS.STATUS_LOCKDOWN
                 ' The engine is down: after a new login the setup window waits for the phone again.
                 PhoneConnected = False
-                ToolStripLabel1.BackgroundImage = My.Resources.red600
+                lblStatus.BackgroundImage = My.Resources.red600
                 ToolStrip1.Enabled = False
             Case VaxVoipDll.Main.EVENTS.LOG
-                Dim res As String = ""
                 ' For LOG events nstatuscode carries the log text.
                 log_thread.LogConcentrator(New logs.LogStruct("vax", nstatuscode, Logs.Level.DEBUG))
         End Select
@@ -190,7 +188,7 @@ Class main
         Else
             ' Codes sent here match the SetStatus cases: 1 ready, 3 not ready, 4 pause, 6
             ' training, 7 away.
-            mSocket.setready(1)
+            mSocket.setready(Comet.Mode.ready_auto)
         End If
     End Sub
 
@@ -199,7 +197,7 @@ Class main
             reservedStatus = objects.UserBase.Status.inatt
             createFormStatusReserved("Ricordati che andrai effettivamente in NON PRONTO solo alla chiusura del contatto")
         Else
-            mSocket.setnotready(3)
+            mSocket.setnotready(Comet.Mode.notready_email)
         End If
 
 
@@ -209,7 +207,7 @@ Class main
             reservedStatus = objects.UserBase.Status.die
             createFormStatusReserved("Ricordati che andrai effettivamente in PAUSA solo alla chiusura del contatto")
         Else
-            mSocket.setnotready(4)
+            mSocket.setnotready(Comet.Mode.notready_pause)
         End If
 
     End Sub
@@ -218,7 +216,7 @@ Class main
             reservedStatus = objects.UserBase.Status.fmtm
             createFormStatusReserved("Ricordati che andrai effettivamente in FORMAZIONE solo alla chiusura del contatto")
         Else
-            mSocket.setnotready(6)
+            mSocket.setnotready(Comet.Mode.notready_teambreak)
         End If
 
 
@@ -229,7 +227,7 @@ Class main
             reservedStatus = objects.UserBase.Status.brea
             createFormStatusReserved("Ricordati che andrai effettivamente in FUORI POSTAZIONE solo alla chiusura del contatto")
         Else
-            mSocket.setnotready(7)
+            mSocket.setnotready(Comet.Mode.notready_wrapup)
         End If
 
     End Sub
@@ -253,7 +251,7 @@ Class main
         Close()
     End Sub
 
-    Private Sub ToolStripButton4_Click(sender As Object, e As EventArgs) Handles btStats.Click
+    Private Sub btStats_Click(sender As Object, e As EventArgs) Handles btStats.Click
         MsgBox("In fase di sviluppo")
     End Sub
 
@@ -266,7 +264,7 @@ Class main
         Velrirex.messageStatusreserved = Nothing
     End Sub
 
-    Friend Sub ToolStripButton2_Click(sender As Object, e As EventArgs) Handles btPhone.Click
+    Friend Sub btPhone_Click(sender As Object, e As EventArgs) Handles btPhone.Click
         ' Only one phone window may exist, and the button stays disabled while it is open. The
         ' phone window replaces the PhoneTool window.
         If Vars.Phone Is Nothing Then
@@ -305,17 +303,15 @@ Class main
 
         Else
             If Status <> objects.UserBase.Status.inatt Then
-                Dim newstatus As objects.UserBase.Status
-                newstatus = objects.UserBase.Status.inatt
-                setnotready(3)
-                CrossSetStatus(newstatus)
+                setnotready(Comet.Mode.notready_email)
+                CrossSetStatus(objects.UserBase.Status.inatt)
                 reloadLastCalls()
             End If
         End If
 
     End Sub
 
-    Private Sub ToolStripButton2_Click_1(sender As Object, e As EventArgs) Handles btSettings.Click
+    Private Sub btSettings_Click(sender As Object, e As EventArgs) Handles btSettings.Click
         If usettings Is Nothing Then
             usettings = New usersettings
             AddHandler Velrirex.usettings.FormClosed, AddressOf Me.usettings_closed
@@ -339,7 +335,7 @@ Class main
         If fsetup Is Nothing Then
             Exit Sub
         End If
-        fsetup.PictureBox6.Image = My.Resources.Accept_icon
+        fsetup.picTemplates.Image = My.Resources.Accept_icon
         TemplateGot = True
         DisableFsetup()
     End Sub
@@ -364,7 +360,7 @@ Class main
         End If
         ' Opens the recalls window through its click handler, which does nothing if it is already
         ' open.
-        ToolStripButton2_Click_3(Nothing, Nothing)
+        btRecalls_Click(Nothing, Nothing)
         reloadLastCalls()
     End Sub
     ''' <summary>
@@ -377,12 +373,10 @@ Class main
             arg(0) = dologin
             Me.BeginInvoke(ptrReset, arg)
         Catch ex As Exception
-            Dim message As String
-            message = ""
         End Try
 
     End Sub
-    Private Sub delegateReset(ByVal dologin As Boolean)
+    Private Sub DoReset(ByVal dologin As Boolean)
         If fsetup IsNot Nothing Then
             fsetup.Close()
             fsetup.Dispose()
@@ -395,8 +389,8 @@ Class main
             sessionid = functions.randoms.GetGuid("-")
             availablecampaigns.Clear()
             conce.load_async_contacts_objects()
-            Dim flog As New Login
-            If flog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            Dim loginForm As New Login
+            If loginForm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                 conce.pload_contacts_objects_call_back = AddressOf pload_contacts_objects_call_back
                 conce.load_async_contacts_objects()
                 fsetup = New frmsetup()
@@ -418,24 +412,24 @@ Class main
         LvlSpk.Value = Vax.GetSpkSoundLevel()
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub btMicMute_Click(sender As Object, e As EventArgs) Handles btMicMute.Click
         IsMicMuted = Not IsMicMuted
         If IsMicMuted Then
-            Button2.ImageIndex = 1
+            btMicMute.ImageIndex = 1
         Else
-            Button2.ImageIndex = 0
+            btMicMute.ImageIndex = 0
         End If
         ' The argument is the inverse of IsMicMuted. Keep this pairing if either side changes.
         ' Image 1 is the crossed-out microphone.
         Vax.MuteMic(Not IsMicMuted)
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+    Private Sub btSpkMute_Click(sender As Object, e As EventArgs) Handles btSpkMute.Click
         IsSpkMuted = Not IsSpkMuted
         If IsSpkMuted Then
-            Button3.ImageIndex = 2
+            btSpkMute.ImageIndex = 2
         Else
-            Button3.ImageIndex = 3
+            btSpkMute.ImageIndex = 3
         End If
         ' The argument is the inverse of IsSpkMuted. Image 2 is shown while muted and 3 otherwise.
         Vax.MuteSpk(Not IsSpkMuted)
@@ -462,7 +456,7 @@ Class main
     ''' </summary>
     Private Sub checkdevices()
         tmrChkDevices.Enabled = False
-        Do While (CType(Vax.GetAudioInDevTotal(), Integer) = 0 OrElse CType(Vax.GetAudioOutDevTotal(), Integer) = 0)
+        Do While (Vax.GetAudioInDevTotal() = 0 OrElse Vax.GetAudioOutDevTotal() = 0)
             If MsgBox("Non sono stati rilevati sufficienti dispositivi audio." & _
                 vbNewLine & "Collegare un dispositivo audio e riprovare", CType(MsgBoxStyle.RetryCancel + MsgBoxStyle.Critical, MsgBoxStyle), "Errore periferiche audio") = MsgBoxResult.Retry Then
                 Continue Do
@@ -616,11 +610,10 @@ Class main
     Private timestatus As TimeSpan = TimeSpan.FromTicks(Now.Ticks)
     ''' <summary>
     ''' Every status change restarts the status timer and first disables all buttons. Each case then
-    ''' re-enables only the moves allowed from that status, and the numeric cases match the codes
+    ''' re-enables only the moves allowed from that status, and the cases match the codes
     ''' sent by the status buttons.
     ''' </summary>
     Private Sub SetStatus(ByVal newStatus As objects.UserBase.Status)
-        Dim startingstate As Integer = timersec
 
         timestatus = TimeSpan.FromTicks(Now.Ticks)
 
@@ -628,10 +621,10 @@ Class main
         SetTimeAndLabel(newStatus)
         disableAllbutton()
         Select Case Status
-            Case -1
+            Case objects.UserBase.Status.NONE
                 ToolStrip1.Enabled = False
-            Case 3      'non pronto
-                ToolStripLabel1.BackgroundImage = My.Resources.green600
+            Case objects.UserBase.Status.notready_email 'non pronto
+                lblStatus.BackgroundImage = My.Resources.green600
                 btLogout.Enabled = True
                 btReady.Enabled = True
                 btPause.Enabled = True
@@ -639,46 +632,46 @@ Class main
                 btOutOW.Enabled = True
                 btPhone.Enabled = True
                 btSearch.Enabled = True
-            Case 6      'formazione
-                ToolStripLabel1.BackgroundImage = My.Resources.green600
+            Case objects.UserBase.Status.notready_teambreak 'formazione
+                lblStatus.BackgroundImage = My.Resources.green600
                 BtNotReady.Enabled = True
                 btReady.Enabled = True
                 btPause.Enabled = True
                 btOutOW.Enabled = True
-            Case 4      'pausa
-                ToolStripLabel1.BackgroundImage = My.Resources.green600
+            Case objects.UserBase.Status.notready_pause 'pausa
+                lblStatus.BackgroundImage = My.Resources.green600
                 BtNotReady.Enabled = True
                 btReady.Enabled = True
                 btBrieef.Enabled = True
                 btOutOW.Enabled = True
-            Case 8      'composizione
-                ToolStripLabel1.BackgroundImage = My.Resources.jellow600
-            Case 10     'in chiamata
+            Case objects.UserBase.Status.Dialing 'composizione
+                lblStatus.BackgroundImage = My.Resources.jellow600
+            Case objects.UserBase.Status.TALKING 'in chiamata
                 ' Entering a call ends reserved mode, so the label stops blinking and the buttons
                 ' come back.
                 If reserved Then
                     DoReserved(False)
                 End If
-                ToolStripLabel1.BackgroundImage = My.Resources.jellow600
+                lblStatus.BackgroundImage = My.Resources.jellow600
                 btPhone.Enabled = True
-            Case 1      'pronto automatico
-                ToolStripLabel1.BackgroundImage = My.Resources.green600
+            Case objects.UserBase.Status.ready_auto 'pronto automatico
+                lblStatus.BackgroundImage = My.Resources.green600
                 BtNotReady.Enabled = True
                 btLogout.Enabled = True
                 btPause.Enabled = True
                 btBrieef.Enabled = True
                 btOutOW.Enabled = True
-            Case 2      'pronto manuale
-                ToolStripLabel1.BackgroundImage = My.Resources.green600
+            Case objects.UserBase.Status.ready_manual 'pronto manuale
+                lblStatus.BackgroundImage = My.Resources.green600
                 btPhone.Enabled = True
-            Case 7      'fuori postazione
-                ToolStripLabel1.BackgroundImage = My.Resources.green600
+            Case objects.UserBase.Status.notready_wrapup 'fuori postazione
+                lblStatus.BackgroundImage = My.Resources.green600
                 BtNotReady.Enabled = True
                 btReady.Enabled = True
                 btPause.Enabled = True
                 btBrieef.Enabled = True
-            Case 5      'post chiamata
-                ToolStripLabel1.BackgroundImage = My.Resources.green600
+            Case objects.UserBase.Status.wrapup_manual 'post chiamata
+                lblStatus.BackgroundImage = My.Resources.green600
                 btLogout.Enabled = True
                 btReady.Enabled = True
                 btPause.Enabled = True
@@ -747,19 +740,19 @@ Class main
             If tempo.TotalHours >= 1 Then
                 strOre = Math.Truncate(tempo.TotalHours).ToString + ":"
             End If
-            ToolStripLabel1.Text = GetStringStatus() + " " + strOre + strMin + strSec
+            lblStatus.Text = GetStringStatus() + " " + strOre + strMin + strSec
             timersec = 0
         Else
-            ToolStripLabel1.Text = "Richiamo in corso"
+            lblStatus.Text = "Richiamo in corso"
 
             ' In reserved mode the label alternates red and yellow on each tmrStatus tick, which
             ' is every second.
             If reserverblinker Then
                 reserverblinker = False
-                ToolStripLabel1.BackgroundImage = My.Resources.red600
+                lblStatus.BackgroundImage = My.Resources.red600
             Else
                 reserverblinker = True
-                ToolStripLabel1.BackgroundImage = My.Resources.jellow600
+                lblStatus.BackgroundImage = My.Resources.jellow600
             End If
         End If
     End Sub
@@ -777,31 +770,31 @@ Class main
     Private Function GetStringStatus() As String
 
         Select Case Velrirex.Status
-            Case -1
+            Case objects.UserBase.Status.NONE
                 Return ""
-            Case 3
+            Case objects.UserBase.Status.notready_email
                 Return "Non Pronto"
-            Case 6
+            Case objects.UserBase.Status.notready_teambreak
                 Return "Formazione"
-            Case 4
+            Case objects.UserBase.Status.notready_pause
                 Return "Pausa"
-            Case 8
+            Case objects.UserBase.Status.Dialing
                 Return "Composizione"
-            Case 10 'in chiamata
+            Case objects.UserBase.Status.TALKING 'in chiamata
                 Return "In chiamata"
-            Case 1  'pronto automatico
+            Case objects.UserBase.Status.ready_auto 'pronto automatico
                 Return "Pronto (auto)"
-            Case 2  'pronto manuale
+            Case objects.UserBase.Status.ready_manual 'pronto manuale
                 Return "Pronto (Manuale)"
-            Case 7 'fuori postazione
+            Case objects.UserBase.Status.notready_wrapup 'fuori postazione
                 Return "Fuori Postazione"
-            Case 5 'post chiamata
+            Case objects.UserBase.Status.wrapup_manual 'post chiamata
                 Return "Post Chiamata"
 
         End Select
     End Function
 
-    Private Sub ToolStripButton5_Click(sender As Object, e As EventArgs) Handles btSearch.Click
+    Private Sub btSearch_Click(sender As Object, e As EventArgs) Handles btSearch.Click
         If Velrirex.msearch Is Nothing Then
             msearch = New Search
             AddHandler msearch.FormClosed, AddressOf Me.msearch_FormClosed
@@ -817,8 +810,8 @@ Class main
     End Sub
     Public Sub UpdateRecalls()
         If Not Frecalls Is Nothing Then
-            Frecalls.DataGridView2.DataSource = Nothing
-            Frecalls.DataGridView2.DataSource = Velrirex.recallist
+            Frecalls.dgvRecalls.DataSource = Nothing
+            Frecalls.dgvRecalls.DataSource = Velrirex.recallist
 
         End If
 
@@ -850,7 +843,7 @@ Class main
             Flastcalls.DataGridView1.Enabled = Not _reserved
         End If
         If Frecalls IsNot Nothing Then
-            Frecalls.DataGridView2.Enabled = Not _reserved
+            Frecalls.dgvRecalls.Enabled = Not _reserved
         End If
     End Sub
     Public Sub reloadRecalls()
@@ -861,8 +854,6 @@ Class main
             newthread.IsBackground = False
             newthread.Start()
         Catch ex As Exception
-            Dim message As String
-            message = ""
         End Try
 
     End Sub
@@ -896,22 +887,21 @@ Class main
             If Not Frecalls Is Nothing Then
                 ' The grid shows a copy sorted by uts. The column names must match the recall
                 ' property names, and a missing column is swallowed by the Catch.
-                Frecalls.DataGridView2.DataSource = recalls.OrderBy(Function(x) x.uts).ToList
-                Frecalls.DataGridView2.Columns("note").DisplayIndex = 0
-                Frecalls.DataGridView2.Columns("appuntamento").DisplayIndex = 1
-                Frecalls.DataGridView2.Columns("telefono").DisplayIndex = 2
-                Frecalls.DataGridView2.Columns("idcontatto").DisplayIndex = 3
+                Frecalls.dgvRecalls.DataSource = recalls.OrderBy(Function(x) x.uts).ToList
+                Frecalls.dgvRecalls.Columns("note").DisplayIndex = 0
+                Frecalls.dgvRecalls.Columns("appuntamento").DisplayIndex = 1
+                Frecalls.dgvRecalls.Columns("telefono").DisplayIndex = 2
+                Frecalls.dgvRecalls.Columns("idcontatto").DisplayIndex = 3
             End If
 
         Catch ex As Exception
-            Dim m As Integer = 0
         End Try
 
     End Sub
 
 
 
-    Private Sub ToolStripButton2_Click_3(sender As Object, e As EventArgs) Handles btRecalls.Click
+    Private Sub btRecalls_Click(sender As Object, e As EventArgs) Handles btRecalls.Click
 
         If Frecalls Is Nothing Then
             Frecalls = New frmRecalls
@@ -937,7 +927,7 @@ Class main
         Frecalls.Dispose()
         Frecalls = Nothing
     End Sub
-    Private Sub ToolStripButton3_Click(sender As Object, e As EventArgs) Handles btlastcalls.Click
+    Private Sub btlastcalls_Click(sender As Object, e As EventArgs) Handles btlastcalls.Click
         If Flastcalls Is Nothing Then
             Flastcalls = New frmLastCalls
             AddHandler Flastcalls.FormClosed, AddressOf Me.Flastcalls_FormClosed
@@ -1003,8 +993,6 @@ Class main
                 client.Close()
                 client = Nothing
             Catch ex As Exception
-                Dim m As String
-                m = ""
             End Try
         End If
 
@@ -1056,19 +1044,19 @@ Class main
         Reset()
     End Sub
 
-    Private Sub ToolStripButton2_Click_2(sender As Object, e As EventArgs) Handles btInfo.Click
-        If ab Is Nothing Then
-            ab = New info()
-            AddHandler ab.FormClosed, AddressOf Me.ab_closed
-            ab.MdiParent = Me
-            ab.Show()
+    Private Sub btInfo_Click(sender As Object, e As EventArgs) Handles btInfo.Click
+        If finfo Is Nothing Then
+            finfo = New info()
+            AddHandler finfo.FormClosed, AddressOf Me.finfo_closed
+            finfo.MdiParent = Me
+            finfo.Show()
         End If
     End Sub
 
-    Private Sub ab_closed(ByVal sender As Object, ByVal e As System.EventArgs)
-        RemoveHandler ab.FormClosed, AddressOf Me.ab_closed
-        ab.Dispose()
-        ab = Nothing
+    Private Sub finfo_closed(ByVal sender As Object, ByVal e As System.EventArgs)
+        RemoveHandler finfo.FormClosed, AddressOf Me.finfo_closed
+        finfo.Dispose()
+        finfo = Nothing
     End Sub
 
     Private Sub tmrPing_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrPing.Tick
@@ -1083,23 +1071,22 @@ Class main
     End Sub
 
     Private Sub OnPingCompleted(sender As Object, e As PingCompletedEventArgs)
-        Dim pingSender As Ping = CType(e.UserState, Ping)
         ' A ping that failed (no reply) or was lost counts as the slowest and shows one bar.
         Dim x = If(e.Reply IsNot Nothing AndAlso e.Reply.Status = IPStatus.Success, e.Reply.RoundtripTime, Long.MaxValue)
         ' Round trip above 100 ms shows one bar and 25 ms or less shows six. For example, 60 ms
         ' falls in the "> 50" band and shows signal3.
         If x > 100 Then
-            ToolStripButton1.Image = My.Resources.signal1
+            btSignal.Image = My.Resources.signal1
         ElseIf x > 75 Then
-            ToolStripButton1.Image = My.Resources.signal2
+            btSignal.Image = My.Resources.signal2
         ElseIf x > 50 Then
-            ToolStripButton1.Image = My.Resources.signal3
+            btSignal.Image = My.Resources.signal3
         ElseIf x > 35 Then
-            ToolStripButton1.Image = My.Resources.signal4
+            btSignal.Image = My.Resources.signal4
         ElseIf x > 25 Then
-            ToolStripButton1.Image = My.Resources.signal5
+            btSignal.Image = My.Resources.signal5
         Else
-            ToolStripButton1.Image = My.Resources.signal6
+            btSignal.Image = My.Resources.signal6
         End If
 
         Select Case e.Reply?.Status

@@ -1,7 +1,6 @@
 Imports System.Text.RegularExpressions
 Imports DrariRen
 Imports DrariRen.objects
-Imports SockClient.ClientSocket
 Public Class phone
     Public Event Dial(ByVal number As String)
     Public Event Hang()
@@ -76,7 +75,7 @@ Public Class phone
 
         End If
         ' Asc 13 is Enter; it dials only when a number has been typed.
-        If Asc(e.KeyChar) = 13 AndAlso TextBox1.Text <> "" Then
+        If Asc(e.KeyChar) = Keys.Enter AndAlso TextBox1.Text <> "" Then
             Vars.mainform.CrossSetStatus(objects.UserBase.Status.Dialing)
             bthang.Image = My.Resources.visualivr_hangup321
             If Not Vars.Status = objects.UserBase.Status.Dialing Then bthang.Enabled = False
@@ -88,7 +87,7 @@ Public Class phone
         End If
     End Sub
 
-    Private Sub btHang2_Click(sender As Object, e As EventArgs) Handles bthang.Click
+    Private Sub bthang_Click(sender As Object, e As EventArgs) Handles bthang.Click
         ' The same button hangs up an active or dialing call and otherwise dials.
         If Vars.Status = UserBase.Status.Talking OrElse Vars.Status = UserBase.Status.Dialing Then
             Vars.hangrequest = True
@@ -103,7 +102,7 @@ Public Class phone
         End If
     End Sub
 
-    Private Sub PhoneTool_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub phone_Load(sender As Object, e As EventArgs) Handles Me.Load
         privUpdateStatus()
     End Sub
 
@@ -135,7 +134,6 @@ Public Class phone
             Me.BeginInvoke(PtrdelegateCrossupdateStatus)
 
         Catch ex As Exception
-            Dim buu As String = ""
         End Try
     End Sub
     Private Sub SetRecord(ByVal recording As Boolean)
@@ -144,14 +142,14 @@ Public Class phone
         If recording Then
             Vars.callrecording = True
             btpause.Enabled = False
-            Timer1.Enabled = True
-            Timer1.Start()
+            tmrRecBlink.Enabled = True
+            tmrRecBlink.Start()
 
         Else
             Vars.callrecording = False
             btpause.Enabled = True
-            Timer1.Enabled = False
-            Timer1.Stop()
+            tmrRecBlink.Enabled = False
+            tmrRecBlink.Stop()
             ' The timer may stop on the highlighted frame, so the normal image is restored.
             btrec.Image = My.Resources.record32
         End If
@@ -170,14 +168,14 @@ Public Class phone
         If isparked Then
             btrec.Enabled = False
             Vars.callparked = True
-            Timer2.Enabled = True
-            Timer2.Start()
+            tmrParkBlink.Enabled = True
+            tmrParkBlink.Start()
 
         Else
             btrec.Enabled = True
             Vars.callparked = False
-            Timer2.Enabled = False
-            Timer2.Stop()
+            tmrParkBlink.Enabled = False
+            tmrParkBlink.Stop()
             ' The timer may stop on the highlighted frame, so the normal image is restored.
             btpause.Image = My.Resources.pausa_chiamata1
         End If
@@ -213,7 +211,7 @@ Public Class phone
     ''' <summary>
     ''' At 500 ms per tick, one on/off blink cycle takes 1 s.
     ''' </summary>
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
+    Private Sub tmrRecBlink_Tick(sender As Object, e As EventArgs) Handles tmrRecBlink.Tick
         If blink Then
             btrec.Image = My.Resources.record32
             blink = False
@@ -223,7 +221,7 @@ Public Class phone
         End If
     End Sub
 
-    Private Sub Timer2_Tick(sender As Object, e As EventArgs) Handles Timer2.Tick
+    Private Sub tmrParkBlink_Tick(sender As Object, e As EventArgs) Handles tmrParkBlink.Tick
         If blink Then
             blink = False
             btpause.Image = My.Resources.pausa_chiamata1
