@@ -54,10 +54,7 @@ Public Class MailTests
             Assert.Equal("toRecipient", e.ParamName)
         End Using
 
-        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        listener.Start()
-        Dim closedPort = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
-        listener.Stop()
+        Dim closedPort = SocketsTests.ClosedPort()
         Using m = NewMail("never")
             m.smtp.port = closedPort
             Assert.IsAssignableFrom(Of SmtpException)(m.send())

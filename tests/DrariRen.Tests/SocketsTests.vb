@@ -31,7 +31,7 @@ Public Class SocketsTests
                                      .DelegateConnectCallbackError = Sub(e, s) Return, .DelegateConnectionError = Sub(e, s) Return}
     End Function
 
-    Private Shared Function ClosedPort() As Integer
+    Friend Shared Function ClosedPort() As Integer
         Dim listener = Listen()
         Dim port = CType(listener.LocalEndpoint, IPEndPoint).Port
         listener.Stop()
