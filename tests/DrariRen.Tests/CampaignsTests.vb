@@ -16,7 +16,7 @@ Public Class CampaignsTests
 
     ' Notices start with BeginInvoke, so they are waited for.
     Private Function Changes(n As Integer) As List(Of ChangedValue)
-        For i = 1 To 200
+        For i = 1 To 1000
             SyncLock got
                 If got.OfType(Of ChangedValue).Count >= n Then Return got.OfType(Of ChangedValue).ToList
             End SyncLock

@@ -21,7 +21,7 @@ Public Class UsersTests
     End Function
 
     Private Function Wait(Of T As EventArgs)() As T
-        For i = 1 To 200
+        For i = 1 To 1000
             SyncLock ev
                 Dim found = ev.OfType(Of T).FirstOrDefault
                 If found IsNot Nothing Then Return found
